@@ -1,6 +1,6 @@
 using System;
 using cmpAxis = sellaro.graph.cmpAxis;
-using dPoint = sellaro.measure.dPoint;
+using dPoint = sellaro.graph.dPoint;
 using cmpMetrics = sellaro.graph.cmpMetrics;
 namespace sellaro.graph
 {

@@ -1,4 +1,5 @@
 using System;
+using static sellaro.units.UnitSelection;
 using sellaro.units;
 using sellaro.data;
 using sellaro.exception;
@@ -244,24 +245,24 @@ namespace sellaro.mechanicalcomponent
             float peakFactor = 1.0F;
 
             //Checking for the curve type, then setting the peakfactor accordingly
-            if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_LINEAR))
+            if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_LINEAR))
             {
                 peakFactor = 1.0F;
 
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_1_4))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_1_4))
             {
                 // The factors 1.142857 and 1.454545 equal 8/7 and 8/5.5, the same values the lead
                 // screw computes as fractions.
                 peakFactor = 1.142857F;
 
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_5_8))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_5_8))
             {
                 peakFactor = 1.454545F;
 
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_FULL))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_FULL))
             {
                 peakFactor = 2.0F;
             }
@@ -281,23 +282,23 @@ namespace sellaro.mechanicalcomponent
             float rmsFactor = 1.0f;
 
             //Checking for the curve type, then setting the RMS factor accordingly
-            if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_LINEAR))
+            if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_LINEAR))
             {
                 rmsFactor = 1.0F;
 
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_1_4))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_1_4))
             {
                 // These RMS factors match the lead screw ones to six digits, so a change to one
                 // class should be made in the other as well.
                 rmsFactor = 1.043281F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_5_8))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_5_8))
             {
                 rmsFactor = 1.110927F;
 
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_FULL))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_FULL))
             {
                 rmsFactor = 1.154701F;
             }

@@ -1,11 +1,7 @@
 using System;
 using sellaro.sizing;
-using sellaro.unitconverter;
-using sellaro.constants;
 using sellaro.exception;
 using sellaro.units;
-using sellaro.catalog;
-using sellaro.resources;
 using sellaro.mechanicalcomponent.Constant;
 
 namespace sellaro.mechanicalcomponent
@@ -175,8 +171,8 @@ namespace sellaro.mechanicalcomponent
 		{
 			// Reads the already reflected motor-side velocities from the final reflections, so the
 			// initial and final velocities must be computed before this.
-			float v1 = (float)m_finalReflections.items(index).getSIValue(Reflections.INITIALVELOCITY);
-			float v2 = (float)m_finalReflections.items(index).getSIValue(Reflections.FINALVELOCITY);
+			float v1 = (float)m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.INITIAL_VELOCITY);
+			float v2 = (float)m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.FINAL_VELOCITY);
 			// Only the sign of this average is used later, to set the friction direction and to
 			// pick which way the efficiency acts.
 			m_AverageVelocity = (v1 + v2)/2;

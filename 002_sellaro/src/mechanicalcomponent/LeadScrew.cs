@@ -1,4 +1,5 @@
 using System;
+using static sellaro.units.UnitSelection;
 using sellaro.units;
 using sellaro.data;
 using sellaro.exception;
@@ -233,21 +234,21 @@ namespace sellaro.mechanicalcomponent
         {
             float peakFactor = 1.0F;
 
-            if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_LINEAR))
+            if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_LINEAR))
             {
                 peakFactor = 1.0F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_1_4))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_1_4))
             {
                 // The fractions give 8/7 ≈ 1.142857 and 8/5.5 ≈ 1.454545; the belt pulley uses the
                 // rounded decimals.
                 peakFactor = 8.0F / 7F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_5_8))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_5_8))
             {
                 peakFactor = 8.0F / 5.5F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_FULL))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_FULL))
             {
                 peakFactor = 2.0F;
             }
@@ -264,20 +265,20 @@ namespace sellaro.mechanicalcomponent
         protected internal override float computeRMS_Acceleration_Torque(int index)
         {
             float rmsFactor = 1.0F;
-            if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_LINEAR))
+            if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_LINEAR))
             {
                 rmsFactor = 1.0F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_1_4))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_1_4))
             {
                 // Unknown curve types fall through to a factor of 1, the same as a linear curve.
                 rmsFactor = 1.0432811F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_5_8))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_5_8))
             {
                 rmsFactor = 1.1109275F;
             }
-            else if (m_CurveType.Equals(sellaro.motionprofile.MotionProfile.CURVE_S_FULL))
+            else if (m_CurveType.Equals(sellaro.motionprofile.IndexingProfile.CURVE_S_FULL))
             {
                 rmsFactor = 1.1547005F;
             }

@@ -79,7 +79,7 @@ namespace sellaro.mechanicalcomponent
 		protected internal override float computeInitial_Velocity(int index)
 		{
 			float fltInitial_Velocity;
-			float fltInputInitialVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.INITIAL_VELOCITY);
+			float fltInputInitialVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.INITIAL_VELOCITY);
 			fltInitial_Velocity = fltInputInitialVelocity / m_ratioFactor;
 			return fltInitial_Velocity;
 		}
@@ -87,14 +87,14 @@ namespace sellaro.mechanicalcomponent
 		protected internal override float computeFinal_Velocity(int index)
 		{
 			float fltFinal_Velocity;
-			float fltInputFinalVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.FINAL_VELOCITY);
+			float fltInputFinalVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.FINAL_VELOCITY);
 			fltFinal_Velocity = fltInputFinalVelocity / m_ratioFactor;
 			return fltFinal_Velocity;
 		}
 		/// <summary> Computes the segment accelerations. </summary>
 		protected internal override float computeAcceleration(int index)
 		{
-			float fltInputAcceleration = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.ACCELERATION);
+			float fltInputAcceleration = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION);
 			// Stored for computeEfficiencyFactor and the total-torque methods of the same segment.
 			m_Acceleration = fltInputAcceleration / m_ratioFactor;
 			return m_Acceleration;
@@ -102,14 +102,14 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment displacements.  </summary>
 		protected internal override float computeDisplacement(int index)
 		{
-			float fltInputDistance = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.DISTANCE);
+			float fltInputDistance = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.DISPLACEMENT);
 			float fltDistance = fltInputDistance / m_ratioFactor;
 			return fltDistance;
 		}
 		/// <summary> Computes the segment average velocities. </summary>
 		protected internal override float computeAverage_Velocity(int index)
 		{
-			float fltInputAverageVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.AVERAGE_VELOCITY);
+			float fltInputAverageVelocity = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.AVERAGE_VELOCITY);
 			// Its sign sets the sign of friction and the direction of the efficiency factor.
 			m_AverageVelocity = fltInputAverageVelocity / m_ratioFactor;
 			return m_AverageVelocity;
@@ -123,7 +123,7 @@ namespace sellaro.mechanicalcomponent
 		/// <summary>Computes the segment total inertias. </summary>
 		protected internal override float computeTotal_Inertia(int index)
 		{
-			float fltInputTotalInertia = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.TOTAL_INERTIA);
+			float fltInputTotalInertia = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.TOTAL_INERTIA);
 			// Dividing by (1/0.2)^2 = 25 reflects inertia by the ratio squared: with ratio 5, an
 			// input of 50 becomes 2.
 			float fltInputInertia = fltInputTotalInertia / (float) System.Math.Pow((double) (1 / m_ratioFactor),2);
@@ -220,15 +220,15 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment acceleration loss torques. </summary>
 		protected internal override float computeAcceleration_Loss_Torque(int index)
 		{
-			float fltData = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.FRICTION_TORQUE);
+			float fltData = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.FRICTION_TORQUE);
 			float fltAccLossTorque = fltData * (m_Efficiencyfactor - 1);
 			return fltAccLossTorque;
 		}
 		/// <summary> Computes the segment load loss torques. </summary>
 		protected internal override float computeLoad_Loss_Torque(int index)
 		{
-			float fltInputLoadLossTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltinputTotalTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.RMS_ACCELERATION_TORQUE);
+			float fltInputLoadLossTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+			float fltinputTotalTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_ACCELERATION_TORQUE);
 			// m_ratioFactor multiplies the value by 1/ratio.
 			float fltLoadLossTorque = fltInputLoadLossTorque * m_Efficiencyfactor * m_ratioFactor + fltinputTotalTorque;
 			return fltLoadLossTorque;
@@ -236,8 +236,8 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment peak total torque. </summary>
 		protected internal override float computePeak_Total_Torque(int index)
 		{
-			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_TORQUE);
+			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+			float fltAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_TORQUE);
 			// This is the coupling inertia times the acceleration, the part left out of
 			// m_AccTorque.
 			float fltData = (m_TotalInertia - m_effInertia) * m_Acceleration;
@@ -247,8 +247,8 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment RMS total torque. </summary>
 		protected internal override float computeRMS_Total_Torque(int index)
 		{
-			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltRMSAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.PEAK_ACCELERATION_TORQUE);
+			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+			float fltRMSAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE);
 			float fltData = (m_TotalInertia - m_effInertia) * m_Acceleration;
 			float fltTotalTorqueRMS = m_thrustTorque + fltTotalRunTorque + fltRMSAccTorque + m_graTorque + fltData;
 			return fltTotalTorqueRMS;
@@ -265,9 +265,9 @@ namespace sellaro.mechanicalcomponent
 		{
 			// This must run after computeAcceleration, computeAverage_Velocity and
 			// computeTotal_Inertia for the same index, because it reads the fields they set.
-			m_thrustTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.THRUST_TORQUE) * m_ratioFactor;
-			m_graTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.JERK_PERCENT) * m_ratioFactor;
-			m_fricTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.GRAVITATIONAL_TORQUE) * m_ratioFactor;
+			m_thrustTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.THRUST_TORQUE) * m_ratioFactor;
+			m_graTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.JERK_PERCENTAGE) * m_ratioFactor;
+			m_fricTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.GRAVITATIONAL_TORQUE) * m_ratioFactor;
 			// Friction opposes motion, so its sign follows the average velocity, and it is zero at
 			// standstill.
 			if (m_AverageVelocity < 0)

@@ -1,4 +1,5 @@
 using System;
+using static sellaro.units.UnitSelection;
 namespace sellaro.mechanicalcomponent
 {
 	

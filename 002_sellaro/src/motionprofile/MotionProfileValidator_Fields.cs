@@ -1,5 +1,4 @@
 using System;
-using sellaro.status;
 using sellaro.units;
 using sellaro.data;
 using sellaro.exception;

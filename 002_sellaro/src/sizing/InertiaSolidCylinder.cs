@@ -1,4 +1,5 @@
 using System;
+using static sellaro.units.UnitSelection;
 using sellaro.units;
 using sellaro.data;
 using sellaro.exception;

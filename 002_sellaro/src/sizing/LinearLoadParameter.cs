@@ -9,6 +9,9 @@ namespace sellaro.sizing
 	/// </summary>
 	public class LinearLoadParameter:LoadParameters
 	{
+		public const System.String LOAD_TYPE = "LOAD_TYPE";
+		public const System.String LOAD = "LOAD";
+		public const System.String THRUST = "THRUST";
 		private float m_fLoad;
 		private float m_fThrust;
 		private int m_intThrustUnit;

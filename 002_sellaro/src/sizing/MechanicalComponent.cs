@@ -180,9 +180,9 @@ namespace sellaro.sizing
 			// This reads the thrust, friction and gravitational torque values already written to
 			// the output segment, so it must run after those are set.
 			float flInitialRunTorque = 0;
-			float fDataTemp1 = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.THRUST_TORQUE);
-			float fDataTemp2 = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.FRICTION_TORQUE);
-			float fDataTemp3 = m_finalReflections.items(index).getSIValue(sellaro.sizing.RotaryReflections.GRAVITATIONAL_TORQUE);
+			float fDataTemp1 = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.THRUST_TORQUE);
+			float fDataTemp2 = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.FRICTION_TORQUE);
+			float fDataTemp3 = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.GRAVITATIONAL_TORQUE);
 			flInitialRunTorque = fDataTemp1 + fDataTemp2 + fDataTemp3;
 			return flInitialRunTorque;
 		}
@@ -209,36 +209,36 @@ namespace sellaro.sizing
                 //add the segment to the final reflections vector.
 			    m_finalReflections.setSegment(i, objSRR);
 			    //intial values
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.JERK_PERCENT, getJerkPercentage(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.JERK_PERCENTAGE, getJerkPercentage(i));
 			    //Here SI stands for default display unit. All the below computations are not make the values absolute in Si
 			    initializeCalculations(i);
 			    //simple copy from the input segment
 			    m_finalReflections.items(i).setSIValue(4, m_inputReflections.items(i).getSIValue(4));
 			    //computations that have to be made for each of the segment.
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.INITIAL_VELOCITY, computeInitial_Velocity(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.FINAL_VELOCITY, computeFinal_Velocity(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.ACCELERATION, computeAcceleration(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.DISTANCE, computeDisplacement(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.AVERAGE_VELOCITY, computeAverage_Velocity(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.TOTAL_INERTIA, computeTotal_Inertia(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.INITIAL_VELOCITY, computeInitial_Velocity(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.FINAL_VELOCITY, computeFinal_Velocity(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION, computeAcceleration(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.DISPLACEMENT, computeDisplacement(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.AVERAGE_VELOCITY, computeAverage_Velocity(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.TOTAL_INERTIA, computeTotal_Inertia(i));
 			    // call the computeEfficiencyFactor here explicitly so the other computations are
 			    // available for comuting this factor.
 			    computeEfficiencyFactor(i);
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.THRUST_TORQUE, computeThrust_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.PEAK_THRUST_TORQUE, computePeak_Thrust_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.RMS_THRUST_TORQUE, computeRMS_Thrust_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.GRAVITATIONAL_TORQUE, computeGravitational_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.FRICTION_TORQUE, computeFriction_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_TORQUE, computeAcceleration_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.PEAK_ACCELERATION_TORQUE, computePeak_Acceleration_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.RMS_ACCELERATION_TORQUE, computeRMS_Acceleration_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.ACCELERATION_LOSS_TORQUE, computeAcceleration_Loss_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.LOAD_LOSS_TORQUE, computeLoad_Loss_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.PEAK_TOTAL_TORQUE, computePeak_Total_Torque(i));
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.RMS_TOTAL_TORQUE, computeRMS_Total_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.THRUST_TORQUE, computeThrust_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_THRUST_TORQUE, computePeak_Thrust_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_THRUST_TORQUE, computeRMS_Thrust_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.GRAVITATIONAL_TORQUE, computeGravitational_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.FRICTION_TORQUE, computeFriction_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_TORQUE, computeAcceleration_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE, computePeak_Acceleration_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_ACCELERATION_TORQUE, computeRMS_Acceleration_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE, computeAcceleration_Loss_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.LOAD_LOSS_TORQUE, computeLoad_Loss_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_TOTAL_TORQUE, computePeak_Total_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_TOTAL_TORQUE, computeRMS_Total_Torque(i));
 			    // This comes last because it sums thrust, friction and gravitational values
 			    // already stored for this segment.
-			    m_finalReflections.items(i).setSIValue(sellaro.sizing.RotaryReflections.RUN_TORQUE, computeRun_Torque(i));
+			    m_finalReflections.items(i).setSIValue(sellaro.sizing.SegmentRotaryReflections.RUN_TORQUE, computeRun_Torque(i));
 			    //called so that the implemtation class can call some methods the needed finalization
 			    //it is neesary that the segment has the following set for this function to use.
 			    finalizeCalculations(i);

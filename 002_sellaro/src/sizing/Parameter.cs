@@ -11,6 +11,31 @@ namespace sellaro.sizing
 		public const int STRING = 1;
 		public const int FLOAT = 2;
 		public const int INTEGER = 3;
+		// Other names of the type codes above
+		public const int INPUT = FLOAT;
+		public const int NUMERICPARAM = FLOAT;
+		public const int ACTUATOR_SELECTION = FLOAT;
+		public const int PTYPE_INPUT_REFLECTION = FLOAT;
+		public const int FloatType = FLOAT;
+		public const int TYPE_USERINPUT = FLOAT;
+		public const int INFORMATIVE = STRING;
+		public const int TEXTPARAM = STRING;
+		public const int PTYPE_PARAMETER = STRING;
+		public const int StringType = STRING;
+		public const int TYPE_STRING = STRING;
+		public enum ParamType { WRITE = FLOAT }
+		// Unit entities of parameters
+		public const int UNIT_MASS = sellaro.units.UnitEntity.MASS;
+		public const int UNIT_FORCE = sellaro.units.UnitEntity.FORCE;
+		public const int UNIT_INERTIA = sellaro.units.UnitEntity.INERTIA;
+		public const int MI = sellaro.units.UnitEntity.INERTIA;
+		public const int UNIT_TORQUE = sellaro.units.UnitEntity.TORQUE;
+		public const int TORQUE = sellaro.units.UnitEntity.TORQUE;
+		public const int MECH_SPEED = sellaro.units.UnitEntity.ANGULAR_VELOCITY;
+		public const int CURRENT = sellaro.units.UnitEntity.CURRENT;
+		public const int VOLTAGE = sellaro.units.UnitEntity.VOLTAGE;
+		public const int NONE = sellaro.units.UnitEntity.NO_UNIT;
+		public const int UNIT_INTEGER = sellaro.units.UnitEntity.NO_UNIT;
 		
 		virtual public System.String Name
 		{

@@ -65,7 +65,7 @@ namespace sellaro.sizing
 			get
 			{
 				// stored in SI units.
-				return objRotaryReflections.getSIValue(SegmentRotaryReflections.AVERAGE_SPEED);
+				return objRotaryReflections.getSIValue(SegmentRotaryReflections.AVERAGE_VELOCITY);
 			}
 			
 		}
@@ -139,12 +139,12 @@ namespace sellaro.sizing
 				// segments through this object; the m_ fields, however, keep their last values.
 				objRotaryReflections = new SegmentRotaryReflections();
 				objRotaryReflections.CurveType = m_objSegment.CurveType;
-				objRotaryReflections.setSIValue(SegmentRotaryReflections.INITIAL_SPEED, computeInitialVelocity());
-				objRotaryReflections.setSIValue(SegmentRotaryReflections.FINAL_SPEED, computeFinalVelocity());
+				objRotaryReflections.setSIValue(SegmentRotaryReflections.INITIAL_VELOCITY, computeInitialVelocity());
+				objRotaryReflections.setSIValue(SegmentRotaryReflections.FINAL_VELOCITY, computeFinalVelocity());
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.DISPLACEMENT, computeDisplacement());
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.ACCELERATION, computeAcceleration());
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.TIME, computeTime());
-				objRotaryReflections.setSIValue(SegmentRotaryReflections.AVERAGE_SPEED, computeAverageVelocity());
+				objRotaryReflections.setSIValue(SegmentRotaryReflections.AVERAGE_VELOCITY, computeAverageVelocity());
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.JERK_PERCENTAGE, m_objSegment.getSIValue(Segment.JERK_PERCENTAGE));
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.TOTAL_INERTIA, computeTotalInertia());
 				objRotaryReflections.setSIValue(SegmentRotaryReflections.THRUST_TORQUE, computeThrustTorque());
@@ -204,8 +204,8 @@ namespace sellaro.sizing
 		/// </summary>
 		public virtual float computeAverageVelocity()
 		{
-			float iv = objRotaryReflections.getSIValue(SegmentRotaryReflections.INITIAL_SPEED);
-			float fv = objRotaryReflections.getSIValue(SegmentRotaryReflections.FINAL_SPEED);
+			float iv = objRotaryReflections.getSIValue(SegmentRotaryReflections.INITIAL_VELOCITY);
+			float fv = objRotaryReflections.getSIValue(SegmentRotaryReflections.FINAL_VELOCITY);
 			m_avVelocity = (iv + fv) / 2;
 			return m_avVelocity;
 		}

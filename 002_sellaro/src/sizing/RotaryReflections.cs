@@ -1,8 +1,5 @@
 using System;
-using sellaro.libraryimage;
-using sellaro.constants;
 using sellaro.exception;
-using sellaro.unitconverter;
 
 namespace sellaro.sizing
 {

@@ -14,6 +14,7 @@ namespace sellaro.sizing
 		public const System.String CURVE_S_5_8 = "CURVE_S_5_8";
 		public const System.String CURVE_S_1_4 = "CURVE_S_1_4";
 		public const System.String JERK_PERCENTAGE = "JERK_PERCENTAGE";
+		public const int SEGMENT_ROTARY = 2;
 		
 		
 		public abstract System.String CurveType

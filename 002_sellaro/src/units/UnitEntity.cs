@@ -51,6 +51,18 @@ namespace sellaro.units
 		/// unit id.
 		/// </summary>
 		public const int NO_UNIT = 999;
+		// Other names of the entity ids above
+		public const int DISPLACEMENT_ID = LINEAR_DISTANCE;
+		public const int ANGLE_ID = ANGULAR_DISTANCE;
+		public const int VELOCITY_ID = VELOCITY;
+		public const int ACCELERATION_ID = ACCELERATION;
+		public const int ANG_ACCELERATION_ID = ANGULAR_ACCELERATION;
+		public const int TIME_ID = TIME;
+		public const int MASS_ID = MASS;
+		public const int FORCE_ID = FORCE;
+		public const int TORQUE_ID = TORQUE;
+		public const int INERTIA_ID = INERTIA;
+		public const int NON_ENTITY_ID = NO_UNIT;
 		private UnitData m_objUnitData;
 		virtual public int Count
 		{

@@ -16,6 +16,32 @@ namespace sellaro.units
 		/// "EntityID" + id keys.
 		/// </summary>
 		public const System.String UNITSYSTEM = "UNITSYSTEM";
+		// Parameter type codes and unit entity ids under the names the components use
+		public const int FLOAT_TYPE = sellaro.sizing.Parameter.FLOAT;
+		public const int STRING_TYPE = sellaro.sizing.Parameter.STRING;
+		public const int LINEAR = UnitEntity.LINEAR_DISTANCE;
+		public const int DISTANCE = UnitEntity.LINEAR_DISTANCE;
+		public const int LENGTH_ENTITY = UnitEntity.LINEAR_DISTANCE;
+		public const int INTENT_LENGTH = UnitEntity.LINEAR_DISTANCE;
+		public const int INTENT_ANGLE = UnitEntity.ANGULAR_DISTANCE;
+		public const int MASS = UnitEntity.MASS;
+		public const int MASS_ENTITY = UnitEntity.MASS;
+		public const int INTENT_MASS = UnitEntity.MASS;
+		public const int FORCE = UnitEntity.FORCE;
+		public const int INTENT_FORCE = UnitEntity.FORCE;
+		public const int IDENITY_FORCE = UnitEntity.FORCE;
+		public const int MOMENT_ENTITY = UnitEntity.TORQUE;
+		public const int INTENT_TORQUE = UnitEntity.TORQUE;
+		public const int INERTIA = UnitEntity.INERTIA;
+		public const int INERTIA_ENTITY = UnitEntity.INERTIA;
+		public const int INERTIA_MODULUS = UnitEntity.INERTIA;
+		public const int INTENT_INERTIA = UnitEntity.INERTIA;
+		public const int IDENITY_REFLECTED_LOAD_INERTIA = UnitEntity.INERTIA;
+		public const int DENSITY = UnitEntity.DENSITY;
+		public const int DENSITY_ENTITY = UnitEntity.DENSITY;
+		public const int INTENT_DENSITY = UnitEntity.DENSITY;
+		public const int INTENT_PITCH = UnitEntity.PITCH;
+		public const int INTENT_GENERAL = UnitEntity.NO_UNIT;
 		
 		/// <summary>
 		/// Static and shared by every instance, so setParameter on one UnitSelection changes the

@@ -1,5 +1,3 @@
-using sellaro.compu;
-using sellaro.db;
 using sellaro.sizing;
 using sellaro.units;
 using sellaro.exception;
