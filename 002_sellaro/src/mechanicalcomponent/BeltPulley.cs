@@ -329,12 +329,12 @@ namespace sellaro.mechanicalcomponent
 		/// <returns>The Load Loss Torque of the System.</returns>
         protected internal override float computeLoad_Loss_Torque(int index)
         {
-            float inputPFT = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+            float inputPFT = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.LOAD_LOSS_TORQUE);
 
             // This reads a value already stored in the final reflections for this segment, so the
-            // RMS acceleration torque must be computed before this step.
+            // acceleration loss torque must be computed before this step.
             float varPFT = inputPFT * m_EfficiencyFactor * (1 / m_ratioFactor);
-            float peakVarThrustComp = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.RMS_ACCELERATION_TORQUE);
+            float peakVarThrustComp = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
             float loadLossTorque = varPFT + peakVarThrustComp;
 
             return loadLossTorque;
@@ -350,11 +350,11 @@ namespace sellaro.mechanicalcomponent
         {
             float peakTotalTorque = 0, loadLossTorque;
 
-            loadLossTorque = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+            loadLossTorque = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.LOAD_LOSS_TORQUE);
 
             // The final term multiplies only the coupling inertia, which is total minus effective,
             // by the acceleration, so it is not adjusted for efficiency.
-            peakTotalTorque = loadLossTorque + m_thrustTorque + m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.ACCELERATION_TORQUE) +
+            peakTotalTorque = loadLossTorque + m_thrustTorque + m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE) +
                 m_graTorque + (m_TotalInertia - m_effInertia) * m_Acceleration;
 
             return peakTotalTorque;
@@ -369,9 +369,9 @@ namespace sellaro.mechanicalcomponent
         {
             float rmsTotalTorque, loadLossTorque;
 
-            loadLossTorque = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
+            loadLossTorque = m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.LOAD_LOSS_TORQUE);
 
-            rmsTotalTorque = loadLossTorque + m_thrustTorque + m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE) + m_graTorque +
+            rmsTotalTorque = loadLossTorque + m_thrustTorque + m_finalReflections.items(index).getSIValue(SegmentRotaryReflections.RMS_ACCELERATION_TORQUE) + m_graTorque +
                 (m_TotalInertia - m_effInertia) * m_Acceleration;
 
             return rmsTotalTorque;
@@ -398,8 +398,8 @@ namespace sellaro.mechanicalcomponent
             // The torques are divided by the ratio; for example a ratio of 2 halves a 4 N·m input
             // to 2 N·m.
             m_thrustTorque = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.THRUST_TORQUE) * (1 / m_ratioFactor);
-            m_graTorque = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.JERK_PERCENTAGE) * (1 / m_ratioFactor);
-            m_fricTorque = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.GRAVITATIONAL_TORQUE) * (1 / m_ratioFactor);
+            m_graTorque = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.GRAVITATIONAL_TORQUE) * (1 / m_ratioFactor);
+            m_fricTorque = m_inputReflections.items(index).getSIValue(SegmentRotaryReflections.FRICTION_TORQUE) * (1 / m_ratioFactor);
 
             //Checking the Direction of the Frictional Torque and Average Velocity
             if (m_AverageVelocity < 0)

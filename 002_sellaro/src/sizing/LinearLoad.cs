@@ -213,7 +213,7 @@ namespace sellaro.sizing
                 qrmsThrust = 0.0f;
 
                 //Set Speed data to hash
-                float qvelocity = qfinalvel + qinitvel;
+                float qvelocity = (qfinalvel + qinitvel) / 2;
                 m_SegmentLinearReflections.setSIValue(6, qvelocity);
 
                 m_SegmentLinearReflections.CurveType = m_MotionSegment.CurveType;
