@@ -461,25 +461,25 @@ namespace quavavia
 			//1. create parameter object with name,type,defalut value,default unit
 			//2. add the created parameter object
 			
-			Parameter objMOTORMODELParamObject = new Parameter("MOTORMODEL", Parameter.StringType, "Not Available", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE);
-			Parameter objDRIVEMODELParamObject = new Parameter("DRIVEMODEL", Parameter.StringType, "Not Available", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE);
-			Parameter objDRIVE_C_CURRENTParamObject = new Parameter("DRIVE_C_CURRENT", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.CURRENT), Parameter.CURRENT);
-			Parameter objDRIVE_P_CURRENTParamObject = new Parameter("DRIVE_P_CURRENT", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.CURRENT), Parameter.CURRENT);
-			Parameter objMAXSPEEDParamObject = new Parameter("MAXSPEED", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MECH_SPEED), Parameter.MECH_SPEED);
-			Parameter objMOTOR_INERTIAParamObject = new Parameter("MOTOR_INERTIA", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MI), Parameter.MI);
-			Parameter objMOTOR_INERTIA_BRAKEParamObject = new Parameter("MOTOR_INERTIA_BRAKE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MI), Parameter.MI);
-			Parameter objSYS_VOLTAGEParamObject = new Parameter("SYS_VOLTAGE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.VOLTAGE), Parameter.VOLTAGE);
+			Parameter objMOTORMODELParamObject = new Parameter("MOTORMODEL", Parameter.StringType, "Not Available", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE, false);
+			Parameter objDRIVEMODELParamObject = new Parameter("DRIVEMODEL", Parameter.StringType, "Not Available", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE, false);
+			Parameter objDRIVE_C_CURRENTParamObject = new Parameter("DRIVE_C_CURRENT", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.CURRENT), Parameter.CURRENT, false);
+			Parameter objDRIVE_P_CURRENTParamObject = new Parameter("DRIVE_P_CURRENT", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.CURRENT), Parameter.CURRENT, false);
+			Parameter objMAXSPEEDParamObject = new Parameter("MAXSPEED", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MECH_SPEED), Parameter.MECH_SPEED, false);
+			Parameter objMOTOR_INERTIAParamObject = new Parameter("MOTOR_INERTIA", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MI), Parameter.MI, false);
+			Parameter objMOTOR_INERTIA_BRAKEParamObject = new Parameter("MOTOR_INERTIA_BRAKE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MI), Parameter.MI, false);
+			Parameter objSYS_VOLTAGEParamObject = new Parameter("SYS_VOLTAGE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.VOLTAGE), Parameter.VOLTAGE, false);
 			
-			Parameter objCONTINUOUS_TORQUEParamObject = new Parameter("CONTINUOUS_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE);
-			Parameter objPEAK_TORQUEParamObject = new Parameter("PEAK_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE);
-			Parameter objRATED_SPEEDParamObject = new Parameter("RATED_SPEED", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MECH_SPEED), Parameter.MECH_SPEED);
-			Parameter objRATED_TORQUEParamObject = new Parameter("RATED_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE);
-			Parameter objSYSTEM_RANKParamObject = new Parameter("SYSTEM_RANK", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE);
+			Parameter objCONTINUOUS_TORQUEParamObject = new Parameter("CONTINUOUS_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE, false);
+			Parameter objPEAK_TORQUEParamObject = new Parameter("PEAK_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE, false);
+			Parameter objRATED_SPEEDParamObject = new Parameter("RATED_SPEED", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.MECH_SPEED), Parameter.MECH_SPEED, false);
+			Parameter objRATED_TORQUEParamObject = new Parameter("RATED_TORQUE", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE, false);
+			Parameter objSYSTEM_RANKParamObject = new Parameter("SYSTEM_RANK", Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE, false);
 			
-			Parameter objMOTOR_VOLTAGERATINGParamObject = new Parameter(SystemSizingSolution.MOTOR_VOLTAGERATING, Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.VOLTAGE), Parameter.VOLTAGE);
-			Parameter objAMPLIFIER_FAMILY_IDParamObject = new Parameter(SystemSizingSolution.AMPLIFIER_FAMILY_ID, 3, "", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE);
-			Parameter objDERATING_FACTOR_BRAKEParamObject = new Parameter(SystemSizingSolution.DERATING_FACTOR_BRAKE, Parameter.FloatType, "", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE);
-			Parameter objROTARY_INDEXER_PNParamObject = new Parameter(SystemSizingSolution.ROTARY_INDEXER_PN, Parameter.StringType, "Not Available", 0.0f, UnitSelection.getDefaultUnitID((long)Parameter.NONE), (long)Parameter.NONE);			
+			Parameter objMOTOR_VOLTAGERATINGParamObject = new Parameter(SystemSizingSolution.MOTOR_VOLTAGERATING, Parameter.FloatType, "", - (float)1, UnitSelection.getDefaultUnitID(Parameter.VOLTAGE), Parameter.VOLTAGE, false);
+			Parameter objAMPLIFIER_FAMILY_IDParamObject = new Parameter(SystemSizingSolution.AMPLIFIER_FAMILY_ID, 3, "", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.NONE), Parameter.NONE, false);
+			Parameter objDERATING_FACTOR_BRAKEParamObject = new Parameter(SystemSizingSolution.DERATING_FACTOR_BRAKE, Parameter.FloatType, "", (float)0.0, UnitSelection.getDefaultUnitID(Parameter.TORQUE), Parameter.TORQUE, false);
+			Parameter objROTARY_INDEXER_PNParamObject = new Parameter(SystemSizingSolution.ROTARY_INDEXER_PN, Parameter.StringType, "Not Available", 0.0f, UnitSelection.getDefaultUnitID((int)Parameter.NONE), (int)Parameter.NONE, false);			
 			setParameter("MOTORMODEL", objMOTORMODELParamObject);
 			setParameter("DRIVEMODEL", objDRIVEMODELParamObject);
 			setParameter("DRIVE_C_CURRENT", objDRIVE_C_CURRENTParamObject);

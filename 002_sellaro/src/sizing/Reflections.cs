@@ -38,5 +38,30 @@ namespace sellaro.sizing
 		/// <code>Reflection</code>.
 		/// </returns>
 		abstract public Segment items(int i);
+
+		/// <summary>
+		/// Reflection indices of a reducer's rotary segments. The peak and RMS totals add
+		/// PEAK_/RMS_GRAVITATIONAL_TORQUE to the stage's own gravitational torque, so these two
+		/// stand for the peak and RMS acceleration torques of the output segment.
+		/// </summary>
+		public enum reflectionsparameters
+		{
+			INITIAL_VELOCITY = SegmentRotaryReflections.INITIAL_VELOCITY,
+			FINAL_VELOCITY = SegmentRotaryReflections.FINAL_VELOCITY,
+			ACCELERATION = SegmentRotaryReflections.ACCELERATION,
+			DISPLACEMENT = SegmentRotaryReflections.DISPLACEMENT,
+			AVERAGE_VELOCITY = SegmentRotaryReflections.AVERAGE_VELOCITY,
+			TOTAL_INERTIA = SegmentRotaryReflections.TOTAL_INERTIA,
+			JERK_PC = SegmentRotaryReflections.JERK_PERCENTAGE,
+			ADVERSE_TORQUE = SegmentRotaryReflections.THRUST_TORQUE,
+			ADVERSE_PEAK_TORQUE = SegmentRotaryReflections.PEAK_THRUST_TORQUE,
+			ADVERSE_RMS_TORQUE = SegmentRotaryReflections.RMS_THRUST_TORQUE,
+			GRAVITATIONAL_TORQUE = SegmentRotaryReflections.GRAVITATIONAL_TORQUE,
+			FRICTIONAL_TORQUE = SegmentRotaryReflections.FRICTION_TORQUE,
+			PEAK_GRAVITATIONAL_TORQUE = SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE,
+			RMS_GRAVITATIONAL_TORQUE = SegmentRotaryReflections.RMS_ACCELERATION_TORQUE,
+			ACCELERATION_LOSS_TORQUE = SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE,
+			LOAD_LOSS_TORQUE = SegmentRotaryReflections.LOAD_LOSS_TORQUE
+		}
 	}
 }

@@ -3,15 +3,11 @@ using System;
 using sellaro;
 using sellaro.units;
 using sellaro.exception;
-using sellaro.dataaccess;
 using sellaro.sizing;
-using sellaro.integrator;
 using sellaro.sizinginterfaces;
 using sellaro.webcd;
 using sellaro.dal;
-using sellaro.database;
 
-using quavavia.database;
 using quavavia.sizing;
 
 namespace quavavia.mechanicalcomponent

@@ -1,6 +1,5 @@
 using System;
 using sellaro.controller;
-using sellaro.db;
 using sellaro.exception;
 using sellaro.mechanicalcomponent;
 using sellaro.sizing;

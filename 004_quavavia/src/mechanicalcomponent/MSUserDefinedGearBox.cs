@@ -9,7 +9,6 @@ namespace quavavia.mechanicalcomponent
 	using UserDefinedGearBox = sellaro.mechanicalcomponent.UserDefinedGearBox;
 	using sellaro.sizing;
 	using Parameter = sellaro.sizing.Parameter;
-	using Utility = sellaro.util.Utility;
 
 	/// <summary>
 	/// Gearbox stage defined by user-entered efficiency, reduction ratio and inertias; each

@@ -2,7 +2,6 @@ using System;
 using System.Collections ;
 using sellaro.sizing;
 using sellaro.exception;
-using sellaro.utility;
 using sellaro.units;
 using sellaro.motionprofile;
 

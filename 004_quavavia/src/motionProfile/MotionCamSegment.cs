@@ -1,6 +1,5 @@
 using System;
 using sellaro.sizing;
-using sellaro.utility;
 using sellaro.motionprofile;
 using sellaro.exception;
 using sellaro.units;

@@ -3,7 +3,6 @@ namespace quavavia.quicksearch
 	using System;
 	using sellaro.webcd;
 	using sellaro.units;
-	using sellaro.drive;
 	
 	/// <summary>
 	/// Summary description for PrintPage.

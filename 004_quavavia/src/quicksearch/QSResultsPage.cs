@@ -26,6 +26,7 @@ namespace quavavia.quicksearch
 		public static int SHOW_LIST_VALID = -111;
 		public static int SOLUTION_STATE = SHOW_LIST_VALID;
 
+		protected QSResource m_objResource = new QSResource();
 		protected QSSelector m_objSelector = new QSSelector();
 		private SystemSizingSolution m_objSystemSizingSol = null;
 

@@ -4,7 +4,6 @@ using System.Data.OleDb;
 using System.Globalization;
 using sellaro.sizing;
 using sellaro.exception;
-using sellaro.propertytable;
 using sellaro.units;
 using quavavia.shunt;
 

@@ -7,12 +7,9 @@ using sellaro;
 using sellaro.exception;
 using sellaro.units;
 using sellaro.webcd;
-using sellaro.properties;
 using sellaro.sizing;
 using sellaro.dal;
-using sellaro.database;
 
-using quavavia.database;
 using quavavia.sizing;
 using quavavia.velsavan;
 

@@ -1,6 +1,6 @@
 using System;
 using sellaro.webcd;
-using SMFileReader = quavavia.common.SMFileReader;
+using SMFileReader = quavavia.velsavan.SMFileReader;
 using System.Windows.Forms;
 namespace quavavia.velsavan
 {
@@ -29,6 +29,25 @@ namespace quavavia.velsavan
         public const int PRINTPAGE = 14;
         public const int EXPORTTOWORDPAGE = 15;
         public const int PROFILECAMPAGE =16;
+        /// <summary>Template of the home page.</summary>
+        public enum htmlGenerationOption { HOME = HOMEPAGE }
+        /// <summary>Template of the reduction input page.</summary>
+        public enum PageAttributes { INPUT_PAGE = REDUCTIONPAGE }
+        /// <summary>Templates of the profile page: the velocity profile or the cam profile.</summary>
+        public enum TemplateAttr { ALL_PRODUCTS = PROFILEPAGE, CURRENT_PROD_SERIES = PROFILECAMPAGE }
+        /// <summary>Templates a printed page is written for: print (PDF) or Word.</summary>
+        public enum FILETYPE { PDF1 = PRINTPAGE, DOC1 = EXPORTTOWORDPAGE }
+        /// <summary>
+        /// Values of a profile group's CURVE_ID and GROUP_ID; an indexing profile starts at 1 for
+        /// both, a linear curve in a linear indexing group.
+        /// </summary>
+        public enum mprofileValueType
+        {
+            CURVE_LINEAR = 1, CURVE_S = 2,
+            GROUP_LINEAR_INDEXING = 1, GROUP_LINEAR_SEGMENT = 2, GROUP_S_INDEXING = 3, GROUP_S_SEGMENT = 4
+        }
+        /// <summary>Value of a lift cam's CAM_TYPE when its thrust is given against distance.</summary>
+        public enum liftCamType { THRUST_VS_DISTANCE = 1 }
         public static string SIZINGLOAD = "SIZINGLOAD";
         public static string PRODUCTSETLOAD = "PRODUCTSETLOAD";
         public static string strBackgroundColor = "";

@@ -2,10 +2,6 @@ using System;
 using sellaro;
 using sellaro.sizing;
 using sellaro.units;
-using sellaro.functionalSpecServer.pageControl;
-using sellaro.objectflow;
-using sellaro.presentation;
-using SELLARO_Sizing_Engine.Sizing_Engine.mSTemplate;
 using quavavia.accessories;
 
 namespace quavavia.velsavan

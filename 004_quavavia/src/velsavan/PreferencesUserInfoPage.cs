@@ -7,7 +7,6 @@ using sellaro.sizing;
 using sellaro.webcd;
 
 using quavavia.sizing;
-using quavavia.database;
 
 namespace quavavia.velsavan
 {

@@ -1,11 +1,6 @@
 using System;
-using sellaro.table;
 
-using profile = sellaro.sizing.MotionProfile;
-using Ctype = sellaro.sizing.ComponentType;
-using cSelector = sellaro.sizing.ComponentSelector;
 using sellaro.sizing;
-using sellaro.geared;
 using sellaro.webcd;
 using sellaro.units;
 

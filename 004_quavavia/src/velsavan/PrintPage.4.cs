@@ -1,11 +1,9 @@
 using System;
-using System.Data.SqlClient;
 using System.Windows.Forms;
 using System.ComponentModel;
 using System.Resources;
 using sellaro.exception;
 using sellaro.units;
-using sellaro.util;
 using sellaro.sizing;
 using quavavia.mechanicalcomponent;
 

@@ -3,22 +3,15 @@ namespace quavavia.velsavan
 	using System;
 	using System.Drawing;
 	
-	using sellaro.drawing;
 	using sellaro.graph;
 
 
 	using sellaro.webcd;
 	using sellaro.data;
 	using sellaro.units;
-	using sellaro.linearmotor;
-	using sellaro.common;
-	using sellaro.systemsizing;
 	using sellaro.motionprofile;
-	using sellaro.controllers;
-	using sellaro.hardware.motors;
 	using quavavia.motionProfile;
 	using sellaro.sizing;
-	using sellaro.pdf;
 
 
 	public partial class PrintPage : ResultsPage
@@ -260,6 +253,236 @@ namespace quavavia.velsavan
 
 			strHTML += "</center> \n";
 			out_Renamed.println(strHTML);
+		}
+
+		/// <summary>
+		/// Prints the motion profile. A cam profile made of automatic cams goes to
+		/// doAutoCamProfile, with the unit names of its first cam; any other profile is printed
+		/// segment by segment, group by group as the profile page lists them, in the user's units,
+		/// followed by its velocity - time graph.
+		/// </summary>
+		private void doProfile()
+		{
+			AdvancedMotionProfile objProfile = objProfilePage.m_objGroupCollection;
+			bool bLinear = strAppType.Equals("LINEAR");
+
+			if (objProfile.ProfileDomainType.Equals("CAMPROFILE") && objProfile.GroupCount > 0 &&
+				objProfile.getGroup(1).vClassName.Equals("quavavia.motionProfile.AutomaticCam"))
+			{
+				// The cam table prints each cam's values in the units they were entered in, which
+				// the profile page takes from the first cam for all of them.
+				AutomaticCam objFirstCam = (AutomaticCam) objProfile.getGroup(1).objGroupPointer;
+				int nDistEntity = bLinear ? 1 : 2;
+				int nRatioEntity = bLinear ? RATIOENTITYID_LINEAR : RATIOENTITYID_ROTARY;
+				m_objUnitEntity.loadData(nRatioEntity);
+				m_strRatioUnitName = getHtmlStringForUnit(m_objUnitEntity.getUnitItem(objFirstCam.getUnitID("END_RATIO"), nRatioEntity).UnitName);
+				m_objUnitEntity.loadData(nDistEntity);
+				m_strSlaveDistanceUnitName = getHtmlStringForUnit(m_objUnitEntity.getUnitItem(objFirstCam.getUnitID("TOT_SLAVE_DISTANCE"), nDistEntity).UnitName);
+				// Master distances are linear, as doAutoCamProfile converts them.
+				m_objUnitEntity.loadData(1);
+				m_strCamMasterDistanceUnitName = getHtmlStringForUnit(m_objUnitEntity.getUnitItem(objFirstCam.getUnitID("CAM_MASTER_DISTANCE"), 1).UnitName);
+				m_strCycleMasterDistanceUnitName = getHtmlStringForUnit(m_objUnitEntity.getUnitItem(objFirstCam.getUnitID("CYCLE_MASTER_DISTANCE"), 1).UnitName);
+				doAutoCamProfile();
+				return;
+			}
+
+			int nVelEntity = bLinear ? 3 : 4;
+			int nAccEntity = bLinear ? 5 : 6;
+			int nDistanceEntity = bLinear ? 1 : 2;
+			int nLoadEntity = bLinear ? 8 : 11;
+			int nThrustEntity = bLinear ? 9 : 10;
+			string strLoadUnit = bLinear ? m_strLoadName : m_strInertiaName;
+			string strThrustUnit = bLinear ? m_strThrustName : m_strTorqueName;
+
+			string strHTML = "";
+			strHTML += "<table cellspacing = '0' cellpadding = '1' border = \"1\" width= \"95%\" align=\"center\" bordercolor = '#CCCCCC'>\n";
+			strHTML += "<tbody>\n";
+			strHTML += "<tr bordercolor='#999999' bgcolor='#CCCCCC'> \n";
+			strHTML += "<td class='printTableHead'>S.No.</td>\n";
+			strHTML += "<td class='printTableHead'>Group</td>\n";
+			strHTML += "<td class='printTableHead'>Initial Velocity (" + getHtmlStringForUnit(m_strVelName) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>Final Velocity (" + getHtmlStringForUnit(m_strVelName) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>Acceleration (" + getHtmlStringForUnit(m_strAccName) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>Distance (" + getHtmlStringForUnit(m_strLengthName) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>Time (" + getHtmlStringForUnit(m_strTimeName) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>Jerk (%)</td>\n";
+			strHTML += "<td class='printTableHead'>" + (bLinear ? "Payload" : "Inertia") + " (" + getHtmlStringForUnit(strLoadUnit) + ")</td>\n";
+			strHTML += "<td class='printTableHead'>" + (bLinear ? "Thrust" : "Torque") + " (" + getHtmlStringForUnit(strThrustUnit) + ")</td>\n";
+			strHTML += "</tr> \n";
+
+			cmpGraphImage objGraphImage = new cmpGraphImage(1, 600, 250);
+			Color objColor = System.Drawing.Color.Black;
+			objGraphImage.setPlotColor(1, ref objColor);
+			objGraphImage.setXTitle("Time");
+			objGraphImage.setYTitle("Velocity");
+			objGraphImage.setXUnit(m_strTimeName);
+			objGraphImage.setYUnit(m_strVelName);
+			objGraphImage.setGraphTitle("Velocity - Time Graph");
+			GraphData objGraphData = new GraphData();
+			string strFilePath = null;
+			int nSegNo = 0;
+
+			try
+			{
+				for (int loop = 0; loop < objProfile.GroupCount; ++loop)
+				{
+					MotionGroup objGroup = objProfile.getGroup(loop + 1);
+					m_objIndexing = null;
+					m_objSegment = null;
+					m_objCamSegment = null;
+					int nSegments = 1;
+					string strGroupName = "";
+
+					// A group spanning several segments is an indexing profile; a one-segment
+					// group holds a cam segment or the segment itself.
+					if (objGroup.vEndIndex != objGroup.vStartIndex)
+					{
+						m_objIndexing = (IndexingProfile) objGroup.objGroupPointer;
+						nSegments = m_objIndexing.Count;
+						strGroupName = m_objIndexing.getParameter("NAME").StringValue;
+					}
+					else if (objGroup.vClassName.Equals(AdvancedMotionProfile.MOTIONCAM_CLASSNAME))
+					{
+						m_objCamSegment = (MotionCamSegment) objGroup.objGroupPointer;
+						strGroupName = m_objCamSegment.getParameter("NAME").StringValue;
+					}
+					else
+					{
+						m_objSegment = (MotionSegment) objGroup.objGroupPointer;
+						strGroupName = m_objSegment.getParameter("NAME").StringValue;
+					}
+
+					for (int k = 0; k < nSegments; ++k)
+					{
+						MotionSegment objSeg = m_objSegment;
+						if (m_objIndexing != null)
+							objSeg = m_objIndexing.getSegment(k + 1);
+						else if (m_objCamSegment != null)
+							objSeg = m_objCamSegment.getSegment(1);
+
+						float fInitialVel = objSeg.getSIValue("INITIAL_VELOCITY");
+						float fFinalVel = objSeg.getSIValue("FINAL_VELOCITY");
+						float fAcc = objSeg.getSIValue("ACCELERATION");
+						float fTime = objSeg.getSIValue("TIME");
+						float fJerk = objSeg.getValue("JERK_PERCENTAGE");
+						float fLoad = 0;
+						float fThrust = 0;
+						if (objSeg.Load != null)
+						{
+							if (bLinear)
+							{
+								fLoad = ((LinearLoadParameter) objSeg.Load).SILoad;
+								fThrust = ((LinearLoadParameter) objSeg.Load).SIThrust;
+							}
+							else
+							{
+								fLoad = ((RotaryLoadParameter) objSeg.Load).SIInertia;
+								fThrust = ((RotaryLoadParameter) objSeg.Load).SITorque;
+							}
+						}
+
+						nSegNo++;
+						strHTML += "<tr> \n";
+						strHTML += "<td class='printNormal'>" + nSegNo + "</td>\n";
+						strHTML += "<td class='printNormal'>" + System.Net.WebUtility.HtmlEncode(strGroupName) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fInitialVel, nVelEntity), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fFinalVel, nVelEntity), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fAcc, nAccEntity), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(objSeg.getSIValue("DISPLACEMENT"), nDistanceEntity), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fTime, 7), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(fJerk, 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fLoad, nLoadEntity), 0) + "</td>\n";
+						strHTML += "<td class='printNormal'>" + GetFormattedString(convertToUserSelected(fThrust, nThrustEntity), 0) + "</td>\n";
+						strHTML += "</tr> \n";
+
+						// Each segment continues the curve from where the last one ended. The jerk
+						// percentage over 200 is the share of the time in each jerk ramp, and the
+						// curve's peak acceleration is the one that reaches the final velocity in
+						// the shown units.
+						float fVi = convertToUserSelected(fInitialVel, nVelEntity);
+						float fVf = convertToUserSelected(fFinalVel, nVelEntity);
+						float fT = convertToUserSelected(fTime, 7);
+						float fJp = fJerk / 200;
+						float fPeakAcc = (fT > 0) ? (fVf - fVi) / (fT * (1 - fJp)) : 0;
+						objGraphData.setGraphParameters(fVi, fVf, fPeakAcc, fT, 0, fJp);
+						objGraphData.makeString(nSegNo > 1);
+					}
+				}
+
+				objGraphImage.addPointParameters(1, objGraphData.GetPointString());
+				strFilePath = "profileGraph_print.gif";
+				if (TemplatePage == (int)FILETYPE.DOC1)
+					strFilePath = "profileGraph_word.gif";
+				objGraphImage.generateGif(new System.IO.FileStream(PresentationPath +
+					"\\SystemSizing\\images\\" + strFilePath, System.IO.FileMode.Create));
+			}
+			catch (Exception eReport)
+			{
+				strHTML += "<!-- Caught Exception. Reason:" + eReport.Message + " .segment Index = " + nSegNo + "-->";
+			}
+			strHTML += "</tbody>";
+			strHTML += "</table>";
+			strHTML += "<br>";
+			if (strFilePath != null)
+				strHTML += "<center><img src='images/" + strFilePath + "' border='1'></center> \n";
+			out_Renamed.println(strHTML);
+		}
+
+		/// <summary>
+		/// Prints the lift cam of each profile group that has one: its segment range, its peak
+		/// and RMS thrust (torque for a rotary application) in the user's units, and either its
+		/// thrust - distance points or its peak load.
+		/// </summary>
+		private void doLiftCAMParameters()
+		{
+			AdvancedMotionProfile objProfile = objProfilePage.m_objGroupCollection;
+			bool bLinear = strAppType.Equals("LINEAR");
+			int nThrustEntity = bLinear ? 9 : 10;
+			string strThrustUnit = bLinear ? m_strThrustName : m_strTorqueName;
+			string strThrust = bLinear ? "Thrust" : "Torque";
+
+			for (int loop = 0; loop < objProfile.GroupCount; ++loop)
+			{
+				m_objLiftCam = (LiftCam) objProfile.getGroup(loop + 1).getAnalysisProfilePointer();
+				if (m_objLiftCam == null)
+					continue;
+
+				out_Renamed.println("<br>");
+				out_Renamed.println("  <table width='100%' border='0' cellspacing='0' cellpadding='2' align='center'>");
+				GenerateTitle("Lift Cam - Group " + (loop + 1), "Images/index_ico.gif");
+				try
+				{
+					GenerateParameterRow("Cam Start Segment", m_objLiftCam.getFloatValue("CAM_START_SEGMENT"), "");
+					GenerateParameterRow("Cam End Segment", m_objLiftCam.getFloatValue("CAM_END_SEGMENT"), "");
+					GenerateParameterRow("No. of Points", m_objLiftCam.getFloatValue("NO_OF_SEGMENTS"), "");
+					GenerateParameterRow("Peak " + strThrust, convertToUserSelected(m_objLiftCam.getSIValue("LIFT_PEAK_THRUST"), nThrustEntity), strThrustUnit);
+					GenerateParameterRow("RMS " + strThrust, convertToUserSelected(m_objLiftCam.getSIValue("LIFT_RMS_THRUST"), nThrustEntity), strThrustUnit);
+
+					if (m_objLiftCam.getFloatValue("CAM_TYPE") == (float)liftCamType.THRUST_VS_DISTANCE)
+					{
+						// The points are printed as the profile page entered them.
+						string[] arrThrust = m_objLiftCam.getStringValue("THRUST_ARRAY").Split(',');
+						string[] arrDist = m_objLiftCam.getStringValue("DISTANCE_ARRAY").Split(',');
+						out_Renamed.println("<tr><td colspan='6'>");
+						out_Renamed.println("<table cellspacing = '0' cellpadding = '1' border = '1' width= '60%' align='center' bordercolor = '#CCCCCC'>");
+						out_Renamed.println("<tr bgcolor='#CCCCCC'><td class='printTableHead'>Point</td><td class='printTableHead'>Distance</td><td class='printTableHead'>" + strThrust + "</td></tr>");
+						for (int i = 0; i < arrThrust.Length && i < arrDist.Length; i++)
+							out_Renamed.println("<tr><td class='printNormal'>" + (i + 1) + "</td><td class='printNormal'>" + System.Net.WebUtility.HtmlEncode(arrDist[i]) + "</td><td class='printNormal'>" + System.Net.WebUtility.HtmlEncode(arrThrust[i]) + "</td></tr>");
+						out_Renamed.println("</table>");
+						out_Renamed.println("</td></tr>");
+					}
+					else
+					{
+						GenerateParameterRow("Cam Peak Load", m_objLiftCam.getFloatValue("CAM_PEAK_LOAD"), "");
+					}
+				}
+				catch (Exception e)
+				{
+					out_Renamed.println("<!-- Caught Exception. Reason:" + e.Message + " .group Index = " + (loop + 1) + "-->");
+				}
+				out_Renamed.println("  </table>");
+			}
+			m_objLiftCam = null;
 		}
 
 		/// <summary>

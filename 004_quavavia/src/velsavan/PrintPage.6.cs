@@ -1,18 +1,8 @@
 using System;
 using quavavia.shunt;
 
-using sellaro.ComputeThermalImage;
 using quavavia.feedback;
-using MssLib;
-using sellaro.hostcomm;
-using quavavia.rotaryGraph;
-using quavavia.cameltable;
 using sellaro.units;
-using quavavia.appinterface;
-using quavavia.engine;
-using quavavia.mssweb;
-using quavavia.chart;
-using quavavia.ms5;
 
 namespace quavavia.velsavan
 {	

@@ -6,9 +6,7 @@ using System.Runtime.CompilerServices;
 using sellaro.webcd;
 using sellaro.sizing;
 using sellaro.units;
-using sellaro.calc;
 using quavavia.accessories;
-using quavavia.deviceselector;
 namespace quavavia.velsavan
 {
 	[ProgId("Sizing_Engine.ReductionPage") , ComVisible(true)]

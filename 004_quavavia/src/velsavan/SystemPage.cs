@@ -4,9 +4,7 @@ namespace quavavia.velsavan
 	using System.Data;
 
 	using sellaro.sizing;
-	using sellaro.games;
 	using sellaro.dal;
-	using sellaro.routines;
 
 	using quavavia.accessories;
 

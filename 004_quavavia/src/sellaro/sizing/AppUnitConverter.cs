@@ -4,17 +4,11 @@ using System.Runtime.InteropServices;
 namespace sellaro.sizing
 {
 	
-	using PriraTorUserDefinedApp = quavavia.app.PriraTorUserDefinedApp;
 	using MSPreferences = quavavia.accessories.MSPreferences;
 	using sellaro.motionprofile;
 	using MotionProfile = sellaro.motionprofile.MotionProfile;
 	using MotionSegment = sellaro.motionprofile.MotionSegment;
 	using IndexingProfile = sellaro.motionprofile.IndexingProfile;
-	using InertiaComponent = sellaro.accessories.InertiaComponent;
-	using InertiaOfField = sellaro.accessories.InertiaOfField;
-	using MechanicalComponent = sellaro.mechanicalcomponent.MechanicalComponent;
-	using LinearLoadParameter = sellaro.motionprofile.LinearLoadParameter;
-	using RotaryLoadParameter = sellaro.motionprofile.RotaryLoadParameter;
 	using UnitConverter = sellaro.units.UnitConverter;
 	using UnitSelection = sellaro.units.UnitSelection;
 	
@@ -369,7 +363,7 @@ namespace sellaro.sizing
 						// builds from the string.
 						objDB = (Load) objStringFactory.loadLoadComponentFromString(APPLICATION_ID, strParams);
 						objDB = (Load) convertObject(objDB, objUnitSelection);
-						objStringFactory.saveLoadComponent(AppUnitConverter.APPLICATION_ID, (sellaro.mechanicalcomponent.Load) objDB);
+						objStringFactory.saveLoadComponent(AppUnitConverter.APPLICATION_ID, (sellaro.sizing.Load) objDB);
 					}
 					else
 					{

@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using sellaro.motionprofile;
 using sellaro.units;
-using sellaro.datagrid;
 using sellaro.exception;
 using quavavia.motionProfile;
 using quavavia.sizing;
