@@ -155,6 +155,22 @@ Module General
     ''' </summary>
     Public Const MAJ_VER_HIGHER As Short = 0, MAJ_VER_LOWER As Short = 1, MAJ_VER_EQUAL As Short = 2, MIN_VER_HIGHER As Short = 3
     Public Const MIN_VER_LOWER As Short = 4, MIN_VER_EQUAL As Short = 5, ALL_VER_EQUAL As Short = 6
+
+    ''' <summary>
+    ''' The cases of HandleDatabaseVersionCheck for the codes above. "EXE" is the INI's DBVersion,
+    ''' "DB" the version table. DBLessThanEXE and DBGreaterThanEXE disable sizing under the
+    ''' "major version mismatch" prompt, so they are the major codes, each where its message says
+    ''' the database is higher or lower. The minor codes only warn, and both of their branches
+    ''' act alike.
+    ''' </summary>
+    Public Enum StringEquality As Short
+        EXEequalsToDB = ALL_VER_EQUAL
+        DBLessThanEXE = MAJ_VER_LOWER
+        DBGreaterThanEXE = MAJ_VER_HIGHER
+        DBChangedMajor = MIN_VER_HIGHER
+        DBChangedMinor = MIN_VER_LOWER
+    End Enum
+
     Public exeVersion As String
     Public dbVersion As String
     Public releaseVersion As String
@@ -242,6 +258,147 @@ Module General
     Public Declare Function EmptyClipboard Lib "user32" () As Integer
     Public Declare Function OpenClipboard Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function CloseClipboard Lib "user32" () As Integer
+
+    ''' <summary>
+    ''' Runs once at start, after the version check. It creates the page objects and the sizing
+    ''' store's page entities, and sets the default preferences that a new axis starts from.
+    ''' </summary>
+    Public Sub InitializeApplication()
+        Dim iCount As Short
+
+        ' GetNordaZaSettings has already run in the version check.
+        strReleaseID = "NordaZa Version " & releaseVersion
+        GlobalDebugOn = False
+        strInsType = ""
+        strProjectName = ""
+        SizingEngineString = ""
+
+        ' The same INI values that the preference pages write back when used outside an
+        ' application.
+        GlobalUnitSelection = Read_ini.readINI("Units", "Unit", "SystemSizing.ini")
+        GlobalUserInfoSelection = Read_ini.readINI("UserInfo", "UserInfo", "SystemSizing.ini")
+
+        ' The default system page. The values are MSPreferences' defaults, in the order that
+        ' the splicing code relies on. The 9999999999 safety margins are the placeholders that
+        ' GetSelectionStringfromINI replaces with the INI's SafetyMargin.
+        strPreference = "CmpSizeSelectorParameters=DATA0='quavavia.accessories.MSPreferences<>" _
+                    & "VOLTAGE=1~-999~0~0~0~true<>" _
+                    & "MOTOR_TYPE=1~SERVO~0~0~0~true<>" _
+                    & "REDUCER1_TYPE=1~NONE~0~0~0~true<>" _
+                    & "REDUCER2_TYPE=1~NONE~0~0~0~true<>" _
+                    & "LOAD_TYPE=1~LEADSCREW~0~0~0~true<>" _
+                    & "PROFILE_TYPE=1~INDEXING~0~0~0~true<>" _
+                    & "APPLICATION_TYPE=1~LINEAR~0~0~0~true<>" _
+                    & "WITH_BRAKE=1~No~0~0~0~true<>" _
+                    & "SHOW_IN_APPLICATION=1~HIDE~0~0~0~true<>" _
+                    & "SELECTION_TYPE=1~DATABASE~0~0~0~true<>" _
+                    & "MOTOR_FILTER=1~1~0~0~0~true<>" _
+                    & "DRIVE_FILTER=1~2~0~0~0~true<>" _
+                    & "SAFEMARG_RATIO=1~9999999999~0~0~0~true<>" _
+                    & "SAFEMARG_PEAK_TORQUE=1~9999999999~0~0~0~true<>" _
+                    & "SAFEMARG_CONT_TORQUE=1~9999999999~0~0~0~true<>" _
+                    & "SAFEMARG_SPEED=1~9999999999~0~0~0~true<>" _
+                    & "SAFEMARG_SHUNT=1~9999999999~0~0~0~true<>" _
+                    & "APPLICATION_NAME=1~Untitled Application~0~0~0~true<>" _
+                    & "REDUCER1_ENTRYTYPE=1~MODEL~0~0~0~true<>" _
+                    & "REDUCER2_ENTRYTYPE=1~MODEL~0~0~0~true<>" _
+                    & "RESULTS_VIEWMODE=1~~-111~0~0~true<>" _
+                    & "MOTOR_PARTNO=1~~0~0~0~true<>" _
+                    & "DRIVE_PARTNO=1~~0~0~0~true<>" _
+                    & "CURRENT_SYSVOLTAGE=1~~0~0~0~true<>" _
+                    & "RESULTS_SORTFIELD=1~~0~0~0~true<>" _
+                    & "RESULTS_SORTORDER=1~~0~0~0~true<>'#$@#!!#"
+
+        ' Inertia calculator entities of the loads and of each reducer position, by their
+        ' unpadded names. They fill the slots from 1; slot 0 stays empty.
+        LoadInertiaFields(1) = "INERTIA_LEADSCREW"
+        LoadInertiaFields(2) = "INERTIA_LEADSCREW_COUPLING"
+        LoadInertiaFields(3) = "INERTIA_FEEDROLL_DRIVER"
+        LoadInertiaFields(4) = "INERTIA_FEEDROLL_DRIVEN"
+        LoadInertiaFields(5) = "INERTIA_FEEDROLL_COUPLING"
+        LoadInertiaFields(6) = "INERTIA_CONVEYOR_DRIVER_PULLEY"
+        LoadInertiaFields(7) = "INERTIA_CONVEYOR_DRIVEN_PULLEY"
+        LoadInertiaFields(8) = "INERTIA_CONVEYOR_IDLER"
+        LoadInertiaFields(9) = "INERTIA_CONVEYOR_COUPLING"
+        LoadInertiaFields(10) = "INERTIA_CHAINSPROCKET_DRIVER"
+        LoadInertiaFields(11) = "INERTIA_CHAINSPROCKET_DRIVEN"
+        LoadInertiaFields(12) = "INERTIA_CHAINSPROCKET_IDLER"
+        LoadInertiaFields(13) = "INERTIA_CHAINSPROCKET_COUPLING"
+        LoadInertiaFields(14) = "INERTIA_RACKPINION"
+        LoadInertiaFields(15) = "INERTIA_RACKPINION_COUPLING"
+        LoadInertiaFields(16) = "INERTIA_ROTARYLOAD"
+        LoadInertiaFields(17) = "INERTIA_ROTARY_COUPLING"
+        LoadInertiaFields(18) = "INERTIA_ROTARY_TABLE"
+        LoadInertiaFields(19) = "INERTIA_ROTARY_TABLE_COUPLING"
+
+        Red1InertiaFields(1) = "INERTIA_REDUCER_1_BELT_DRIVER"
+        Red1InertiaFields(2) = "INERTIA_REDUCER_1_BELT_DRIVEN"
+        Red1InertiaFields(3) = "INERTIA_REDUCER_1_BELT_COUPLING"
+        Red1InertiaFields(4) = "INERTIA_REDUCER_1_SPUR_DRIVER"
+        Red1InertiaFields(5) = "INERTIA_REDUCER_1_SPUR_DRIVEN"
+        Red1InertiaFields(6) = "INERTIA_REDUCER_1_SPUR_COUPLING"
+        Red1InertiaFields(7) = "INERTIA_REDUCER_1_CHAIN_DRIVER"
+        Red1InertiaFields(8) = "INERTIA_REDUCER_1_CHAIN_DRIVEN"
+        Red1InertiaFields(9) = "INERTIA_REDUCER_1_CHAIN_COUPLING"
+        Red1InertiaFields(10) = "INERTIA_REDUCER_1_GEAR"
+        Red1InertiaFields(11) = "INERTIA_REDUCER_1_GEAR_COUPLING"
+        ' Reducer 2 has the same fields under its own number.
+        For iCount = 1 To 11
+            Red2InertiaFields(iCount) = Replace(Red1InertiaFields(iCount), "_REDUCER_1_", "_REDUCER_2_")
+        Next iCount
+
+        objHomePage = New QuavaVia.velsavan.HomePage
+        objSystemPage = New QuavaVia.velsavan.SystemPage
+        objReductionPage = New QuavaVia.velsavan.ReductionPage
+        objLoadPage = New QuavaVia.velsavan.LoadPage
+        objProfilePage = New QuavaVia.velsavan.ProfilePage
+        objResultPage = New QuavaVia.velsavan.ResultsPage
+        objUnitPage = New QuavaVia.velsavan.PreferencesUnitsPage
+        objSelectionPage = New QuavaVia.velsavan.SelectionPage
+        objSafetyMarginPage = New QuavaVia.velsavan.PreferencesAppPage
+        objPrintPage = New QuavaVia.velsavan.PrintPage
+        objUserInfoPage = New QuavaVia.velsavan.PreferencesUserInfoPage
+        objPowerSizing = New QuavaVia.velsavan.PowerSizing
+        objExportToWord = New QuavaVia.velsavan.ExportToWord
+        objEIPage = New QuavaVia.velsavan.ExportImportProfile
+        objQuickSearch = New QuavaVia.quicksearch.SearchPage
+        objQSResultsPage = New QuavaVia.quicksearch.QSResultsPage
+        objQSPrintPage = New QuavaVia.quicksearch.QSPrintPage
+        objQSExportToWord = New QuavaVia.quicksearch.QSExportToWord
+
+        ' initializePage chooses each page's template; generateHTML needs it.
+        objHomePage.initializePage()
+        objSystemPage.initializePage()
+        objReductionPage.initializePage()
+        objLoadPage.initializePage()
+        objProfilePage.initializePage()
+        objResultPage.initializePage()
+        objUnitPage.initializePage()
+        objSelectionPage.initializePage()
+        objSafetyMarginPage.initializePage()
+        objPrintPage.initializePage()
+        objUserInfoPage.initializePage()
+        objPowerSizing.initializePage()
+        objExportToWord.initializePage()
+        objQuickSearch.initializePage()
+        objQSResultsPage.initializePage()
+        objQSPrintPage.initializePage()
+        objQSExportToWord.initializePage()
+
+        ' SetSizingEntityValue never adds an entity, so every page the broker stores or reads is
+        ' created here. ResetAllEntities then gives each its empty default.
+        SizingDataStore.CreateNewSizingEntity("SYSTEMPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("REDUCTIONPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("LOADPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("PROFILEPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("RESULTPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("UNITPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("USERINFOPAGE", "")
+        SizingDataStore.CreateNewSizingEntity("QUICKSEARCHPAGE", "")
+        SizingDataStore.ResetAllEntities()
+        SizingDataStore.SetSizingEntityValue("SYSTEMPAGE", strPreference)
+        strQuickSearchPref = SizingDataStore.GetSizingEntityValue("QUICKSEARCHPAGE")
+    End Sub
 
     ''' <summary>
     ''' Every page object used here must be assigned before this is called. They are declared

@@ -823,6 +823,99 @@ proceedWithNew:
     End Sub
 
     ''' <summary>
+    ''' Opens the project file in pProjName, or the one chosen in the open dialog when pProjName
+    ''' is empty or "Untitled Project". Callers set pProjName to the file to open, so the current
+    ''' project is not offered for saving here.
+    ''' </summary>
+    Public Sub doProjOpen()
+        Dim dlgRes As DialogResult
+
+        If (pProjName = "" Or pProjName = "Untitled Project") Then
+            CommonDialog1Open.Filter = "NordaZa Project Files (*.mpj)|*.mpj"
+            CommonDialog1Open.FileName = ""
+            dlgRes = CommonDialog1Open.ShowDialog()
+            If (dlgRes = DialogResult.Cancel) Then
+                Exit Sub
+            End If
+            pProjName = CommonDialog1Open.FileName
+        End If
+
+        ' handleProjectOpen finds the project name by ".mpj", the same test as
+        ' FileExtensionCheck.
+        If (VB.Right(pProjName, 4) <> ".mpj") Then
+            MsgBox("File can not be open using NordaZa", MsgBoxStyle.Exclamation, strReleaseID)
+            Exit Sub
+        End If
+        If Not File.Exists(pProjName) Then
+            MsgBox("        File Not Found !        ", , strReleaseID)
+            Exit Sub
+        End If
+
+        ' The temp axis files of the project being closed go first, while their names are
+        ' still in strAxisNamesArr.
+        objProjectHandler.DeleteTempFiles()
+        objProjectHandler.handleProjectOpen(pProjName)
+
+        ' CompareProjFiles finds the project again as FileSave plus strProjName plus ".mpj".
+        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, "\")), "SystemSizing.ini")
+        Read_ini.AddMRUItem(pProjName)
+        FillFileMenu()
+        Me.Text = strReleaseID & " - " & strProjName
+    End Sub
+
+    ''' <summary>
+    ''' Saves the open axis, if any, to its temp file and then the whole project to pProjName.
+    ''' When pProjName is empty or "Untitled Project" the save dialog asks for the file, and
+    ''' Cancel there returns DialogResult.Cancel with nothing written to a project file.
+    ''' </summary>
+    Public Function doProjSave() As DialogResult
+        Dim dlgRes As DialogResult
+        Dim iLen As Integer
+
+        dlgRes = DialogResult.OK
+        bCancelPressed = False
+
+        ' On the multi-axis and home pages no axis is open, as in doProjNew.
+        If Not (strHtmlName = "MULTIAXISPAGE.HTM" Or strHtmlName = "HOME.HTM") Then
+            doAxisSave()
+        End If
+
+        If (pProjName = "" Or pProjName = "Untitled Project") Then
+            With CommonDialog1Save
+                .Filter = "NordaZa Project Files (*.mpj)|*.mpj"
+                .DefaultExt = "mpj"
+                .AddExtension = True
+                .OverwritePrompt = True
+                dlgRes = .ShowDialog()
+            End With
+            If (dlgRes = DialogResult.Cancel) Then
+                bCancelPressed = True
+                doProjSave = dlgRes
+                Exit Function
+            End If
+            pProjName = CommonDialog1Save.FileName
+            If (VB.Right(pProjName, 4) <> ".mpj") Then
+                pProjName = pProjName & ".mpj"
+            End If
+        End If
+
+        objProjectHandler.SaveToProject(pProjName)
+
+        ' The project name is taken from the file name the same way handleProjectOpen does.
+        strProjName = VB.Left(pProjName, InStr(1, pProjName, ".mpj", CompareMethod.Binary) - 1)
+        iLen = strProjName.Length
+        strProjName = VB.Right(strProjName, iLen - strProjName.LastIndexOf("\") - 1)
+
+        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, "\")), "SystemSizing.ini")
+        objProjectHandler.UpdateProjName()
+        Read_ini.AddMRUItem(pProjName)
+        FillFileMenu()
+        Me.Text = strReleaseID & " - " & strProjName
+
+        doProjSave = dlgRes
+    End Function
+
+    ''' <summary>
     ''' Loads the axis stored at pFileName into the pages and sets the title to project name plus
     ''' axis name.
     ''' </summary>
@@ -918,6 +1011,51 @@ Select Case strPageType
         Loop While pNum <= 3
     End Sub
 
+    ''' <summary>
+    ''' Lists the recent projects of SystemSizingMRU.xml (at most three, newest first) on the File
+    ''' menu. The text is the project name, cut to mruMaxLen; the Tag is the .mpj path that
+    ''' openFileFromMenu opens. Items without an entry are hidden.
+    ''' </summary>
+    Public Sub FillFileMenu()
+        Dim objXMLDoc As New MSXML2.DOMDocument30
+        Dim objRoot As MSXML2.IXMLDOMElement
+        Dim objMRU As MSXML2.IXMLDOMElement
+        Dim objProjName As MSXML2.IXMLDOMElement
+        Dim strText As String
+        Dim n As Short
+
+        For n = 0 To 2
+            mnuFileList(n).Text = ""
+            mnuFileList(n).Tag = ""
+            mnuFileList(n).Visible = False
+        Next n
+
+        objXMLDoc.async = False
+        objXMLDoc.validateOnParse = False
+        If Not objXMLDoc.load(PRESENTATIONPATH & "\SystemSizing\JS\SystemSizingMRU.xml") Then
+            Exit Sub
+        End If
+        objRoot = objXMLDoc.documentElement
+
+        n = 0
+        For Each objMRU In objRoot.childNodes
+            If n > 2 Then Exit For
+            For Each objProjName In objMRU.childNodes
+                If objProjName.tagName = "ProjName" Then
+                    strText = objProjName.text
+                    If (Len(strText) > mruMaxLen) Then
+                        strText = VB.Left(strText, mruMaxLen) & "..."
+                    End If
+                    mnuFileList(n).Text = strText
+                    mnuFileList(n).Tag = (objProjName.getAttribute("Location")).ToString
+                    mnuFileList(n).Visible = True
+                    n = n + 1
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
+
 
     Private Sub WriteIniForOpen()
         Dim Index As Short
@@ -994,6 +1132,78 @@ Select Case strPageType
         Next n
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Old single-application open: reads the .msz named by MenuFileName, or the one chosen in
+    ''' the open dialog, into the sizing store and shows its system page.
+    ''' </summary>
+    Public Sub doFileOpen()
+        Dim pos As Short
+
+        If MenuFileName = "" Then
+            CommonDialog1Open.Filter = "NordaZa Application Files (*.msz)|*.msz"
+            CommonDialog1Open.FileName = ""
+            If (CommonDialog1Open.ShowDialog() = DialogResult.Cancel) Then
+                Exit Sub
+            End If
+            pFileName = CommonDialog1Open.FileName
+        Else
+            pFileName = MenuFileName
+        End If
+
+        ' On a read error ReadFromFile has already reported it and reset the names to
+        ' "Untitled Application".
+        SizingDataStore.ReadFromFile(pFileName)
+        If bErrorOccured Then Exit Sub
+
+        pos = InStrRev(pFileName, "\")
+        strApplicationName = Mid(pFileName, pos + 1, Len(pFileName))
+        WriteIniForOpen()
+        Me.Text = strReleaseID & " - " & strApplicationName
+
+        bInsideApplication = True
+        WebBrowserHandle.Navigate2("\Presentation\SystemSizing\System.htm")
+        strHtmlName = "SYSTEM.HTM"
+    End Sub
+
+    ''' <summary>
+    ''' Old single-application save of the sizing store to pFileName. An untitled application
+    ''' (pFileName empty or "Untitled Application") asks for the file in the save dialog first.
+    ''' </summary>
+    Public Sub doFileSave()
+        Dim pos As Short
+        Dim bNewFile As Boolean
+
+        bCancelPressed = False
+        WebBrowserBroker.SavePageData()
+
+        If (pFileName = "" Or pFileName = "Untitled Application") Then
+            With CommonDialog1Save
+                .Filter = "NordaZa Application Files (*.msz)|*.msz"
+                .DefaultExt = "msz"
+                .AddExtension = True
+                .OverwritePrompt = True
+                If (.ShowDialog() = DialogResult.Cancel) Then
+                    bCancelPressed = True
+                    Exit Sub
+                End If
+            End With
+            pFileName = CommonDialog1Save.FileName
+            bNewFile = True
+        End If
+
+        pos = InStrRev(pFileName, "\")
+        strApplicationName = Mid(pFileName, pos + 1, Len(pFileName))
+        WebBrowserBroker.AddAppNameToPref()
+        SizingDataStore.SaveToFile(pFileName)
+
+        ' Inside a project pFileName is the open axis's temp file, which is neither a recent file
+        ' nor the title.
+        If bNewFile Then
+            WriteIniForOpen()
+            Me.Text = strReleaseID & " - " & strApplicationName
+        End If
     End Sub
 
 

@@ -935,6 +935,40 @@ Friend Class SizingStringStore
         Next
     End Sub
     '-----------------------------------------------------------------------------
+    'Name:          Sub, ConvertUnits
+    'Description:   Converts the unit-bearing page strings of the open axis to the
+    '               unit system just chosen. sellaro's AppUnitConverter brings each
+    '               value to the default units of UnitSelection, which the unit page
+    '               has set from the new UNITPAGE before this is called. Converted are
+    '               the mechanical components (load and reducers) and the inertia
+    '               calculator entities; the other pages hold no converter data.
+    'Input:         None
+    'Output:        None
+    'Access Scope:  Public
+    '-----------------------------------------------------------------------------
+    Public Sub ConvertUnits()
+        Dim iCount As Integer
+        Dim strValue As String
+        Dim objConverter As New sellaro.sizing.AppUnitConverter
+
+        For iCount = 0 To mintStringCount - 2
+            strValue = mstrStringArray(iCount).strEntityValue
+            Select Case True
+                Case InStr(1, strValue, "CmpSizeMechanicalComponentParameters=COMP", CompareMethod.Binary) > 0, _
+                     UCase(Left(mstrStringArray(iCount).strEntityName, 7)) = "INERTIA" And strValue <> ""
+                    Try
+                        mstrStringArray(iCount).strEntityValue = objConverter.convertStringData(strValue)
+                    Catch ex As Exception
+                        ' A value the converter cannot read stays as it was. Every stored number
+                        ' carries its own unit ID, so it is still right, only not shown in the
+                        ' new units.
+                    End Try
+                Case Else
+                    ' Nothing to convert
+            End Select
+        Next
+    End Sub
+    '-----------------------------------------------------------------------------
     'Name:          Function, GetEntityName
     'Description:   Get name of current entity to compare it to what's in table of
     '               names to remove.

@@ -2513,6 +2513,24 @@ ErrHandler:
         GetImgDim.n_height = VB6.PixelsToTwipsY(frmMain.Picture1.ClientRectangle.Height) / 20
         GetImgDim.n_width = VB6.PixelsToTwipsX(frmMain.Picture1.ClientRectangle.Width) / 20
     End Function
+    Private Function InitializeWordObject() As Integer
+
+        'Start Word through its ProgId. Returns 1 when objWordApp holds a running Word,
+        '0 when Word could not be started (the user is told so here)
+
+        On Error GoTo ErrHandler
+
+        objWordApp = CreateObject("Word.Application")
+        InitializeWordObject = 1
+        Exit Function
+
+ErrHandler:
+        objWordApp = Nothing
+        frmProgressBar.Close()
+        MsgBox("NordaZa could not find Microsoft Word 2000 or higher version on your computer." & Microsoft.VisualBasic.Chr(13) & Microsoft.VisualBasic.Chr(10) & "Export to Word not complete !!")
+        InitializeWordObject = 0
+
+    End Function
     Private Function GetWordVersion() As Integer
 
         'Need to check if the user has the minimum requirement of

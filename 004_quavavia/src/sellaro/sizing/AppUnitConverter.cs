@@ -350,7 +350,7 @@ namespace sellaro.sizing
 					System.Type objType;
 					// Throws if the named type cannot be loaded; the cast check then rejects types
 					// that are not DBPersistent.
-					objType = System.Type.GetType(strDestClass, true);
+					objType = System.Type.GetType(strDestClass, false) ?? typeof(DBPersistent).Assembly.GetType(strDestClass, true);
 					if (!typeof(DBPersistent).IsAssignableFrom(objType))
 					{
 						throw new System.InvalidCastException("Type " + objType.FullName + " is not a DBPersistent type.");
