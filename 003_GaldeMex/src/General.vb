@@ -268,6 +268,7 @@ Module General
 
         ' GetNordaZaSettings has already run in the version check.
         strReleaseID = "NordaZa Version " & releaseVersion
+        MDIParent_Renamed.Text = strReleaseID
         GlobalDebugOn = False
         strInsType = ""
         strProjectName = ""
@@ -464,7 +465,7 @@ Module General
     Public Function GetExePath() As String
         ' The result has no trailing backslash, because the file name and its separator are cut
         ' off.
-        GetExePath = System.Windows.Forms.Application.ExecutablePath.Substring(0, System.Windows.Forms.Application.ExecutablePath.LastIndexOf("\"))
+        GetExePath = System.Windows.Forms.Application.ExecutablePath.Substring(0, System.Windows.Forms.Application.ExecutablePath.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
     End Function
 
     ''' <summary>

@@ -1455,8 +1455,9 @@ ErrorHandler:
 
         strAppName = System.IO.Path.GetFileNameWithoutExtension(strAppExeName)
 
-        ' Any process whose executable name matches counts, whatever folder it runs from.
-        If System.Diagnostics.Process.GetProcessesByName(strAppName).Length > 1 Then
+        ' Any process whose executable name matches counts, whatever folder it runs from. Under
+        ' Mono another instance shows as the runtime, with this executable on its command line.
+        If System.Diagnostics.Process.GetProcessesByName(strAppName).Length + Array.FindAll(System.Diagnostics.Process.GetProcesses(), Function(p) p.ProcessName.StartsWith("mono") AndAlso IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(strAppExeName)).Length > 1 Then
             PrevInstance = True
             Exit Function
         End If

@@ -78,7 +78,7 @@ Public Class MSSetting
     End Property
 
     Private Sub New()
-        strAppFolder = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+        strAppFolder = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
         ' Windows accepts the mixed separators, so the forward slashes still resolve.
         strFile = strAppFolder & "/Setting/MSSettingsDetail.xml"
     End Sub

@@ -2,7 +2,7 @@ Imports ADODB
 
 Public Class SystemProperties
 
-    Private Shared strAppFolder As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf("\"))
+    Private Shared strAppFolder As String = Application.ExecutablePath.Substring(0, Application.ExecutablePath.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
 
     Private Sub New()
         'Private constructor

@@ -17,6 +17,8 @@ Partial Public Class frmMain
         'This call is required by the Windows Form Designer.
         InitializeComponent()
         Me.MdiParent = MDIParent_Renamed
+        ' Mono shows and loads an MDI child only once its parent is visible.
+        MDIParent_Renamed.Show()
     End Sub
 
     Private Sub frmMain_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
