@@ -186,6 +186,7 @@ namespace quavavia.quicksearch
                     // Errors are written into the script itself, so the generated page shows them
                     // instead of the caller seeing an exception.
                     out1.println(e.ToString());
+                    out1.closeFile();
                 }
             }
         }

@@ -9,7 +9,7 @@ namespace quavavia.shunt
 		private quavavia.accessories.MSPreferences m_objAppPreferences;
 		private float m_fltMotorInertia;
 		
-		private sellaro.webcd.CmpFileOutputWriter out1 = new sellaro.webcd.CmpFileOutputWriter("C:\\ShuntDetail.txt");
+		private sellaro.webcd.CmpFileOutputWriter out1 = new sellaro.webcd.CmpFileOutputWriter(System.IO.Path.Combine(System.IO.Path.GetTempPath(), "ShuntDetail.txt"));
 		
 		public override System.String getOutputFileName()
 		{
