@@ -38,8 +38,13 @@ Namespace mshtml
             m_base = address
             ' As Internet Explorer gives it for a local page: file:// and the path with backslashes.
             m_url = "file://" & address.LocalPath.Replace("/"c, "\"c)
-            If Not File.Exists(address.LocalPath) Then Exit Sub
-            Dim source As String = Hidden.Replace(File.ReadAllText(address.LocalPath), "")
+            Dim source As String
+            Try
+                source = Hidden.Replace(File.ReadAllText(MatchCase(address.LocalPath)), "")
+            Catch missing As IOException
+                ' No such file, or a link to a page not yet written (which Mono's File.Exists counts as a file).
+                Exit Sub
+            End Try
             For Each found As Match In StartTag.Matches(source)
                 m_elements.Add(New HTMLElement(source, found))
             Next
@@ -65,6 +70,21 @@ Namespace mshtml
 
         Public Function getElementsByTagName(ByVal tagName As String) As HTMLElementCollection
             Return New HTMLElementCollection(m_elements.FindAll(Function(element) String.Equals(element.tagName, tagName, StringComparison.OrdinalIgnoreCase)))
+        End Function
+
+        ' As Windows finds a file: a folder or name whose exact spelling is missing takes the entry that matches it ignoring case.
+        Private Shared Function MatchCase(ByVal fullName As String) As String
+            If File.Exists(fullName) OrElse Directory.Exists(fullName) Then Return fullName
+            Dim folder As String = Path.GetDirectoryName(fullName)
+            If String.IsNullOrEmpty(folder) Then Return fullName
+            folder = MatchCase(folder)
+            Dim name As String = Path.GetFileName(fullName)
+            If Directory.Exists(folder) Then
+                For Each entry As String In Directory.GetFileSystemEntries(folder)
+                    If String.Equals(Path.GetFileName(entry), name, StringComparison.OrdinalIgnoreCase) Then Return entry
+                Next
+            End If
+            Return Path.Combine(folder, name)
         End Function
 
         ' A relative URL is taken from this page's folder; backslashes count as slashes.

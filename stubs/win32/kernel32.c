@@ -1,4 +1,5 @@
 /* Stand-in for kernel32.dll: the INI, file and version calls that GaldeMex's Declares use. */
+#include <dirent.h>
 #include <glob.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -7,7 +8,34 @@
 #include <sys/stat.h>
 #include <unistd.h>
 
-/* Windows path to a Unix one: backslashes become '/'; a bare name stays in the current folder. */
+/* As Windows finds a file: a folder or name whose exact spelling is missing takes the entry that matches it ignoring case. */
+static void match_case(char *path)
+{
+    char folder[4096], *name, *end, keep;
+    DIR *dir;
+    struct dirent *entry;
+    for (name = path;; name = end + 1) {
+        end = name + strcspn(name, "/");
+        keep = *end;
+        *end = 0;
+        if (*name && access(path, F_OK) != 0) {
+            snprintf(folder, sizeof folder, "%.*s", (int)(name - path), path);
+            dir = opendir(*folder ? folder : ".");
+            while (dir && (entry = readdir(dir)))
+                if (strcasecmp(entry->d_name, name) == 0) {
+                    memcpy(name, entry->d_name, end - name);
+                    break;
+                }
+            if (dir)
+                closedir(dir);
+        }
+        *end = keep;
+        if (!keep)
+            break;
+    }
+}
+
+/* Windows path to a Unix one: backslashes become '/', the spelling is matched as above; a bare name stays in the current folder. */
 static void unix_path(char *dst, const char *src, size_t size)
 {
     char *p;
@@ -15,6 +43,7 @@ static void unix_path(char *dst, const char *src, size_t size)
     for (p = dst; *p; p++)
         if (*p == '\\')
             *p = '/';
+    match_case(dst);
 }
 
 static char *read_file(const char *path)
