@@ -145,7 +145,7 @@ Friend Class MDIParent_Renamed
                 frmVersionCheck.Label1.Text = "System Sizing will be disabled as the Database version entry in the configuration file appears to be corrupted!" _
                   & vbNewLine & "In order to run System Sizing please install the correct version of NordaZa or update the database." _
                 & vbNewLine & vbNewLine & "Do you want to continue?"
-                frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\critical.gif")
+                frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "critical.gif"))
                 frmVersionCheck.ShowDialog()
             End If
         Else
@@ -193,7 +193,7 @@ Friend Class MDIParent_Renamed
                         frmVersionCheck.Label1.Text = "System Sizing will be disabled as NordaZa has detected a higher and incompatible version of Database!" _
                         & vbNewLine & "In order to run System Sizing please install the correct version of NordaZa or update the database." _
                         & vbNewLine & vbNewLine & "Do you want to continue?"
-                        frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\critical.gif")
+                        frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "critical.gif"))
                         frmVersionCheck.ShowDialog()
                     End If
 
@@ -204,7 +204,7 @@ Friend Class MDIParent_Renamed
                         frmVersionCheck.Label1.Text = "System Sizing will be disabled as NordaZa has detected a lower and incompatible version of Database!" _
                         & vbNewLine & "In order to run System Sizing please install the correct version of NordaZa or update the database." _
                         & vbNewLine & vbNewLine & "Do you want to continue?"
-                        frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\critical.gif")
+                        frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "critical.gif"))
                         frmVersionCheck.ShowDialog()
                     End If
                 ' Unlike the cases above, a changed major or minor version shows the non-critical
@@ -216,7 +216,7 @@ Friend Class MDIParent_Renamed
                         frmVersionCheck.Label1.Text = "NordaZa has detected an incompatible version of Database!" & Chr(13) + Chr(10) _
                                    & "Continuing with the current operation might cause inconsistent results." & vbNewLine & vbNewLine _
                                    & "Do you want to continue?"
-                        frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\noncritical.gif")
+                        frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "noncritical.gif"))
                         frmVersionCheck.ShowDialog()
                     End If
                     ' bDatabaseMismatch is cleared only when Command_No's DialogResult property is
@@ -230,7 +230,7 @@ Friend Class MDIParent_Renamed
                         frmVersionCheck.Label1.Text = "NordaZa has detected an incompatible version of Database! " & Chr(13) + Chr(10) _
                                 & "Continuing with the current operation might cause inconsistent results." & vbNewLine & vbNewLine _
                                 & "Do you want to continue?"
-                        frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\noncritical.gif")
+                        frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "noncritical.gif"))
                         frmVersionCheck.ShowDialog()
                     End If
                     If frmVersionCheck.Command_No.DialogResult = DialogResult.None Then
@@ -245,7 +245,7 @@ Friend Class MDIParent_Renamed
                 frmVersionCheck.Label1.Text = "System Sizing will be disabled as NordaZa has detected an incompatible version of Database! " _
                           & vbNewLine & "In order to run System Sizing please install the correct version of NordaZa Database. " _
                           & vbNewLine & vbNewLine & "Do you want to continue?"
-                frmVersionCheck.Picture1.Image = Image.FromFile(strResourcePath & "\critical.gif")
+                frmVersionCheck.Picture1.Image = Image.FromFile(IO.Path.Combine(strResourcePath, "critical.gif"))
                 frmVersionCheck.ShowDialog()
             End If
         End If
@@ -857,7 +857,7 @@ proceedWithNew:
         objProjectHandler.handleProjectOpen(pProjName)
 
         ' CompareProjFiles finds the project again as FileSave plus strProjName plus ".mpj".
-        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, "\")), "SystemSizing.ini")
+        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, Path.DirectorySeparatorChar)), "SystemSizing.ini")
         Read_ini.AddMRUItem(pProjName)
         FillFileMenu()
         Me.Text = strReleaseID & " - " & strProjName
@@ -904,9 +904,9 @@ proceedWithNew:
         ' The project name is taken from the file name the same way handleProjectOpen does.
         strProjName = VB.Left(pProjName, InStr(1, pProjName, ".mpj", CompareMethod.Binary) - 1)
         iLen = strProjName.Length
-        strProjName = VB.Right(strProjName, iLen - strProjName.LastIndexOf("\") - 1)
+        strProjName = VB.Right(strProjName, iLen - strProjName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
 
-        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, "\")), "SystemSizing.ini")
+        writeINI("FileSave", "FileSave", VB.Left(pProjName, InStrRev(pProjName, Path.DirectorySeparatorChar)), "SystemSizing.ini")
         objProjectHandler.UpdateProjName()
         Read_ini.AddMRUItem(pProjName)
         FillFileMenu()
@@ -1457,7 +1457,14 @@ ErrorHandler:
 
         ' Any process whose executable name matches counts, whatever folder it runs from. Under
         ' Mono another instance shows as the runtime, with this executable on its command line.
-        If System.Diagnostics.Process.GetProcessesByName(strAppName).Length + Array.FindAll(System.Diagnostics.Process.GetProcesses(), Function(p) p.ProcessName.StartsWith("mono") AndAlso IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(strAppExeName)).Length > 1 Then
+        If System.Diagnostics.Process.GetProcessesByName(strAppName).Length + Array.FindAll(System.Diagnostics.Process.GetProcesses(), Function(p)
+            ' A process that ends while the list is read is not another instance.
+            Try
+                Return p.ProcessName.StartsWith("mono") AndAlso IO.File.Exists("/proc/" & p.Id & "/cmdline") AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(strAppExeName)
+            Catch ex As Exception
+                Return False
+            End Try
+        End Function).Length > 1 Then
             PrevInstance = True
             Exit Function
         End If
@@ -1729,7 +1736,7 @@ ErrHandler:
         bInExit = True
         'saving the current axis before exit
         doAxisSave()
-        StartPosition = InStrRev(pFileName, "\")
+        StartPosition = InStrRev(pFileName, Path.DirectorySeparatorChar)
         strAxisName = Mid(pFileName, StartPosition + 1, pFileName.Length)
         strAxisName = Replace(strAxisName, ".msz", "")
         objProjectHandler.UpdateMultiAxisDetailXML("Edit", strAxisName, "")

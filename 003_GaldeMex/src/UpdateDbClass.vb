@@ -14,7 +14,7 @@ Public Class SystemProperties
     End Function
 
     Public Shared Function getResourcePath() As String
-        Dim strResourcePath As String = strAppFolder & "\Resources"
+        Dim strResourcePath As String = IO.Path.Combine(strAppFolder, "Resources")
         Return strResourcePath
     End Function
 
