@@ -270,6 +270,9 @@ Module General
         strReleaseID = "NordaZa Version " & releaseVersion
         MDIParent_Renamed.Text = strReleaseID
         GlobalDebugOn = False
+        ' The inertia calculator is offered until a popup opens (frmPopup clears this, and sets it
+        ' back when it closes).
+        bShowInertiaCalc = True
         strInsType = ""
         strProjectName = ""
         SizingEngineString = ""

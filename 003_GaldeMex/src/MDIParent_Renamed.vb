@@ -68,9 +68,9 @@ Friend Class MDIParent_Renamed
             End If
 
             ' The first two characters are taken as the drive, for example "C:", before changing
-            ' into the folder.
+            ' into the folder. Where paths have no drives there is none to change.
             ExtractPath = VB.Left(tmpCString, 2)
-            ChDrive(ExtractPath)
+            If Path.VolumeSeparatorChar = ":"c Then ChDrive(ExtractPath)
             ChDir(tmpCString)
         End If
 

@@ -39,7 +39,7 @@ Public Class ProjectHandler
 
         Dim iLen As Integer
         iLen = strProjName.Length
-        strProjName = Microsoft.VisualBasic.Right(strProjName, iLen - strProjName.LastIndexOf("\") - 1)
+        strProjName = Microsoft.VisualBasic.Right(strProjName, iLen - strProjName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
 
         objFileStream.BaseStream.Seek(0, SeekOrigin.Begin)
 

@@ -88,7 +88,7 @@ Partial Friend Class WebCDBroker
                         objInComming.setAppName("")
                     Else
                         strAxisName = Microsoft.VisualBasic.Left(pFileName, InStr(1, pFileName, ".msz", CompareMethod.Binary) - 1)
-                        strAxisName = strAxisName.Substring(strAxisName.LastIndexOf("\") + 1)
+                        strAxisName = strAxisName.Substring(strAxisName.LastIndexOf(Path.DirectorySeparatorChar) + 1)
                         objInComming.setAppName(strProjName & " - " & strAxisName)
                     End If
                 Catch ex As Exception
@@ -1003,7 +1003,7 @@ BailOutIgnore:
         DBSelfromGenericPref = ""
 
         'search for apllication name in the generic filters
-        brkloc = InStrRev(pFileName, "\")
+        brkloc = InStrRev(pFileName, Path.DirectorySeparatorChar)
         DBSelfromFilePref = Mid(pFileName, brkloc + 1, Len(pFileName))
         If InStr(1, DBSelfromFilePref, ".msz", CompareMethod.Text) Then
             DBSelfromFilePref = Replace(DBSelfromFilePref, ".msz", "")
@@ -1095,8 +1095,8 @@ BailOutIgnore:
 
 
             HtmDoc = WebBrowserHandle.IECtrlHandle.Document
-            LeavingAppInfo = HtmDoc.url
-            posofnewwin = InStr(1, LeavingPreferences, "HTML", CompareMethod.Text)
+            LeavingPreferences = HtmDoc.url
+            posofnewwin = InStr(1, LeavingPreferences, "SystemSizing", CompareMethod.Text)
             lengthofnewwin = InStr(posofnewwin, LeavingPreferences, "?", CompareMethod.Text)
 
             If lengthofnewwin < 1 Then
@@ -1124,11 +1124,11 @@ BailOutIgnore:
     Public Sub AppInfo1(ByRef inString As String)
 
         Dim lengthofnewwin As Short, posofnewwin As Short
-        If LeavingPreferences = "SystemSizing/Pref_UserInfo.htm" Then
+        If LeavingPreferences = "SystemSizing/Pref_User.htm" Then
 
         Else
             LeavingAppInfo = (WebBrowserHandle.IECtrlHandle.Document.Url.ToString())
-            posofnewwin = InStr(1, LeavingAppInfo, "HTML", CompareMethod.Text)
+            posofnewwin = InStr(1, LeavingAppInfo, "SystemSizing", CompareMethod.Text)
             lengthofnewwin = InStr(posofnewwin, LeavingAppInfo, "?", CompareMethod.Text)
             If lengthofnewwin < 1 Then
                 lengthofnewwin = Len(LeavingAppInfo) + 1
@@ -1143,12 +1143,12 @@ BailOutIgnore:
 
         Else
 
-            If LeavingAppInfo <> "SystemSizing/PrintPage.htm" And LeavingAppInfo <> "SystemSizing/Pref_UserInfo.htm" Then
+            If LeavingAppInfo <> "SystemSizing/PrintPage.htm" And LeavingAppInfo <> "SystemSizing/Pref_User.htm" Then
 
                 If Len(SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")) > 0 Then
                     MDIParent_Renamed.mnuFilePrint.Enabled = True
                     MDIParent_Renamed.Toolbar1.Items(4).Enabled = True
-                    WebBrowserHandle.Navigate2("\Presentation\SystemSizing\Pref_UserInfo.htm")
+                    WebBrowserHandle.Navigate2("\Presentation\SystemSizing\Pref_User.htm")
                 Else
                     MsgBox("Please define Application parameters", MsgBoxStyle.Information, strApplicationName)
                 End If
@@ -2015,7 +2015,7 @@ BailOutIgnore:
             End If
 
             Dim jdx As Integer
-            jdx = fileName.LastIndexOf("\")
+            jdx = fileName.LastIndexOfAny("\/".ToCharArray())
             imageDir = fileName.Substring(0, jdx)
             title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir) - 1)
 
@@ -2583,7 +2583,7 @@ ErrHandler:
 
     Public Sub AppTut(ByRef str_Renamed As String)
         Dim strtutpath As String
-        strtutpath = My.Application.Info.DirectoryPath & "\Presentation\SystemSizing\Sizing%20Tutorial\SizingTut.htm"
+        strtutpath = My.Application.Info.DirectoryPath & "\Presentation\SystemSizing\Sizing Tutorial\SizingTut.htm"
         ShellExecute(frmMain.Handle.ToInt32, "Open", strtutpath, "", "", 1)
     End Sub
 
@@ -2684,7 +2684,7 @@ ErrHandler:
                 fileName = Microsoft.VisualBasic.Left(pFileName, InStr(1, pFileName, ".msz", CompareMethod.Binary) - 1)
             End If
 
-            jdx = fileName.LastIndexOf("\")
+            jdx = fileName.LastIndexOfAny("\/".ToCharArray())
             imageDir = fileName.Substring(0, jdx)
             title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir) - 1)
 

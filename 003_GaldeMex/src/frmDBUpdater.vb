@@ -39,10 +39,11 @@ ErrHandler:
                 frmProgress.Top = Me.Top
                 Me.Hide()
                 ' ShowDialog blocks until the progress window closes, so the database version is
-                ' saved only after that.
+                ' saved only after that, and only for a package that was installed: a refused one
+                ' leaves the database at its version.
                 frmProgress.ShowDialog()
                 sItem = "DATABASEVERSION"
-                Call setMSSetting(sItem, .FinalVersion)
+                If .APPLICATION_STATUS = "SUCCESS" Then Call setMSSetting(sItem, .FinalVersion)
             End With
         ElseIf txtFile.Text = "" Then
             MsgBox("    Please Specify a valid file.    ")

@@ -81,6 +81,10 @@ Module ProgramRun
         My.Forms.frmMain = Nothing
         My.Forms.frmVersionCheck = Nothing
         My.Forms.MDIParent_Renamed = Nothing
+        ' Windows a test left open (print popups, progress windows) go with the program.
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Dispose()
+        Next
         Application.DoEvents()
         If hostArguments IsNot Nothing Then mono_runtime_set_main_args(hostArguments.Length, hostArguments)
         hostArguments = Nothing

@@ -1,0 +1,135 @@
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' Print, export to Word and export of the motion profile to CSV (gaps/vb.md §3 J10–J12) on the
+''' lead-screw axis of ProfileResultsTests with its fourth valid solution chosen: AKM-M2 on
+''' MMC-SD-1.3-460 at 400 V, peak torque 1.854 of 10.93 N-m available, no shunt needed.
+''' </summary>
+Public Class PrintExportTests
+
+    Const LeadScrewLoad As String = "COMP0='sellaro.sizing.LinearLoad<>LOAD=2~~120~1~8~true<>THRUST=2~~0~1~9~true'#$@COMP4='quavavia.mechanicalcomponent.MSLeadScrew<>PITCH=2~~10~2~26~true<>EFFICIENCY=2~~90~1~999~true<>CAR_MASS=2~~10~1~8~true<>INERTIA=2~~40~1~11~true<>COUPLING_INERTIA=2~~10~1~11~true<>COF_FRICTION=2~~0.1~1~999~true<>ORIENTATION=2~~0~2~2~true<>LS_THRUST=2~~0~1~9~true<>PL_TORQUE=2~~0~3~10~true'#$@#!!#"
+
+    ' 135 mm in 0.4 s: 0.1 s up to 0.45 m/s, 0.2 s at speed, 0.1 s down; then 0.4 s dwell.
+    Const IndexMove As String = "CmpSizeAdvancedMotionProfileParameters=DATA0='quavavia.motionProfile.AdvancedMotionProfile<>1<>LINEARPROFILE<>'#!!#CmpSizeMotionGroupParameters=DATA0='quavavia.motionProfile.MotionGroup<>GRP1=<>4<>LINEARPROFILE<>DATA0='quavavia.motionProfile.MSIndexing<>NAME=1~Index 1~0~0~0~true<>MOVE_DISPLACEMENT=2~~135~2~1~true<>MOVE_TIME=2~~0.4~1~7~true<>DWELL_TIME=2~~0.4~1~7~true<>MAXIMUM_VELOCITY=2~~0.45~1~3~true<>ACCELERATION=2~~4.5~1~5~true<>DECELERATION=2~~-4.5~1~5~true<>ACCELERATION_TIME=2~~0.1~1~7~true<>DECELERATION_TIME=2~~0.1~1~7~true<>ACCELERATION_DISPLACEMENT=2~~22.5~2~1~true<>DECELERATION_DISPLACEMENT=2~~22.5~2~1~true<>CONSTANT_DISPLACEMENT=2~~90~2~1~true<>CONSTANT_TIME=2~~0.2~1~7~true<>CURVE_TYPE=1~CURVE_LINEAR~0~0~0~true<>CURVE_ID=2~~1~1~999~true<>GROUP_ID=2~~1~1~999~true<>JERK_PERCENTAGE=2~~0~1~999~true<>SHORTCUT_TYPE=1~~0~0~0~true'#$G@#!!#"
+
+    ' Where the person saves the exported files.
+    Shared ReadOnly Chosen As String = Path.Combine(Path.GetTempPath(), "PrintExportTests")
+
+    ' Dialogs met that were not expected.
+    Shared ReadOnly Unexpected As New List(Of String)
+
+    ''' <summary>A save dialog gets the chosen folder and the proposed name; asked to save a project left by an earlier run, the person answers No.</summary>
+    Shared Sub AnswerAsAPerson(ByVal f As Form)
+        Dim buttons As Button() = f.Controls.OfType(Of Button).ToArray()
+        Dim no As Button = buttons.FirstOrDefault(Function(b) b.Text = "No")
+        Dim name As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+        If no IsNot Nothing Then
+            no.PerformClick()
+        ElseIf name IsNot Nothing AndAlso f.Text.StartsWith("Save") Then
+            Dim proposed As String = name.Text
+            Saved.Add(proposed)
+            name.Text = Path.Combine(Chosen, proposed)
+            AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+        Else
+            Unexpected.Add(f.GetType().Name & ": " & f.Text)
+            f.Close()
+        End If
+    End Sub
+
+    ' The names the save dialogs proposed.
+    Shared ReadOnly Saved As New List(Of String)
+
+    Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>New lead-screw project, its axis with every motor and drive family, the load, the index move; the fourth valid solution is chosen on the results page.</summary>
+    Shared Sub StartWithChosenMotor()
+        StartProgram(Sub(f) Answer(f))
+        Answer = AddressOf AnswerAsAPerson
+        Follow("webcdbroker:ProjNew(LEADSCREW)")
+        Follow("webcdbroker:AxisOpen(Axis%201)")
+        SetPageData(General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE").Replace("MOTOR_FILTER=1~1~", "MOTOR_FILTER=1~-999~").Replace("DRIVE_FILTER=1~2~", "DRIVE_FILTER=1~-999~"))
+        Follow("/Presentation/SystemSizing/Load.htm")
+        SetPageData(LeadScrewLoad)
+        Follow("/Presentation/SystemSizing/MultiSegmentMotion.htm")
+        SetPageData(IndexMove)
+        Follow("/Presentation/SystemSizing/Results.htm")
+        Follow("webcdbroker:ShowResultsFor(3)")
+        If Directory.Exists(Chosen) Then Directory.Delete(Chosen, True)
+        Directory.CreateDirectory(Chosen)
+    End Sub
+
+    ''' <summary>The chosen solution's figures as the print and Word pages write them.</summary>
+    Shared Sub AssertHoldsTheChosenSolution(ByVal page As String)
+        Dim text As String = Regex.Replace(Regex.Replace(page, "<[^>]*>|&nbsp;", " "), "\s+", " ")
+        For Each expected As String In {"Motor : AKM-M2", "Drive : MMC-SD-1.3-460", "Voltage : 400", "Shunt : Not Required", "Peak Torque Requirements : 1.854", "Torque Available : 10.93", "Appln. Cont. Torque of 0.7983 N-m at 163.2 rad/s"}
+            Assert.Contains(expected, text)
+        Next
+    End Sub
+
+    Shared Sub Run(ByVal job As Action)
+        Dim answering As Action(Of Form) = Answer
+        Unexpected.Clear()
+        Saved.Clear()
+        OnUiThread(Sub()
+                       Try
+                           job()
+                           Assert.Empty(Unexpected)
+                       Finally
+                           Answer = answering
+                           StopProgram()
+                       End Try
+                   End Sub)
+    End Sub
+
+    ' J10: File > Print from the results page writes Printpage.htm from the whole axis; the page's
+    ' script (openPrintpage, run here as it would) opens it in a new popup window.
+    <Fact>
+    Public Sub Print_WritesThePrintPageOfTheAxis_AndOpensItInANewPopup()
+        Run(Sub()
+                StartWithChosenMotor()
+                Dim popups As Integer = Application.OpenForms.OfType(Of frmPopup).Count()
+                WhileAnswering(Sub() My.Forms.MDIParent_Renamed.mnuFilePrint.PerformClick())
+                AssertHoldsTheChosenSolution(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Printpage.htm"))
+
+                My.Forms.frmMain.WebBrowser1.Document.parentWindow.open("Printpage.htm", "", "", False)
+                Dim shown As frmPopup = Application.OpenForms.OfType(Of frmPopup).Last()
+                Assert.Equal(popups + 1, Application.OpenForms.OfType(Of frmPopup).Count())
+                Assert.EndsWith("Printpage.htm", shown.WebBrowser3.Document.url)
+            End Sub)
+    End Sub
+
+    ' J11: Export to Word: the person saves under the proposed name in a folder of theirs; Word opens
+    ' the export page and saves it there; frmProgressBar's Open shows the document and closes.
+    <Fact>
+    Public Sub ExportToWord_SavesTheAxisReportWhereThePersonChose()
+        Run(Sub()
+                StartWithChosenMotor()
+                Follow("webcdbroker:ExportToWord()")
+                Assert.Equal({"Untitled Project - Axis 1"}, Saved)
+                AssertHoldsTheChosenSolution(File.ReadAllText(Path.Combine(Chosen, "Untitled Project - Axis 1.doc")))
+
+                Dim progress As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "frmProgressBar")
+                Assert.Equal("Untitled Project - Axis 1.doc", AllControls(progress).Single(Function(c) c.Name = "lblDocumentName").Text)
+                AllControls(progress).OfType(Of Button).Single(Function(b) b.Name = "cmdOpen").PerformClick()
+                Assert.DoesNotContain(progress, Application.OpenForms.Cast(Of Form))
+            End Sub)
+    End Sub
+
+    ' J12: Export profile to CSV in 8 slices of 0.1 s: up 0.5 x 4.5 x 0.1^2 = 22.5 mm, two slices of
+    ' 0.45 x 0.1 = 45 mm, down 22.5 mm, then the dwell.
+    <Fact>
+    Public Sub ExportProfileToCSV_WritesTheMoveInTimeSlices()
+        Run(Sub()
+                StartWithChosenMotor()
+                Follow("/Presentation/SystemSizing/MultiSegmentMotion.htm")
+                Follow("webcdbroker:ExportProfileToCSV(8)")
+                Assert.Equal({"Untitled Project - Axis 1"}, Saved)
+                Assert.Equal({"Segment No.,Slave Distance(m),Time(s)", "1,0.0225,0.1", "2,0.045,0.1", "3,0.045,0.1", "4,0.0225,0.1", "5,0,0.1", "6,0,0.1", "7,0,0.1", "8,0,0.1", ""},
+                             File.ReadAllText(Path.Combine(Chosen, "Untitled Project - Axis 1.csv")).Split(ChrW(10)))
+                Assert.DoesNotContain("frmProgressBar", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name))
+            End Sub)
+    End Sub
+
+End Class
