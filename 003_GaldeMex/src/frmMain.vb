@@ -19,6 +19,9 @@ Partial Public Class frmMain
         Me.MdiParent = MDIParent_Renamed
         ' Mono shows and loads an MDI child only once its parent is visible.
         MDIParent_Renamed.Show()
+        ' Mono resizes an auto-sized child, maximized in a parent smaller than itself, back and forth
+        ' for minutes or without end; Windows sizes a maximized MDI child to its parent.
+        Me.AutoSize = False
     End Sub
 
     Private Sub frmMain_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress

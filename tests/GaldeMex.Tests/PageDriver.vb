@@ -1,3 +1,4 @@
+Imports System.Runtime.ExceptionServices
 Imports System.Threading
 
 ''' <summary>
@@ -31,21 +32,49 @@ Module PageDriver
         Return My.Forms.frmMain.WebBrowser1.Document.getElementsByTagName("INPUT").item(name)
     End Function
 
-    ''' <summary>Runs an action of the program (a menu item's click, a link) while its dialogs are answered.</summary>
+    ''' <summary>
+    ''' Runs an action of the program (a menu item's click, a link) while its dialogs are answered:
+    ''' the dialog on top goes to Answer from the message loop, not from the timer's Tick, so that a
+    ''' dialog that Answer's click opens in turn is answered too (Mono does not tick a timer again
+    ''' while its Tick runs).
+    ''' </summary>
     Public Sub WhileAnswering(ByVal action As Action)
         Dim watcher As New Windows.Forms.Timer With {.Interval = 100}
+        Dim answering As Form = Nothing
+        ' What an answer threw: the dialog is closed and the action's caller gets it.
+        Dim failure As ExceptionDispatchInfo = Nothing
         AddHandler watcher.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                         If f.Visible AndAlso f.Modal Then Answer(f)
-                                     Next
+                                     Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
+                                     If f Is Nothing OrElse f Is answering Then Return
+                                     answering = f
+                                     f.BeginInvoke(Sub()
+                                                       Try
+                                                           Answer(f)
+                                                       Catch e As Exception
+                                                           If failure Is Nothing Then failure = ExceptionDispatchInfo.Capture(e)
+                                                           f.Close()
+                                                       End Try
+                                                       answering = Nothing
+                                                   End Sub)
                                  End Sub
         watcher.Start()
         Try
             action()
             Application.DoEvents()
+            If failure IsNot Nothing Then failure.Throw()
         Finally
             watcher.Dispose()
         End Try
     End Sub
+
+    ''' <summary>Types a path into a file dialog's "File name:" box and clicks its Save or Open button.</summary>
+    Public Sub ChooseFile(ByVal dialog As Form, ByVal path As String)
+        AllControls(dialog).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        AllControls(dialog).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Open").PerformClick()
+    End Sub
+
+    Public Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
 
 End Module

@@ -30,7 +30,6 @@ Public Class PreferencesHomeHelpTests
         Dim answering As Action(Of Form) = Answer
         OnUiThread(Sub()
                        Try
-                           AsANewProcess()
                            If beforeStart IsNot Nothing Then beforeStart()
                            StartProgram(Sub(f) Answer(f))
                            job()
@@ -38,7 +37,6 @@ Public Class PreferencesHomeHelpTests
                            Answer = answering
                            My.Forms.frmAbout = Nothing
                            StopProgram()
-                           AsANewProcess()
                            For Each pair In kept
                                File.WriteAllText(pair.Key, pair.Value)
                            Next
@@ -46,14 +44,6 @@ Public Class PreferencesHomeHelpTests
                            File.Delete(StandInLog)
                        End Try
                    End Sub)
-    End Sub
-
-    Private Shared Sub AsANewProcess()
-        For Each field As FieldInfo In GetType(General).GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
-            If Not field.IsLiteral AndAlso Not field.IsInitOnly Then field.SetValue(Nothing, Nothing)
-        Next
-        GetType(General).TypeInitializer.Invoke(Nothing, Nothing)
-        GetType(sellaro.units.UnitSelection).GetField("m_bIsLoaded", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, False)
     End Sub
 
     Private Shared Function Url() As String

@@ -26,10 +26,8 @@ Public Class PrintExportTests
         If no IsNot Nothing Then
             no.PerformClick()
         ElseIf name IsNot Nothing AndAlso f.Text.StartsWith("Save") Then
-            Dim proposed As String = name.Text
-            Saved.Add(proposed)
-            name.Text = Path.Combine(Chosen, proposed)
-            AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+            Saved.Add(name.Text)
+            ChooseFile(f, Path.Combine(Chosen, name.Text))
         Else
             Unexpected.Add(f.GetType().Name & ": " & f.Text)
             f.Close()
@@ -38,10 +36,6 @@ Public Class PrintExportTests
 
     ' The names the save dialogs proposed.
     Shared ReadOnly Saved As New List(Of String)
-
-    Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 
     ''' <summary>New lead-screw project, its axis with every motor and drive family, the load, the index move; the fourth valid solution is chosen on the results page.</summary>
     Shared Sub StartWithChosenMotor()
@@ -69,17 +63,11 @@ Public Class PrintExportTests
     End Sub
 
     Shared Sub Run(ByVal job As Action)
-        Dim answering As Action(Of Form) = Answer
         Unexpected.Clear()
         Saved.Clear()
-        OnUiThread(Sub()
-                       Try
-                           job()
-                           Assert.Empty(Unexpected)
-                       Finally
-                           Answer = answering
-                           StopProgram()
-                       End Try
+        RunProgram(Sub()
+                       job()
+                       Assert.Empty(Unexpected)
                    End Sub)
     End Sub
 

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Runtime.InteropServices
 Imports System.Threading
@@ -15,7 +16,7 @@ Module ProgramRun
 
     ' Mono's runtime (the mono executable) keeps the arguments that Environment.GetCommandLineArgs returns.
     <DllImport("__Internal")>
-    Private Function mono_runtime_set_main_args(ByVal argc As Integer, <MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPStr)> ByVal argv As String()) As Integer
+    Public Function mono_runtime_set_main_args(ByVal argc As Integer, <MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPStr)> ByVal argv As String()) As Integer
     End Function
 
     ''' <summary>
@@ -43,6 +44,7 @@ Module ProgramRun
     ''' </summary>
     Public Function StartProgram(ByVal onDialog As Action(Of Form)) As frmMain
         BecomeTheOnlyInstance()
+        AsANewProcess()
 
         Dim thrown As ExceptionDispatchInfo = Nothing
         Dim onThrown As ThreadExceptionEventHandler = Sub(sender, e) thrown = ExceptionDispatchInfo.Capture(e.Exception)
@@ -71,6 +73,37 @@ Module ProgramRun
             RemoveHandler Application.ThreadException, onThrown
         End Try
     End Function
+
+    ''' <summary>
+    ''' Runs a job on the started program (OnUiThread), then closes the windows it left open and
+    ''' stops the program; the dialogs' answerer is put back as it was.
+    ''' </summary>
+    Public Sub RunProgram(ByVal job As Action)
+        Dim answering As Action(Of Form) = Answer
+        OnUiThread(Sub()
+                       Try
+                           job()
+                       Finally
+                           Answer = answering
+                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                               If Not TypeOf f Is frmMain AndAlso Not TypeOf f Is MDIParent_Renamed Then f.Close()
+                           Next
+                           StopProgram()
+                       End Try
+                   End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The program's module state as a new process has it (no project open, no section entered,
+    ''' units not loaded): the test host keeps the modules from one start to the next.
+    ''' </summary>
+    Public Sub AsANewProcess()
+        For Each field As FieldInfo In GetType(General).GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If Not field.IsLiteral AndAlso Not field.IsInitOnly Then field.SetValue(Nothing, Nothing)
+        Next
+        GetType(General).TypeInitializer.Invoke(Nothing, Nothing)
+        GetType(sellaro.units.UnitSelection).GetField("m_bIsLoaded", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, False)
+    End Sub
 
     ''' <summary>
     ''' Disposes the program's forms without closing them (closing the MDI parent asks to save and
@@ -103,6 +136,8 @@ Module ProgramRun
         hostArguments = Environment.GetCommandLineArgs()
         mono_runtime_set_main_args(1, {OutputFolder & "/GaldeMex.exe"})
         Environment.CurrentDirectory = OutputFolder
+        ' Mono's file dialogs open in the desktop folder, and say so when it is missing, as on a new machine.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         WaitUntilNoOtherInstance()
     End Sub
 

@@ -70,24 +70,18 @@ Public Class SystemLoadTests
 
     ''' <summary>Starts the program, opens a new project for the load from the home page, and its axis.</summary>
     Shared Sub Run(ByVal load As String, ByVal job As Action)
-        Dim answering As Action(Of Form) = Answer
         Messages.Clear()
         Reply = "OK"
-        OnUiThread(Sub()
-                       Try
-                           StartProgram(Sub(f) Answer(f))
-                           Answer = AddressOf AnswerAsAPerson
-                           Follow("/Presentation/Home.htm")
-                           Follow("/Presentation/SystemSizing/Home.htm")
-                           Follow("webcdbroker:ProjNew(" & load & ")")
-                           Assert.EndsWith("\MultiAxisPage.htm", Url())
-                           Follow("webcdbroker:AxisOpen(Axis%201)")
-                           Assert.EndsWith("\System.htm", Url())
-                           job()
-                       Finally
-                           Answer = answering
-                           StopProgram()
-                       End Try
+        RunProgram(Sub()
+                       StartProgram(Sub(f) Answer(f))
+                       Answer = AddressOf AnswerAsAPerson
+                       Follow("/Presentation/Home.htm")
+                       Follow("/Presentation/SystemSizing/Home.htm")
+                       Follow("webcdbroker:ProjNew(" & load & ")")
+                       Assert.EndsWith("\MultiAxisPage.htm", Url())
+                       Follow("webcdbroker:AxisOpen(Axis%201)")
+                       Assert.EndsWith("\System.htm", Url())
+                       job()
                    End Sub)
     End Sub
 
