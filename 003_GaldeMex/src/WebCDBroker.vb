@@ -2508,7 +2508,7 @@ ErrHandler:
     End Function
     Private Function GetImgDim(ByRef strImgPath As String) As IMG_DIM
         frmMain.Picture1.Scale(New System.Drawing.SizeF(2, 2))
-        frmMain.Picture1.Image = System.Drawing.Image.FromFile(strImgPath)
+        frmMain.Picture1.Image = System.Drawing.Image.FromFile(strImgPath.Replace("\", Path.DirectorySeparatorChar))
         frmMain.Picture1.SizeMode = PictureBoxSizeMode.AutoSize
         GetImgDim.n_height = VB6.PixelsToTwipsY(frmMain.Picture1.ClientRectangle.Height) / 20
         GetImgDim.n_width = VB6.PixelsToTwipsX(frmMain.Picture1.ClientRectangle.Width) / 20
