@@ -7,11 +7,6 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class PrintExportTests
 
-    Const LeadScrewLoad As String = "COMP0='sellaro.sizing.LinearLoad<>LOAD=2~~120~1~8~true<>THRUST=2~~0~1~9~true'#$@COMP4='quavavia.mechanicalcomponent.MSLeadScrew<>PITCH=2~~10~2~26~true<>EFFICIENCY=2~~90~1~999~true<>CAR_MASS=2~~10~1~8~true<>INERTIA=2~~40~1~11~true<>COUPLING_INERTIA=2~~10~1~11~true<>COF_FRICTION=2~~0.1~1~999~true<>ORIENTATION=2~~0~2~2~true<>LS_THRUST=2~~0~1~9~true<>PL_TORQUE=2~~0~3~10~true'#$@#!!#"
-
-    ' 135 mm in 0.4 s: 0.1 s up to 0.45 m/s, 0.2 s at speed, 0.1 s down; then 0.4 s dwell.
-    Const IndexMove As String = "CmpSizeAdvancedMotionProfileParameters=DATA0='quavavia.motionProfile.AdvancedMotionProfile<>1<>LINEARPROFILE<>'#!!#CmpSizeMotionGroupParameters=DATA0='quavavia.motionProfile.MotionGroup<>GRP1=<>4<>LINEARPROFILE<>DATA0='quavavia.motionProfile.MSIndexing<>NAME=1~Index 1~0~0~0~true<>MOVE_DISPLACEMENT=2~~135~2~1~true<>MOVE_TIME=2~~0.4~1~7~true<>DWELL_TIME=2~~0.4~1~7~true<>MAXIMUM_VELOCITY=2~~0.45~1~3~true<>ACCELERATION=2~~4.5~1~5~true<>DECELERATION=2~~-4.5~1~5~true<>ACCELERATION_TIME=2~~0.1~1~7~true<>DECELERATION_TIME=2~~0.1~1~7~true<>ACCELERATION_DISPLACEMENT=2~~22.5~2~1~true<>DECELERATION_DISPLACEMENT=2~~22.5~2~1~true<>CONSTANT_DISPLACEMENT=2~~90~2~1~true<>CONSTANT_TIME=2~~0.2~1~7~true<>CURVE_TYPE=1~CURVE_LINEAR~0~0~0~true<>CURVE_ID=2~~1~1~999~true<>GROUP_ID=2~~1~1~999~true<>JERK_PERCENTAGE=2~~0~1~999~true<>SHORTCUT_TYPE=1~~0~0~0~true'#$G@#!!#"
-
     ' Where the person saves the exported files.
     Shared ReadOnly Chosen As String = Path.Combine(Path.GetTempPath(), "PrintExportTests")
 
@@ -39,15 +34,9 @@ Public Class PrintExportTests
 
     ''' <summary>New lead-screw project, its axis with every motor and drive family, the load, the index move; the fourth valid solution is chosen on the results page.</summary>
     Shared Sub StartWithChosenMotor()
-        StartProgram(Sub(f) Answer(f))
+        ProfileResultsTests.StartWithLeadScrewAxis()
         Answer = AddressOf AnswerAsAPerson
-        Follow("webcdbroker:ProjNew(LEADSCREW)")
-        Follow("webcdbroker:AxisOpen(Axis%201)")
-        SetPageData(General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE").Replace("MOTOR_FILTER=1~1~", "MOTOR_FILTER=1~-999~").Replace("DRIVE_FILTER=1~2~", "DRIVE_FILTER=1~-999~"))
-        Follow("/Presentation/SystemSizing/Load.htm")
-        SetPageData(LeadScrewLoad)
-        Follow("/Presentation/SystemSizing/MultiSegmentMotion.htm")
-        SetPageData(IndexMove)
+        SetPageData(ProfileResultsTests.IndexMove)
         Follow("/Presentation/SystemSizing/Results.htm")
         Follow("webcdbroker:ShowResultsFor(3)")
         If Directory.Exists(Chosen) Then Directory.Delete(Chosen, True)
@@ -99,6 +88,7 @@ Public Class PrintExportTests
                 AssertHoldsTheChosenSolution(File.ReadAllText(Path.Combine(Chosen, "Untitled Project - Axis 1.doc")))
 
                 Dim progress As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Name = "frmProgressBar")
+                Assert.Equal("Export to Word is complete.", AllControls(progress).Single(Function(c) c.Name = "lblExportStatus").Text)
                 Assert.Equal("Untitled Project - Axis 1.doc", AllControls(progress).Single(Function(c) c.Name = "lblDocumentName").Text)
                 AllControls(progress).OfType(Of Button).Single(Function(b) b.Name = "cmdOpen").PerformClick()
                 Assert.DoesNotContain(progress, Application.OpenForms.Cast(Of Form))
