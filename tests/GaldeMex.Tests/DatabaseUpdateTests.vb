@@ -1,0 +1,172 @@
+Imports System.Reflection
+
+''' <summary>
+''' Utilities > Update Database (gaps/vb.md J13, data-and-files.md U1–U6): on the home page a person
+''' opens frmDBUpdater, names an .mse package and clicks Next; frmProgress checks the package's
+''' version against the database's and replaces each table the package lists; frmFinish shows the
+''' outcome. The package is an SQLite file whose tables are named like the workbook's sheets (DESIGN.md).
+''' </summary>
+Public Class DatabaseUpdateTests
+
+    Private Shared ReadOnly Database As String = OutputFolder & "/Data/NordaZa.mdb"
+    Private Shared ReadOnly Ini As String = OutputFolder & "/SystemSizing.ini"
+    Private Shared ReadOnly Settings As String = OutputFolder & "/Setting/MSSettingsDetail.xml"
+
+    ' The OleDb stand-in writes the database from Data/NordaZa.sql when it is first opened; these
+    ' tests read it before the program starts.
+    Shared Sub New()
+        Dim access As New sellaro.dal.StdDataAccess()
+        access.openConnection()
+        access.closeConnection()
+    End Sub
+
+    <Fact>
+    Public Sub NewerPackageReplacesItsTablesAndRecordsItsVersion()
+        Dim seen As List(Of String) = UpdateFrom("2.2",
+            Sub()
+                Assert.Equal({"5|2.2"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
+                Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
+                Assert.Contains("DBVersion=5.2.2", File.ReadAllText(Ini))
+                Assert.Contains("<DATABASEVERSION>5.2.2</DATABASEVERSION>", File.ReadAllText(Settings))
+                ' Tables the package does not list keep their rows.
+                Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily"))
+            End Sub)
+
+        Assert.Equal({"frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.2"}, seen)
+    End Sub
+
+    <Fact>
+    Public Sub PackageOfLowerVersionIsRefusedAndChangesNothing()
+        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
+        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
+        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
+        Dim seen As List(Of String) = UpdateFrom("1.9",
+            Sub()
+                Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
+                Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
+                Assert.Equal(settings, File.ReadAllText(DatabaseUpdateTests.Settings))
+            End Sub)
+
+        Assert.Equal({"message: You already have a version higher than the version of the update file. The update cannot be installed.",
+                      "frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database."}, seen)
+    End Sub
+
+    ''' <summary>
+    ''' From the program's start: Home.htm, Utilities > Update Database, the package named in
+    ''' frmDBUpdater, Next, and each form or message answered as a person would. check runs before the
+    ''' database, INI and settings are put back. Returns what the person saw.
+    ''' </summary>
+    Private Shared Function UpdateFrom(ByVal minorVersion As String, ByVal check As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim package As String = Path.Combine(Path.GetTempPath(), "DatabaseUpdateTests.mse")
+        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
+        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
+        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
+        Dim answering As Action(Of Form) = Answer
+        WritePackage(package, minorVersion)
+        OnUiThread(Sub()
+                       Try
+                           StartProgram(Sub(f) Answer(f))
+                           Follow("\Presentation\Home.htm")
+                           Dim menu As ToolStripMenuItem = My.Forms.MDIParent_Renamed.mnuUpdateDb
+                           Assert.True(menu.Enabled)
+
+                           Dim nextClicked As Boolean = False
+                           Answer = Sub(f)
+                                        If TypeOf f Is frmDBUpdater AndAlso Not nextClicked Then
+                                            nextClicked = True
+                                            Dim updater As frmDBUpdater = f
+                                            updater.txtFile.Text = package
+                                            ' Next waits in frmProgress's own dialog: clicked from the message loop, not from here.
+                                            updater.BeginInvoke(New MethodInvoker(AddressOf updater.btNext.PerformClick))
+                                        ElseIf TypeOf f Is frmFinish Then
+                                            Dim finish As frmFinish = f
+                                            seen.Add("frmFinish: " & String.Join(" ", From label In {finish.lblComment, finish.lblComment3, finish.lblVersion, finish.lblError} Where label.Visible Select label.Text))
+                                            finish.btFinish.PerformClick()
+                                        ElseIf f.GetType().Name = "MessageBoxForm" Then
+                                            seen.Add("message: " & CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                            f.Close()
+                                        End If
+                                    End Sub
+                           WhileAnswering(AddressOf menu.PerformClick)
+
+                           check()
+                       Finally
+                           Answer = answering
+                           My.Forms.frmDBUpdater = Nothing
+                           My.Forms.frmProgress = Nothing
+                           My.Forms.frmFinish = Nothing
+                           File.WriteAllBytes(DatabaseUpdateTests.Database, database)
+                           File.WriteAllText(DatabaseUpdateTests.Ini, ini)
+                           File.WriteAllText(DatabaseUpdateTests.Settings, settings)
+                           MSSetting.getMSSetting().dataBaseVersion = Text.RegularExpressions.Regex.Match(settings, "<DATABASEVERSION>(.*)</").Groups(1).Value
+                           StopProgram()
+                           File.Delete(package)
+                       End Try
+                   End Sub)
+        Return seen
+    End Function
+
+    ''' <summary>
+    ''' An update package of version 5.minorVersion: the VERSION sheet, the Tables sheet listing the
+    ''' tables Version (whose rows are the VERSION sheet's: sheet names ignore case) and
+    ''' PL_Feedback_Type, and PL_Feedback_Type's sheet, whose last column END is not copied.
+    ''' </summary>
+    Private Shared Sub WritePackage(ByVal file As String, ByVal minorVersion As String)
+        IO.File.Delete(file)
+        Dim connection As Object = Sqlite(file)
+        Try
+            Sheet(connection, "create table [VERSION$] (MAJORVERSION text, MINORVERSION text)", "5", minorVersion)
+            Sheet(connection, "create table [Tables$] (TableName text)", "Version", "PL_Feedback_Type")
+            Sheet(connection, "create table [PL_Feedback_Type$] (EncoderID text, FeedbackName text, [END] text)",
+                  "1", "Resolver", "", "2", "Sine Encoder", "", "3", "Incremental Encoder", "", "4", " Absolute Encoder ", "")
+        Finally
+            connection.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Creates a sheet and fills it, row after row, with the values given.</summary>
+    Private Shared Sub Sheet(ByVal connection As Object, ByVal create As String, ByVal ParamArray values As String())
+        Dim command As Object = connection.CreateCommand()
+        command.CommandText = create
+        command.ExecuteNonQuery()
+        Dim columns As Integer = create.Split(","c).Length
+        command.CommandText = "insert into " & create.Split(" "c)(2) & " values (" & String.Join(", ", Enumerable.Range(0, columns).Select(Function(i) "@p" & i)) & ")"
+        For row As Integer = 0 To values.Length \ columns - 1
+            command.Parameters.Clear()
+            For i As Integer = 0 To columns - 1
+                command.Parameters.AddWithValue("@p" & i, values(row * columns + i))
+            Next
+            command.ExecuteNonQuery()
+        Next
+    End Sub
+
+    ''' <summary>The first column of each row that the query reads from the program's database.</summary>
+    Private Shared Function Rows(ByVal query As String) As String()
+        Dim found As New List(Of String)
+        Dim connection As Object = Sqlite(Database)
+        Try
+            Dim command As Object = connection.CreateCommand()
+            command.CommandText = query
+            Dim reader As Object = command.ExecuteReader()
+            While reader.Read()
+                found.Add(Convert.ToString(reader.GetValue(0)))
+            End While
+            reader.Close()
+        Finally
+            connection.Dispose()
+        End Try
+        Return found.ToArray()
+    End Function
+
+    ''' <summary>
+    ''' An open Mono.Data.Sqlite connection to the file, late bound: the assembly is in the program's
+    ''' output folder, but this project does not reference it.
+    ''' </summary>
+    Private Shared Function Sqlite(ByVal file As String) As Object
+        Dim connection As Object = Activator.CreateInstance(Type.GetType("Mono.Data.Sqlite.SqliteConnection, Mono.Data.Sqlite", True), "Data Source=" & file)
+        connection.Open()
+        Return connection
+    End Function
+
+End Class
