@@ -137,7 +137,8 @@ Module ProgramRun
         mono_runtime_set_main_args(1, {OutputFolder & "/GaldeMex.exe"})
         Environment.CurrentDirectory = OutputFolder
         ' Mono's file dialogs open in the desktop folder, and say so when it is missing, as on a new machine.
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
+        Dim desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        If desktop <> "" Then Directory.CreateDirectory(desktop)
         WaitUntilNoOtherInstance()
     End Sub
 
