@@ -105,6 +105,27 @@ namespace Sizing.Tests
 			Assert.Throws<DataException>(() => new SizingStringFactory(IniUserInfo.Replace("quavavia.sizing.MSUserInfo", "System.IO.FileInfo"), "").loadUserInfo(1));
 			Assert.Throws<DataException>(() => new SizingStringFactory(IniUserInfo.Replace("quavavia.sizing.MSUserInfo", "quavavia.sizing.NoSuchInfo"), "").loadUserInfo(1));
 		}
+
+		[Fact]
+		public void InertiaData_GivesEachShapeOfTheCalculatorWithItsFigures()
+		{
+			// What the calculator stores for a field (StoreInertiaData): a steel shaft, 50 by 100 mm,
+			// m = 7850 π 0.025² 0.1 = 1.541 kg, J = ½ m r² = 0.0004817 kg-m²; and a steel tube, 50
+			// and 40 mm by 100 mm, m = 7850 π (0.025² - 0.02²) 0.1 = 0.5549 kg,
+			// J = ½ m (r1² + r2²) = 0.0002844 kg-m².
+			string shaft = "INC0=10@@@TYPE~2~~0~1~999~true< >DESCRIPTION~1~Shaft~1~1~1~true< >INERTIA~2~~0.0004817~1~11~true< >OUTER_DIA~2~~0.05~1~1~true< >LENGTH~2~~0.1~1~1~true< >MASS~2~~1.541~1~8~true< >MATERIAL_ID~2~~1~1~999~true< >DENSITY~2~~7850~1~23~true< >ENTRY_TYPE~2~~2~1~999~true< >EFFECT_ON_NET~2~1~1~1~999~true";
+			string tube = "INC1=11@@@TYPE~2~~1~1~999~true< >DESCRIPTION~1~Tube~1~1~1~true< >INERTIA~2~~0.0002844~1~11~true< >OUTER_DIA~2~~0.05~1~1~true< >INNER_DIA~2~~0.04~1~1~true< >LENGTH~2~~0.1~1~1~true< >MASS~2~~0.5549~1~8~true< >MATERIAL_ID~2~~1~1~999~true< >DENSITY~2~~7850~1~23~true< >ENTRY_TYPE~2~~2~1~999~true< >EFFECT_ON_NET~2~1~1~1~999~true";
+
+			InertiaOfField field = new SizingStringFactory("", "").loadInertiaOfFieldFromString(1, "2$$$" + shaft + "$@#!$@#!" + tube);
+
+			Assert.Equal(2, field.ComponentCount);
+			InertiaSolidCylinder solid = Assert.IsType<InertiaSolidCylinder>(field.getComponent(0));
+			Assert.Equal("Shaft", solid.getStringValue(InertiaComponent.DESCRIPTION));
+			Assert.Equal(new[] { 0.05f, 0.1f, 1.541f, 0.0004817f }, new[] { solid.getValue(InertiaSolidCylinder.OUTER_DIA), solid.getValue(InertiaSolidCylinder.LENGTH), solid.getValue(InertiaComponent.MASS), solid.getValue(InertiaComponent.INERTIA) });
+			InertiaHollowCylinder hollow = Assert.IsType<InertiaHollowCylinder>(field.getComponent(1));
+			Assert.Equal(new[] { 0.05f, 0.04f, 0.5549f, 0.0002844f }, new[] { hollow.getValue(InertiaHollowCylinder.OUTER_DIA), hollow.getValue(InertiaHollowCylinder.INNER_DIA), hollow.getValue(InertiaComponent.MASS), hollow.getValue(InertiaComponent.INERTIA) });
+			Assert.Throws<DataException>(() => new SizingStringFactory("", "").loadInertiaOfFieldFromString(1, ""));
+		}
 	}
 
 	public class MSLeadScrewTests
