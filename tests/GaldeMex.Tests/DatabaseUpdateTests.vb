@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Utilities > Update Database (gaps/vb.md J13, data-and-files.md U1–U6): on the home page a person
 ''' opens frmDBUpdater, names an .mse package and clicks Next; frmProgress checks the package's
@@ -84,7 +82,7 @@ Public Class DatabaseUpdateTests
                                             seen.Add("frmFinish: " & String.Join(" ", From label In {finish.lblComment, finish.lblComment3, finish.lblVersion, finish.lblError} Where label.Visible Select label.Text))
                                             finish.btFinish.PerformClick()
                                         ElseIf f.GetType().Name = "MessageBoxForm" Then
-                                            seen.Add("message: " & CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                            seen.Add("message: " & MessageText(f))
                                             f.Close()
                                         End If
                                     End Sub

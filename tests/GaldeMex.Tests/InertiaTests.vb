@@ -65,7 +65,7 @@ Public Class InertiaTests
                        Input("txtInertiaOutput").Value = "INERTIA_LEADSCREW~" & shaft
                        Follow("webcdbroker:StoreInertiaData()")
 
-                       Assert.Equal(shaft.Replace("%20", " "), General.SizingDataStore.GetSizingEntityValue("INERTIA_LEADSCREW"))
+                       Assert.Equal(shaft.Replace("%20", " "), Stored("INERTIA_LEADSCREW"))
                        WhileAnswering(AddressOf popup.Close)
                        Assert.True(My.Forms.MDIParent_Renamed.mnuInertiaCalc.Enabled)
                    End Sub)

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
 
@@ -25,6 +26,29 @@ Module PageDriver
     ''' <summary>Sets the page's webcdintfhandle input, as the page's script does before a link is followed.</summary>
     Public Sub SetPageData(ByVal value As String)
         Input("webcdintfhandle").Value = value
+    End Sub
+
+    ''' <summary>The url of the page frmMain's browser shows.</summary>
+    Public Function Url() As String
+        Return My.Forms.frmMain.WebBrowser1.Document.url
+    End Function
+
+    ''' <summary>The page string the sizing store holds under the name.</summary>
+    Public Function Stored(ByVal page As String) As String
+        Return General.SizingDataStore.GetSizingEntityValue(page)
+    End Function
+
+    ''' <summary>The text of a message box (Mono's MessageBoxForm), Nothing for another form.</summary>
+    Public Function MessageText(ByVal f As Form) As String
+        Return CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f))
+    End Function
+
+    ''' <summary>
+    ''' A click on a toolbar button as the mouse gives it, its dialogs answered (Mono's PerformClick
+    ''' raises the button's Click only, not the toolbar's ItemClicked).
+    ''' </summary>
+    Public Sub ClickTool(ByVal tool As ToolStripItem)
+        If tool.Enabled Then WhileAnswering(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tool.Owner, {New ToolStripItemClickedEventArgs(tool)}))
     End Sub
 
     ''' <summary>The named input of the page the browser shows.</summary>
@@ -69,9 +93,14 @@ Module PageDriver
 
     ''' <summary>Types a path into a file dialog's "File name:" box and clicks its Save or Open button.</summary>
     Public Sub ChooseFile(ByVal dialog As Form, ByVal path As String)
-        AllControls(dialog).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        FileNameBox(dialog).Text = path
         AllControls(dialog).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save" OrElse b.Text.Replace("&", "") = "Open").PerformClick()
     End Sub
+
+    ''' <summary>A file dialog's "File name:" box, which holds the name the program proposes.</summary>
+    Public Function FileNameBox(ByVal dialog As Form) As ComboBox
+        Return AllControls(dialog).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+    End Function
 
     Public Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))

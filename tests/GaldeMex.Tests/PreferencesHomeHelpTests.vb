@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 ''' <summary>
@@ -46,17 +45,9 @@ Public Class PreferencesHomeHelpTests
                    End Sub)
     End Sub
 
-    Private Shared Function Url() As String
-        Return My.Forms.frmMain.WebBrowser1.Document.url
-    End Function
-
     ''' <summary>The document url of a page of the program's folder, as the browser gives it.</summary>
     Private Shared Function PageUrl(ByVal page As String) As String
         Return "file://" & (OutputFolder & page).Replace("/", "\")
-    End Function
-
-    Private Shared Function Store(ByVal page As String) As String
-        Return General.SizingDataStore.GetSizingEntityValue(page)
     End Function
 
     ''' <summary>A parameter of a stored page string: its value and unit id.</summary>
@@ -70,17 +61,8 @@ Public Class PreferencesHomeHelpTests
         Return If(File.Exists(StandInLog), File.ReadAllText(StandInLog), "")
     End Function
 
-    Private Shared Function MessageText(ByVal box As Form) As String
-        Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box))
-    End Function
-
     Private Shared Sub Press(ByVal f As Form, ByVal button As String)
         f.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
-    End Sub
-
-    ''' <summary>A click on a toolbar button as the mouse gives it (Mono's PerformClick raises the button's Click only, not the toolbar's ItemClicked).</summary>
-    Private Shared Sub ClickTool(ByVal item As ToolStripItem)
-        If item.Enabled Then GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(item.Owner, {New ToolStripItemClickedEventArgs(item)})
     End Sub
 
     Private Shared Sub ToSystemSizingHome()
@@ -122,9 +104,9 @@ Public Class PreferencesHomeHelpTests
 
                          Follow("webcdbroker:ProjNew(LEADSCREW)")
                          Follow("webcdbroker:AxisOpen(Axis%201)")
-                         Assert.Equal(EnglishUnits, Store("UNITPAGE"))
-                         Assert.Equal(UserInfo, Store("USERINFOPAGE"))
-                         Assert.Contains(Margins & "APPLICATION_NAME=", Store("SYSTEMPAGE"))
+                         Assert.Equal(EnglishUnits, Stored("UNITPAGE"))
+                         Assert.Equal(UserInfo, Stored("USERINFOPAGE"))
+                         Assert.Contains(Margins & "APPLICATION_NAME=", Stored("SYSTEMPAGE"))
                      End Sub)
     End Sub
 
@@ -140,7 +122,7 @@ Public Class PreferencesHomeHelpTests
                          Follow("webcdbroker:UpdateAppUnitSystem()")
                          ' Back on the load page, which shows the same screw in inch and pound: 10 kg = 22.046 lb, 5 mm = 0.19685 in.
                          Assert.EndsWith("\SystemSizing\LOAD.HTM", Url(), StringComparison.OrdinalIgnoreCase)
-                         Dim load As String = Store("LOADPAGE")
+                         Dim load As String = Stored("LOADPAGE")
                          Assert.Equal(22.0462, Param(load, "CAR_MASS").Item1, 3)
                          Assert.Equal(4, Param(load, "CAR_MASS").Item2)
                          Assert.Equal(0.196850, Param(load, "PITCH").Item1, 5)
@@ -154,8 +136,8 @@ Public Class PreferencesHomeHelpTests
                          SetPageData(UserInfo)
                          Follow("webcdbroker:UpdateUserInfoSystem()")
                          Assert.EndsWith("\SystemSizing\LOAD.HTM", Url(), StringComparison.OrdinalIgnoreCase)
-                         Assert.Equal(UserInfo, Store("USERINFOPAGE"))
-                         Assert.Equal(EnglishUnits, Store("UNITPAGE"))
+                         Assert.Equal(UserInfo, Stored("USERINFOPAGE"))
+                         Assert.Equal(EnglishUnits, Stored("UNITPAGE"))
                          Assert.Equal(before, File.ReadAllText(Ini))
                      End Sub)
     End Sub
@@ -183,14 +165,14 @@ Public Class PreferencesHomeHelpTests
                          Follow("webcdbroker:AppPreferences()")
                          SetPageData(EnglishUnits)
                          Follow("webcdbroker:UpdateAppUnitSystem()")
-                         Dim system As String = Store("SYSTEMPAGE")
-                         Assert.NotEqual("#!!#", Store("LOADPAGE"))
+                         Dim system As String = Stored("SYSTEMPAGE")
+                         Assert.NotEqual("#!!#", Stored("LOADPAGE"))
                          ' The home button of the toolbar page: the store keeps only the system and unit pages.
                          Follow("webcdbroker:ResetToolBar()")
                          Assert.Equal(PageUrl("/Presentation/Home.htm"), Url())
-                         Assert.Equal("#!!#", Store("LOADPAGE"))
-                         Assert.Equal(system, Store("SYSTEMPAGE"))
-                         Assert.Equal(EnglishUnits, Store("UNITPAGE"))
+                         Assert.Equal("#!!#", Stored("LOADPAGE"))
+                         Assert.Equal(system, Stored("SYSTEMPAGE"))
+                         Assert.Equal(EnglishUnits, Stored("UNITPAGE"))
                          Assert.False(General.bInsideSystemSizing)
                          Assert.False(My.Forms.MDIParent_Renamed.mnuFileNew.Enabled)
                      End Sub, mru)
@@ -260,10 +242,8 @@ Public Class PreferencesHomeHelpTests
                              ToSystemSizingHome()
                              Dim offered As String = Nothing
                              Answer = Sub(f)
-                                          Dim name As ComboBox = f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso Not c.Text.Contains("*"))
-                                          offered = name.Text
-                                          name.Text = saved
-                                          Press(f, "Save")
+                                          offered = FileNameBox(f).Text
+                                          ChooseFile(f, saved)
                                       End Sub
                              Follow("webcdbroker:SaveRefInfoFile(" & manual.Replace(" ", "%20") & ")")
                              Assert.Equal("Drive Manual.pdf", offered)

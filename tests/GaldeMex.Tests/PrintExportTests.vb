@@ -17,7 +17,7 @@ Public Class PrintExportTests
     Shared Sub AnswerAsAPerson(ByVal f As Form)
         Dim buttons As Button() = f.Controls.OfType(Of Button).ToArray()
         Dim no As Button = buttons.FirstOrDefault(Function(b) b.Text = "No")
-        Dim name As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+        Dim name As ComboBox = FileNameBox(f)
         If no IsNot Nothing Then
             no.PerformClick()
         ElseIf name IsNot Nothing AndAlso f.Text.StartsWith("Save") Then

@@ -89,7 +89,7 @@ Public Class ProfileResultsTests
     End Sub
 
     Shared Function SystemPage() As String
-        Return General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")
+        Return Stored("SYSTEMPAGE")
     End Function
 
     ''' <summary>
@@ -131,7 +131,7 @@ Public Class ProfileResultsTests
                 Follow("webcdbroker:ExitAxis()")
                 Follow("webcdbroker:AxisOpen(Axis%201,PROFILE)")
 
-                Assert.EndsWith("\MultiSegmentMotion.htm", My.Forms.frmMain.WebBrowser1.Document.url)
+                Assert.EndsWith("\MultiSegmentMotion.htm", Url())
                 Dim shown As String() = Lines(Page("MultiSegmentMotion.htm"), "vIndexUIData[")
                 Assert.Contains("vIndexUIData[Distance] = 0.135;", shown)
                 Assert.Contains("vIndexUIData[Time] = 0.4;", shown)
@@ -294,7 +294,7 @@ Public Class ProfileResultsTests
                 SetPageData(IndexMove)
                 Follow("webcdbroker:checkStatus(2)")
 
-                Assert.EndsWith("\RESULTS.HTM", My.Forms.frmMain.WebBrowser1.Document.url)
+                Assert.EndsWith("\RESULTS.HTM", Url())
                 Assert.Contains("No motor and drive combination meets the requirements", Page("Results.htm"))
                 Assert.Contains("v_InvalidDataHint = 'NODATA';", Lines(Page("Results.htm"), "v_InvalidDataHint"))
                 Assert.Empty(Rows())
@@ -360,7 +360,7 @@ Public Class ProfileResultsTests
                 Follow("webcdbroker:ShowResultsFor(3)")
                 Follow("webcdbroker:ExitAxis()")
 
-                Assert.EndsWith("\MultiAxisPage.htm", My.Forms.frmMain.WebBrowser1.Document.url)
+                Assert.EndsWith("\MultiAxisPage.htm", Url())
                 Dim xml As New Xml.XmlDocument()
                 xml.Load(OutputFolder & "/Presentation/SystemSizing/JS/PowerSizing.xml")
                 Dim axis As Xml.XmlNode = xml.SelectSingleNode("/POWERSIZING/AXIS[AXISNAME='Axis 1']")

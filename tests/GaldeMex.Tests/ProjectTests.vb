@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
 Imports System.Threading
 
@@ -29,7 +27,6 @@ Public Class ProjectTests
     ' answers they give in turn: a button's text, a file name, an axis name.
     ReadOnly asked As New List(Of String)
     ReadOnly replies As New Queue(Of String)
-    Dim clicking As Boolean
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For i As Integer = 0 To Written.Length - 1
@@ -39,11 +36,8 @@ Public Class ProjectTests
     End Sub
 
     Sub Reply(ByVal f As Form)
-        ' Only the dialog on top is answered; one that waits on another (frmGetAxisName behind its
-        ' message box) comes back when that one is closed.
-        If clicking OrElse f IsNot Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Visible AndAlso o.Modal) Then Return
-        Dim message As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        asked.Add(If(message Is Nothing, f.Text, CStr(message.GetValue(f)).Trim()))
+        Dim message As String = MessageText(f)
+        asked.Add(If(message Is Nothing, f.Text, message.Trim()))
         If replies.Count = 0 Then
             f.Close()
             Return
@@ -54,22 +48,11 @@ Public Class ProjectTests
             CType(f, frmGetAxisName).TextBox1.Text = reply
             button = CType(f, frmGetAxisName).Button1
         ElseIf button Is Nothing Then
-            ' A file dialog: the file name is typed into the box beside "File name:".
-            Dim fileName As Label = f.Controls.OfType(Of Label).First(Function(l) l.Text = "File name:")
-            f.Controls.OfType(Of ComboBox).OrderBy(Function(c) Math.Abs(c.Top - fileName.Top)).First().Text = reply
-            button = f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open")
+            ChooseFile(f, reply)
+            Return
         End If
-        ' The click may show a dialog of its own, which the next turn answers.
-        clicking = True
-        f.BeginInvoke(Sub()
-                          clicking = False
-                          button.PerformClick()
-                      End Sub)
-    End Sub
-
-    ''' <summary>Clicks a toolbar button: the toolbar raises ItemClicked, as for a mouse click.</summary>
-    Shared Sub ClickTool(ByVal tool As ToolStripItem)
-        WhileAnswering(Sub() GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tool.Owner, {New ToolStripItemClickedEventArgs(tool)}))
+        ' A dialog that the click shows in turn is answered by WhileAnswering.
+        button.PerformClick()
     End Sub
 
     ''' <summary>Runs a job on the started program, then stops the program, leaving no project open.</summary>
@@ -140,10 +123,6 @@ Public Class ProjectTests
         Return String.Join(",", objProjectHandler.strAxisNamesArr.ToArray().Where(Function(a) File.Exists(Path.GetTempPath() & a & ".msz")))
     End Function
 
-    Shared Function Store(ByVal page As String) As String
-        Return SizingDataStore.GetSizingEntityValue(page)
-    End Function
-
     ''' <summary>The recent-file items of the File menu that are shown: text and path.</summary>
     Shared Function Recent() As String
         Return String.Join(",", {Main()._mnuFileList_0, Main()._mnuFileList_1, Main()._mnuFileList_2}.Where(Function(m) m.Available).Select(Function(m) m.Text & "=" & CStr(m.Tag)))
@@ -209,12 +188,12 @@ Public Class ProjectTests
                     Follow("webcdbroker:AxisOpen(Axis%203" & page(0) & ")")
                     Assert.Equal(page(1), Shown())
                     Assert.Contains("Untitled Project - Axis 3", File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/" & page(1)))
-                    SetPageData(Store(page(2)))
+                    SetPageData(Stored(page(2)))
                     Follow("webcdbroker:ExitAxis()")
                     Assert.Equal("MultiAxisPage.htm", Shown())
                 Next
                 Follow("webcdbroker:AxisOpen(Axis%203)")
-                SetPageData(WithBrake(Store("SYSTEMPAGE")).Replace("LOAD_TYPE=1~LEADSCREW", "LOAD_TYPE=1~RACKPINION"))
+                SetPageData(WithBrake(Stored("SYSTEMPAGE")).Replace("LOAD_TYPE=1~LEADSCREW", "LOAD_TYPE=1~RACKPINION"))
                 Follow("webcdbroker:ExitAxis()")
                 Assert.Contains("WITH_BRAKE=1~Yes", File.ReadAllText(Path.GetTempPath() & "Axis 3.msz"))
                 Assert.Contains("APPLICATION_NAME=1~Axis 3~", File.ReadAllText(Path.GetTempPath() & "Axis 3.msz"))
@@ -326,7 +305,7 @@ Public Class ProjectTests
                 Start()
                 Follow("webcdbroker:ProjNew(LEADSCREW)")
                 Follow("webcdbroker:AxisOpen(Axis%201)")
-                SetPageData(WithBrake(Store("SYSTEMPAGE")))
+                SetPageData(WithBrake(Stored("SYSTEMPAGE")))
                 Follow("/Presentation/SystemSizing/Load.htm")
                 SetPageData(LeadScrewLoad)
                 Follow("webcdbroker:ExitAxis()")
@@ -336,10 +315,10 @@ Public Class ProjectTests
 
                 Follow("webcdbroker:AxisOpen(Axis%201)")
                 Dim systemPage As String = File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/System.htm")
-                SetPageData(Store("SYSTEMPAGE"))
+                SetPageData(Stored("SYSTEMPAGE"))
                 Follow("/Presentation/SystemSizing/Load.htm")
                 Dim loadPage As String = File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Load.htm")
-                SetPageData(Store("LOADPAGE"))
+                SetPageData(Stored("LOADPAGE"))
                 Follow("webcdbroker:ExitAxis()")
                 Follow("webcdbroker:ExitProj()")
                 Assert.Equal({"Save As"}, asked)
@@ -354,11 +333,11 @@ Public Class ProjectTests
                 Assert.Equal("Two Axes: Axis 1 block LEADSCREW,Axis 2 none CONVEYOR / Axis 1,Axis 2", Listed())
                 Follow("webcdbroker:AxisOpen(Axis%201)")
                 Assert.Equal(systemPage, File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/System.htm"))
-                Assert.Contains("WITH_BRAKE=1~Yes", Store("SYSTEMPAGE"))
-                SetPageData(Store("SYSTEMPAGE"))
+                Assert.Contains("WITH_BRAKE=1~Yes", Stored("SYSTEMPAGE"))
+                SetPageData(Stored("SYSTEMPAGE"))
                 Follow("/Presentation/SystemSizing/Load.htm")
                 Assert.Equal(loadPage, File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Load.htm"))
-                Assert.Contains("PITCH=2~~5~2~26~true", Store("LOADPAGE"))
+                Assert.Contains("PITCH=2~~5~2~26~true", Stored("LOADPAGE"))
             End Sub)
     End Sub
 
@@ -374,7 +353,7 @@ Public Class ProjectTests
                 replies.Enqueue(folder & "Given.mpj")
                 Follow("webcdbroker:ProjSave()")
                 Follow("webcdbroker:AxisOpen(Axis%201)")
-                SetPageData(WithBrake(Store("SYSTEMPAGE")))
+                SetPageData(WithBrake(Stored("SYSTEMPAGE")))
                 replies.Enqueue(folder & "Old Conveyor")
                 Follow("webcdbroker:CallFileSaveAs()")
                 Assert.True(File.Exists(folder & "Old Conveyor.msz"))
@@ -398,7 +377,7 @@ Public Class ProjectTests
                 Assert.Equal(strReleaseID & " - Old Conveyor", Main().Text)
                 Assert.Equal("Old Conveyor: Axis 1 block CONVEYOR / Axis 1", Listed())
                 Follow("webcdbroker:AxisOpen(Axis%201)")
-                Assert.Contains("WITH_BRAKE=1~Yes", Store("SYSTEMPAGE"))
+                Assert.Contains("WITH_BRAKE=1~Yes", Stored("SYSTEMPAGE"))
             End Sub)
     End Sub
 
@@ -440,7 +419,7 @@ Public Class ProjectTests
                 ClickTool(Main().toolSave)
                 Dim saved As String = File.ReadAllText(folder & "Closing.mpj")
                 Follow("webcdbroker:AxisOpen(Axis%201)")
-                SetPageData(WithBrake(Store("SYSTEMPAGE")))
+                SetPageData(WithBrake(Stored("SYSTEMPAGE")))
                 replies.Enqueue("No")
                 Follow("webcdbroker:ExitProj()")
                 Assert.Equal({"Save As", SaveQuestion}, asked)

@@ -29,10 +29,6 @@ Public Class QuickSearchTests
         Return File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/JS/" & name)
     End Function
 
-    Private Shared Function PageUrl() As String
-        Return My.Forms.frmMain.WebBrowser1.Document.url
-    End Function
-
     ''' <summary>The list's rows: motor, drive, voltage, peak and continuous torque (N-m), speed (rad/s), status.</summary>
     Private Shared Function Rows() As List(Of String)
         Return Regex.Matches(Js("QSListData.js"), "arrSolutions\[\d+\] = new Array\(\d+, '([^']*)', '([^']*)', '([^']*)', ([^,]*), ([^,]*), ([^,]*), (\d)\);").Cast(Of Match) _
@@ -55,7 +51,7 @@ Public Class QuickSearchTests
         RunProgram(Sub()
                        OpenQuickSearch()
 
-                       Assert.EndsWith("\Presentation\SystemSizing\QuickSearch.htm", PageUrl())
+                       Assert.EndsWith("\Presentation\SystemSizing\QuickSearch.htm", Url())
                        Assert.True(General.bInsideQuickSearch)
                        Dim script As String = Js("QuickSearchPage.js")
                        Assert.Contains("new Option('Centurion DSA/DSM Family of Servo Drives', '1', false, false)", script)
@@ -80,7 +76,7 @@ Public Class QuickSearchTests
                        OpenQuickSearch()
                        Search(PeakAt3000)
 
-                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionList.htm", PageUrl())
+                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionList.htm", Url())
                        Assert.Contains("var totalSoln = '2';", Js("QSListData.js"))
                        Assert.Equal({"AKM-M1 DSA-06 230 3.64 1.2 628.3 1", "AKM-M1 MMC-SD-2.4-230 115/230 3.276 1.2 628.3 1"}, Rows())
                    End Sub)
@@ -95,7 +91,7 @@ Public Class QuickSearchTests
                        File.Delete(graph)
                        Follow("webcdbroker:ShowQSResultsFor(1)")
 
-                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionDetail.htm", PageUrl())
+                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionDetail.htm", Url())
                        Dim data As String = Js("QSSolutionData.js")
                        Assert.Contains("var vMotor = 'AKM-M1';", data)
                        Assert.Contains("var vAmplifier = 'MMC-SD-2.4-230';", data)
@@ -112,7 +108,7 @@ Public Class QuickSearchTests
                        Search(PeakAt3000)
                        Follow("webcdbroker:SortQSResultsUsing(4,0)")
 
-                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionList.htm", PageUrl())
+                       Assert.EndsWith("\Presentation\SystemSizing\QSSolutionList.htm", Url())
                        Assert.Equal({"AKM-M1 MMC-SD-2.4-230 115/230 3.276 1.2 628.3 1", "AKM-M1 DSA-06 230 3.64 1.2 628.3 1"}, Rows())
                        Assert.Contains("v_SortByField = 4;", Js("QSCriteria.js"))
                    End Sub)
@@ -174,7 +170,7 @@ Public Class QuickSearchTests
                        Search(PeakAt3000)
                        Follow("webcdbroker:ExitQuickSearch()")
 
-                       Assert.EndsWith("\Presentation\SystemSizing\Home.htm", PageUrl())
+                       Assert.EndsWith("\Presentation\SystemSizing\Home.htm", Url())
                        Assert.False(General.bInsideQuickSearch)
                    End Sub)
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 ''' <summary>
@@ -55,7 +54,7 @@ Public Class SystemLoadTests
     Shared Reply As String
 
     Shared Sub AnswerAsAPerson(ByVal f As Form)
-        Dim text As String = CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f))
+        Dim text As String = MessageText(f)
         Dim button As String = Reply
         If text Is Nothing Then
             Messages.Add(f.GetType().Name & ": " & f.Text)
@@ -91,16 +90,8 @@ Public Class SystemLoadTests
         Follow(If(target.StartsWith("webcdbroker:"), target, "/Presentation/SystemSizing/" & target))
     End Sub
 
-    Shared Function Stored(ByVal page As String) As String
-        Return General.SizingDataStore.GetSizingEntityValue(page)
-    End Function
-
     Shared Function Shown(ByVal page As String) As String
         Return File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/" & page)
-    End Function
-
-    Shared Function Url() As String
-        Return My.Forms.frmMain.WebBrowser1.Document.url
     End Function
 
     ''' <summary>The named parameter of a page string: type~text~value~unit~entity~entered.</summary>
