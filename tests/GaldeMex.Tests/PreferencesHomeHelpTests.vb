@@ -204,26 +204,14 @@ Public Class PreferencesHomeHelpTests
 
     <Fact>
     Public Sub HelpOpensTheTopicOfThePageShown()
-        Dim chm As String = OutputFolder & "/Help/MotionSolution.chm"
         FromTheStart(Sub()
                          Environment.SetEnvironmentVariable("STANDIN_LOG", StandInLog)
                          ToSystemSizingHome()
-                         Dim help As ToolStripItem = My.Forms.MDIParent_Renamed.Toolbar1.Items(4)
-                         ' No help file installed: nothing is opened.
-                         ClickTool(help)
-                         Assert.Equal("", HandedOver())
-
-                         Directory.CreateDirectory(Path.GetDirectoryName(chm))
-                         File.WriteAllText(chm, "")
-                         Try
-                             ClickTool(help)
-                             ToLoadPageOfANewProject()
-                             Follow("webcdbroker:AppHelp()")
-                             ' 15 is HH_HELP_CONTEXT; 1 is the home page, 12 the lead screw load.
-                             Assert.Equal({"HtmlHelpA " & OutputFolder & "\Help\MotionSolution.chm 15 1", "HtmlHelpA " & OutputFolder & "\Help\MotionSolution.chm 15 12"}, HandedOver().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
-                         Finally
-                             Directory.Delete(Path.GetDirectoryName(chm), True)
-                         End Try
+                         ClickTool(My.Forms.MDIParent_Renamed.Toolbar1.Items(4))
+                         ToLoadPageOfANewProject()
+                         Follow("webcdbroker:AppHelp()")
+                         ' The help file ships with the program. 15 is HH_HELP_CONTEXT; 1 is the home page, 12 the lead screw load.
+                         Assert.Equal({"HtmlHelpA " & OutputFolder & "\Help\MotionSolution.chm 15 1", "HtmlHelpA " & OutputFolder & "\Help\MotionSolution.chm 15 12"}, HandedOver().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
                      End Sub)
     End Sub
 
