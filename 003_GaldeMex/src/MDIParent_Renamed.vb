@@ -1284,7 +1284,7 @@ Select Case strPageType
     'UPGRADE_WARNING: Event MDIParent_Renamed.Unload has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="2BF5AE5A-B024-4BE7-A307-3DC3D9D8F5AF"'
 
     Public Sub mnuFileExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileExit.Click
-        doProjExit()
+        Me.Close()
     End Sub
 
     Public Function fileCompare() As Boolean

@@ -407,9 +407,9 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J9: closing the project (from an axis page) and File > Exit offer to save the changes, then
-    ' drop the temp files and go home; closing the window asks too, and Cancel keeps it open.
-    ' (Yes or No there ends the process, which would end the test host.)
+    ' J9: closing the project (from an axis page) offers to save the changes, then drops the temp
+    ' files and goes home; File > Exit asks as the close box does, and Cancel keeps the program
+    ' and the project. (Yes or No there ends the process, which would end the test host.)
     <Fact>
     Public Sub CloseAndExit_OfferToSave_AndDropTheTempFiles()
         Run(Sub()
@@ -431,7 +431,7 @@ Public Class ProjectTests
                 Follow("webcdbroker:ProjOpen(" & (folder & "Closing.mpj").Replace(" ", "%20") & ")")
                 Follow("webcdbroker:AxisNew(CONVEYOR)")
                 replies.Enqueue("Yes")
-                WhileAnswering(Sub() Main().mnuFileExit.PerformClick())
+                Follow("webcdbroker:ExitProj()")
                 Assert.Equal({"Save As", SaveQuestion, SaveQuestion}, asked)
                 Assert.StartsWith("MULTIAXIS*********************NUMBEROFAXIS=2", File.ReadAllText(folder & "Closing.mpj"))
                 Assert.False(File.Exists(Path.GetTempPath() & "Axis 2.msz"))
@@ -440,9 +440,13 @@ Public Class ProjectTests
                 Follow("webcdbroker:ProjOpen(" & (folder & "Closing.mpj").Replace(" ", "%20") & ")")
                 Follow("webcdbroker:AxisNew(CONVEYOR)")
                 replies.Enqueue("Cancel")
-                WhileAnswering(Sub() Main().Close())
+                Dim closeCancelled As Boolean? = Nothing
+                AddHandler Main().FormClosing, Sub(sender, e) closeCancelled = e.Cancel
+                WhileAnswering(Sub() Main().mnuFileExit.PerformClick())
+                Assert.True(closeCancelled)
                 Assert.Equal(SaveQuestion, asked.Last())
                 Assert.True(Main().Visible)
+                Assert.Equal(strReleaseID & " - Closing", Main().Text)
                 Assert.Equal("Axis 1,Axis 2,Axis 3", TempAxes())
             End Sub)
     End Sub
