@@ -40,7 +40,13 @@ Public Class UpdateDbclass
     Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
 
     Sub Main()
+        ' Mono enables the forms that a modal dialog disabled only when the dialog closes; the
+        ' updater and frmProgress hide instead, which left the updater and the open forms disabled.
+        frmDBUpdater.Enabled = True
         frmDBUpdater.ShowDialog()
+        For Each openForm As Form In Application.OpenForms
+            openForm.Enabled = True
+        Next
     End Sub
 
     Sub setupApplication()

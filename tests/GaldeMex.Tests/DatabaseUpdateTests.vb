@@ -19,18 +19,19 @@ Public Class DatabaseUpdateTests
     End Sub
 
     <Fact>
-    Public Sub NewerPackageReplacesItsTablesAndRecordsItsVersion()
-        Dim seen As List(Of String) = UpdateFrom("2.2",
+    Public Sub NewerPackagesReplaceTheirTablesAndRecordTheirVersion_OneAfterTheOther()
+        Dim seen As List(Of String) = UpdateFrom({"2.2", "2.3"},
             Sub()
-                Assert.Equal({"5|2.2"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
+                Assert.Equal({"5|2.3"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
                 Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
-                Assert.Contains("DBVersion=5.2.2", File.ReadAllText(Ini))
-                Assert.Contains("<DATABASEVERSION>5.2.2</DATABASEVERSION>", File.ReadAllText(Settings))
+                Assert.Contains("DBVersion=5.2.3", File.ReadAllText(Ini))
+                Assert.Contains("<DATABASEVERSION>5.2.3</DATABASEVERSION>", File.ReadAllText(Settings))
                 ' Tables the package does not list keep their rows.
                 Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily"))
             End Sub)
 
-        Assert.Equal({"frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.2"}, seen)
+        Assert.Equal({"frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.2",
+                      "frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.3"}, seen)
     End Sub
 
     <Fact>
@@ -38,7 +39,7 @@ Public Class DatabaseUpdateTests
         Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
         Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
         Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
-        Dim seen As List(Of String) = UpdateFrom("1.9",
+        Dim seen As List(Of String) = UpdateFrom({"1.9"},
             Sub()
                 Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
                 Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
@@ -50,18 +51,17 @@ Public Class DatabaseUpdateTests
     End Sub
 
     ''' <summary>
-    ''' From the program's start: Home.htm, Utilities > Update Database, the package named in
-    ''' frmDBUpdater, Next, and each form or message answered as a person would. check runs before the
-    ''' database, INI and settings are put back. Returns what the person saw.
+    ''' From the program's start: Home.htm, then for each package in turn Utilities > Update Database,
+    ''' the package named in frmDBUpdater, Next, and each form or message answered as a person would.
+    ''' check runs before the database, INI and settings are put back. Returns what the person saw.
     ''' </summary>
-    Private Shared Function UpdateFrom(ByVal minorVersion As String, ByVal check As Action) As List(Of String)
+    Private Shared Function UpdateFrom(ByVal minorVersions As String(), ByVal check As Action) As List(Of String)
         Dim seen As New List(Of String)
         Dim package As String = Path.Combine(Path.GetTempPath(), "DatabaseUpdateTests.mse")
         Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
         Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
         Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
         Dim answering As Action(Of Form) = Answer
-        WritePackage(package, minorVersion)
         OnUiThread(Sub()
                        Try
                            StartProgram(Sub(f) Answer(f))
@@ -69,7 +69,7 @@ Public Class DatabaseUpdateTests
                            Dim menu As ToolStripMenuItem = My.Forms.MDIParent_Renamed.mnuUpdateDb
                            Assert.True(menu.Enabled)
 
-                           Dim nextClicked As Boolean = False
+                           Dim nextClicked As Boolean
                            Answer = Sub(f)
                                         If TypeOf f Is frmDBUpdater AndAlso Not nextClicked Then
                                             nextClicked = True
@@ -86,7 +86,13 @@ Public Class DatabaseUpdateTests
                                             f.Close()
                                         End If
                                     End Sub
-                           WhileAnswering(AddressOf menu.PerformClick)
+                           For Each minorVersion As String In minorVersions
+                               WritePackage(package, minorVersion)
+                               nextClicked = False
+                               WhileAnswering(AddressOf menu.PerformClick)
+                               ' The window takes the person's clicks again.
+                               Assert.True(My.Forms.MDIParent_Renamed.Enabled)
+                           Next
 
                            check()
                        Finally
