@@ -381,7 +381,8 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J8: a project file is deleted only after confirmation, and leaves the recent files.
+    ' J8: a project file is deleted only after confirmation, and leaves the recent files; J5: the
+    ' home page's "Open project" link then asks for the project to open.
     <Fact>
     Public Sub DeleteProject_AfterConfirmation_LeavesTheRecentFiles()
         Run(Sub()
@@ -390,6 +391,7 @@ Public Class ProjectTests
                 replies.Enqueue(folder & "To Delete")
                 Follow("webcdbroker:ProjSave()")
                 Follow("webcdbroker:ExitProj()")
+                File.Copy(folder & "To Delete.mpj", folder & "Kept.mpj")
                 Dim link As String = "webcdbroker:ProjDelete(" & (folder & "To Delete.mpj").Replace(" ", "%20") & ")"
 
                 replies.Enqueue("No")
@@ -404,6 +406,12 @@ Public Class ProjectTests
                 Assert.DoesNotContain("To Delete", MruNames())
                 Assert.DoesNotContain("To Delete", Recent())
                 Assert.Equal("HOME.htm", Shown())
+
+                replies.Enqueue(folder & "Kept.mpj")
+                Follow(Regex.Match(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Home.htm"), "href=""([^""]*)"">Open project").Groups(1).Value)
+                Assert.Equal("Open", asked.Last())
+                Assert.Equal(strReleaseID & " - Kept", Main().Text)
+                Assert.Equal("MultiAxisPage.htm", Shown())
             End Sub)
     End Sub
 
