@@ -87,6 +87,7 @@ Public Class UpdateDbclass
             objFileSystem.CopyFile(objDBVar.DownloadMSEPath, objDBVar.ExportMSEPath)
             objFileSystem.DeleteFile(objDBVar.DownloadMSEPath, True)
             processFile = CreateAndInsertIntoTable()
+            If processFile = False Then Return False
         Else
             objFileSystem.DeleteFile(objDBVar.DownloadMSEPath, True)
             Return False

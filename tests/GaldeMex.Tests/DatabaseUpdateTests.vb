@@ -9,6 +9,8 @@ Public Class DatabaseUpdateTests
     Private Shared ReadOnly Database As String = OutputFolder & "/Data/NordaZa.mdb"
     Private Shared ReadOnly Ini As String = OutputFolder & "/SystemSizing.ini"
     Private Shared ReadOnly Settings As String = OutputFolder & "/Setting/MSSettingsDetail.xml"
+    Private Const FeedbackSheet As String = "create table [PL_Feedback_Type$] (EncoderID text, FeedbackName text, [END] text)"
+    Private Shared ReadOnly FeedbackRows As String() = {"1", "Resolver", "", "2", "Sine Encoder", "", "3", "Incremental Encoder", "", "4", " Absolute Encoder ", ""}
 
     ' The OleDb stand-in writes the database from Data/NordaZa.sql when it is first opened; these
     ' tests read it before the program starts.
@@ -20,7 +22,7 @@ Public Class DatabaseUpdateTests
 
     <Fact>
     Public Sub NewerPackagesReplaceTheirTablesAndRecordTheirVersion_OneAfterTheOther()
-        Dim seen As List(Of String) = UpdateFrom({"2.2", "2.3"},
+        Dim seen As List(Of String) = UpdateFrom({"2.2", "2.3"}, FeedbackSheet, FeedbackRows,
             Sub()
                 Assert.Equal({"5|2.3"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
                 Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
@@ -39,7 +41,7 @@ Public Class DatabaseUpdateTests
         Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
         Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
         Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
-        Dim seen As List(Of String) = UpdateFrom({"1.9"},
+        Dim seen As List(Of String) = UpdateFrom({"1.9"}, FeedbackSheet, FeedbackRows,
             Sub()
                 Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
                 Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
@@ -50,12 +52,31 @@ Public Class DatabaseUpdateTests
                       "frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database."}, seen)
     End Sub
 
+    <Fact>
+    Public Sub PackageThatFailsPartWayLeavesTheDatabaseAndItsVersion()
+        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
+        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
+        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
+        ' Pl_MotorFamily has no column MotorFamilyName; the package's Version rows come first.
+        Dim seen As List(Of String) = UpdateFrom({"4.0"}, "create table [Pl_MotorFamily$] (MotorFamilyID text, MotorFamilyName text)", {"1", "AKM"},
+            Sub()
+                Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
+                Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily"))
+                Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
+                Assert.Equal(settings, File.ReadAllText(DatabaseUpdateTests.Settings))
+            End Sub)
+
+        Assert.Equal(2, seen.Count)
+        Assert.StartsWith("message: Error while updating Table: Pl_MotorFamily and Field: MotorFamilyName. Record Number: 1.", seen(0))
+        Assert.Equal("frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database.", seen(1))
+    End Sub
+
     ''' <summary>
     ''' From the program's start: Home.htm, then for each package in turn Utilities > Update Database,
     ''' the package named in frmDBUpdater, Next, and each form or message answered as a person would.
     ''' check runs before the database, INI and settings are put back. Returns what the person saw.
     ''' </summary>
-    Private Shared Function UpdateFrom(ByVal minorVersions As String(), ByVal check As Action) As List(Of String)
+    Private Shared Function UpdateFrom(ByVal minorVersions As String(), ByVal tableSheet As String, ByVal tableRows As String(), ByVal check As Action) As List(Of String)
         Dim seen As New List(Of String)
         Dim package As String = Path.Combine(Path.GetTempPath(), "DatabaseUpdateTests.mse")
         Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
@@ -87,7 +108,7 @@ Public Class DatabaseUpdateTests
                                         End If
                                     End Sub
                            For Each minorVersion As String In minorVersions
-                               WritePackage(package, minorVersion)
+                               WritePackage(package, minorVersion, tableSheet, tableRows)
                                nextClicked = False
                                WhileAnswering(AddressOf menu.PerformClick)
                                ' The window takes the person's clicks again.
@@ -113,17 +134,16 @@ Public Class DatabaseUpdateTests
 
     ''' <summary>
     ''' An update package of version 5.minorVersion: the VERSION sheet, the Tables sheet listing the
-    ''' tables Version (whose rows are the VERSION sheet's: sheet names ignore case) and
-    ''' PL_Feedback_Type, and PL_Feedback_Type's sheet, whose last column END is not copied.
+    ''' tables Version (whose rows are the VERSION sheet's: sheet names ignore case) and the table
+    ''' of the sheet created by tableSheet, and that sheet with its rows (a last column END is not copied).
     ''' </summary>
-    Private Shared Sub WritePackage(ByVal file As String, ByVal minorVersion As String)
+    Private Shared Sub WritePackage(ByVal file As String, ByVal minorVersion As String, ByVal tableSheet As String, ByVal tableRows As String())
         IO.File.Delete(file)
         Dim connection As Object = Sqlite(file)
         Try
             Sheet(connection, "create table [VERSION$] (MAJORVERSION text, MINORVERSION text)", "5", minorVersion)
-            Sheet(connection, "create table [Tables$] (TableName text)", "Version", "PL_Feedback_Type")
-            Sheet(connection, "create table [PL_Feedback_Type$] (EncoderID text, FeedbackName text, [END] text)",
-                  "1", "Resolver", "", "2", "Sine Encoder", "", "3", "Incremental Encoder", "", "4", " Absolute Encoder ", "")
+            Sheet(connection, "create table [Tables$] (TableName text)", "Version", tableSheet.Split(" "c)(2).Trim("["c, "$"c, "]"c))
+            Sheet(connection, tableSheet, tableRows)
         Finally
             connection.Dispose()
         End Try
