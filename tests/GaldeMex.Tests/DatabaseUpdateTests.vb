@@ -38,15 +38,7 @@ Public Class DatabaseUpdateTests
 
     <Fact>
     Public Sub PackageOfLowerVersionIsRefusedAndChangesNothing()
-        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
-        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
-        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
-        Dim seen As List(Of String) = UpdateFrom({"1.9"}, FeedbackSheet, FeedbackRows,
-            Sub()
-                Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
-                Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
-                Assert.Equal(settings, File.ReadAllText(DatabaseUpdateTests.Settings))
-            End Sub)
+        Dim seen As List(Of String) = UpdateChangingNothing("1.9", FeedbackSheet, FeedbackRows)
 
         Assert.Equal({"message: You already have a version higher than the version of the update file. The update cannot be installed.",
                       "frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database."}, seen)
@@ -54,22 +46,31 @@ Public Class DatabaseUpdateTests
 
     <Fact>
     Public Sub PackageThatFailsPartWayLeavesTheDatabaseAndItsVersion()
-        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
-        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
-        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
         ' Pl_MotorFamily has no column MotorFamilyName; the package's Version rows come first.
-        Dim seen As List(Of String) = UpdateFrom({"4.0"}, "create table [Pl_MotorFamily$] (MotorFamilyID text, MotorFamilyName text)", {"1", "AKM"},
-            Sub()
-                Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
-                Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily"))
-                Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
-                Assert.Equal(settings, File.ReadAllText(DatabaseUpdateTests.Settings))
-            End Sub)
+        Dim seen As List(Of String) = UpdateChangingNothing("4.0", "create table [Pl_MotorFamily$] (MotorFamilyID text, MotorFamilyName text)", {"1", "AKM"},
+            Sub() Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily")))
 
         Assert.Equal(2, seen.Count)
         Assert.StartsWith("message: Error while updating Table: Pl_MotorFamily and Field: MotorFamilyName. Record Number: 1.", seen(0))
         Assert.Equal("frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database.", seen(1))
     End Sub
+
+    ''' <summary>
+    ''' UpdateFrom with one package, checking, besides check, that the database, INI and settings
+    ''' are as they were before it.
+    ''' </summary>
+    Private Shared Function UpdateChangingNothing(ByVal minorVersion As String, ByVal tableSheet As String, ByVal tableRows As String(), Optional ByVal check As Action = Nothing) As List(Of String)
+        Dim database As Byte() = File.ReadAllBytes(DatabaseUpdateTests.Database)
+        Dim ini As String = File.ReadAllText(DatabaseUpdateTests.Ini)
+        Dim settings As String = File.ReadAllText(DatabaseUpdateTests.Settings)
+        Return UpdateFrom({minorVersion}, tableSheet, tableRows,
+            Sub()
+                Assert.Equal(database, File.ReadAllBytes(DatabaseUpdateTests.Database))
+                Assert.Equal(ini, File.ReadAllText(DatabaseUpdateTests.Ini))
+                Assert.Equal(settings, File.ReadAllText(DatabaseUpdateTests.Settings))
+                If check IsNot Nothing Then check()
+            End Sub)
+    End Function
 
     ''' <summary>
     ''' From the program's start: Home.htm, then for each package in turn Utilities > Update Database,
