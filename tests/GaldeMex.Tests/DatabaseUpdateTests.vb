@@ -22,7 +22,8 @@ Public Class DatabaseUpdateTests
 
     <Fact>
     Public Sub NewerPackagesReplaceTheirTablesAndRecordTheirVersion_OneAfterTheOther()
-        Dim seen As List(Of String) = UpdateFrom({"2.2", "2.3"}, FeedbackSheet, FeedbackRows,
+        ' A package refused for its version comes first: its notice must not stay for the good ones.
+        Dim seen As List(Of String) = UpdateFrom({"1.9", "2.2", "2.3"}, FeedbackSheet, FeedbackRows,
             Sub()
                 Assert.Equal({"5|2.3"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
                 Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
@@ -32,7 +33,9 @@ Public Class DatabaseUpdateTests
                 Assert.Equal({"7"}, Rows("select count(*) from Pl_MotorFamily"))
             End Sub)
 
-        Assert.Equal({"frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.2",
+        Assert.Equal({"message: You already have a version higher than the version of the update file. The update cannot be installed.",
+                      "frmFinish: NordaZa - System Sizing could not be updated. The database update did not complete, so the program keeps its previous database.",
+                      "frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.2",
                       "frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.3"}, seen)
     End Sub
 
