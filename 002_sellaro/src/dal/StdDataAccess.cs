@@ -56,7 +56,7 @@ namespace sellaro.dal
 		{
 			// Any state other than Closed, including Connecting or Broken, is reported as
 			// connected.
-			return (connection.State == ConnectionState.Closed) ? false : true;
+			return (connection == null || connection.State == ConnectionState.Closed) ? false : true;
 		}
 
 		/// <summary>
