@@ -38,7 +38,7 @@ namespace sellaro.graph
 		//Boolean to determine if its a merged graph
         private bool m_bMerge = false;
 		//Zero axis value
-        private static double m_dZeroAxisValue = 0;
+        private double m_dZeroAxisValue = 0;
         //Space between 2 X grids
         private int m_intXGridSpace = 0;
         //Space between 2 Y grids
@@ -213,7 +213,7 @@ namespace sellaro.graph
         }
 
 		/// <summary>
-		/// The backing field is static, so every cmpMetrics instance shares one zero-axis value.
+		/// Each cmpMetrics instance keeps its own zero-axis value.
 		/// </summary>
 		public virtual double ZeroAxisValue
 		{
