@@ -970,8 +970,8 @@ namespace sellaro.graph
         {
             System.Drawing.Point currPt = new System.Drawing.Point();
             System.Drawing.Point prevPt = new System.Drawing.Point();
-            // Each unmerged plot is shifted right by PlotCount times XSpace. The infinite-value
-            // branch below uses XSpace alone.
+            // Each unmerged plot is shifted right by PlotCount times XSpace, in both the
+            // infinite-value branch and the plain branch below.
             int moveBy = m_objGraphMetrics.PlotCount * m_objGraphMetrics.XSpace;
             SupportClass.GraphicsManager.manager.SetColor(m_objG, m_objColor);
 
@@ -1011,8 +1011,8 @@ namespace sellaro.graph
                             offSet1 = -21;
                             offSet2 = -4;
                         }
-                        m_objG.DrawLine(SupportClass.GraphicsManager.manager.GetPen(m_objG), prevPt.X + m_objGraphMetrics.XSpace, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - prevPt.Y, currPt.X + m_objGraphMetrics.XSpace, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y + offSet1);
-                        m_objG.DrawLine(drawPen, prevPt.X + m_objGraphMetrics.XSpace, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y + offSet1 - offSet2, currPt.X + m_objGraphMetrics.XSpace, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y);
+                        m_objG.DrawLine(SupportClass.GraphicsManager.manager.GetPen(m_objG), prevPt.X + moveBy, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - prevPt.Y, currPt.X + moveBy, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y + offSet1);
+                        m_objG.DrawLine(drawPen, prevPt.X + moveBy, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y + offSet1 - offSet2, currPt.X + moveBy, m_objGraphMetrics.YSpace + m_objGraphMetrics.GraphHeight - currPt.Y);
                     }
                 }
                 else
