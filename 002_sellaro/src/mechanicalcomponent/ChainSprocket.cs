@@ -87,13 +87,13 @@ namespace sellaro.mechanicalcomponent
 			get
 			{
 				bool blnValid = false;            
-				// Only efficiency, both teeth counts and the driver diameter are checked; the
-				// driven diameter and the inertias are not, so a zero driven diameter still passes
-				// here.
+				// Only efficiency, both teeth counts, the driver diameter and, for the diameter
+				// ratio type, the driven diameter are checked; the inertias are not.
 				blnValid = getSIValue(EFFICIENCY) > 0
 					&& getSIValue(DRIVEN_TEETH_NO) > 0
 					&& getSIValue(DRIVER_TEETH_NO) > 0
-					&& getSIValue(DRSP_DIAMETER) > 0;
+					&& getSIValue(DRSP_DIAMETER) > 0
+					&& (!getStringValue(RATIO_TYPE).Equals("DIAMETER") || getSIValue(DNSP_DIAMETER) > 0);
 				return blnValid;
 			}
 		}
