@@ -435,6 +435,7 @@ namespace sellaro.mechanicalcomponent
 				sprocketRatio = (float)getSIValue(DRIVER_DIAMETER)/(float)getSIValue(IDLER_DIAMETER);
 				diaSquare = sprocketRatio * sprocketRatio;
 				rollersInertia = (float)getSIValue(IDLER_INERTIA) * diaSquare * ((float)getSIValue(NO_OF_IDLER_ROLLERS));
+				sprocketRatio = (float)getSIValue(DRIVER_DIAMETER)/(float)getSIValue(DRIVEN_DIAMETER);
 			}
 			else
 			{
@@ -445,8 +446,8 @@ namespace sellaro.mechanicalcomponent
 			}
 			float sprocketRatioSquare;
 			sprocketRatioSquare = sprocketRatio * sprocketRatio;
-			// The driven pulley inertia is reflected with whichever ratio the branch above chose,
-			// so with idlers present it uses the idler ratio.
+			// The driven pulley inertia is reflected with the driver/driven ratio in both
+			// branches above.
 			float drivenInertiaReflected = (float)getSIValue(DRIVEN_INERTIA)*sprocketRatioSquare;
 			float conveyorInertia = drivenInertiaReflected + beltInertia + rollersInertia;
 			m_conveyorInertia = conveyorInertia;
