@@ -458,15 +458,15 @@ namespace sellaro.motionprofile
 			Parameter objConstTime = new Parameter(CONSTANT_TIME, 2, "", (float)0.0, UnitSelection.getDefaultUnitID(7), 7, false);
   
 			// Set the dependent parameters with intial values so that all unit converions are applicable for them also
-			setParameter(MAXIMUM_VELOCITY, objMaxVelocity);
-			setParameter(ACCELERATION, objAcceleration);
-			setParameter(ACCELERATION_TIME, objAccTime);
-			setParameter(DECELERATION, objDeceleration);
-			setParameter(DECELERATION_TIME, objDecTime); 
-			setParameter(ACCELERATION_DISPLACEMENT, objAccDisplacement);
-			setParameter(DECELERATION_DISPLACEMENT, objDecDisplacement);
-			setParameter(CONSTANT_DISPLACEMENT, objConstDisplacement);
-			setParameter(CONSTANT_TIME, objConstTime);
+			if (getParameter(MAXIMUM_VELOCITY) == null) setParameter(MAXIMUM_VELOCITY, objMaxVelocity);
+			if (getParameter(ACCELERATION) == null) setParameter(ACCELERATION, objAcceleration);
+			if (getParameter(ACCELERATION_TIME) == null) setParameter(ACCELERATION_TIME, objAccTime);
+			if (getParameter(DECELERATION) == null) setParameter(DECELERATION, objDeceleration);
+			if (getParameter(DECELERATION_TIME) == null) setParameter(DECELERATION_TIME, objDecTime);
+			if (getParameter(ACCELERATION_DISPLACEMENT) == null) setParameter(ACCELERATION_DISPLACEMENT, objAccDisplacement);
+			if (getParameter(DECELERATION_DISPLACEMENT) == null) setParameter(DECELERATION_DISPLACEMENT, objDecDisplacement);
+			if (getParameter(CONSTANT_DISPLACEMENT) == null) setParameter(CONSTANT_DISPLACEMENT, objConstDisplacement);
+			if (getParameter(CONSTANT_TIME) == null) setParameter(CONSTANT_TIME, objConstTime);
 			
 			//Fix the Unit Entities for the parameters as their units are dependent on the profile type.	
 			if (MotionProfile.m_strProfileType.Equals(ROTARYPROFILE)) 
@@ -501,29 +501,29 @@ namespace sellaro.motionprofile
 			// Convert Velocity Factor 
 			fltTemp = (float)(((getValue(VELOCITY_FACTOR) - m_fltVelocityLower) / 
 				(m_fltVelocityUpper - m_fltVelocityLower)) + 1);
-				setValue(VELOCITY_FACTOR, fromSIValue(VELOCITY_FACTOR, fltTemp));
+				float fltVelocityFactor = fromSIValue(VELOCITY_FACTOR, fltTemp);
       
 			//Convert Skew Factor
 			fltTemp = (float)((getValue(SKEW_FACTOR) - m_fltSkewLower) / 
 				(m_fltSkewUpper - m_fltSkewLower));
-				setValue(SKEW_FACTOR, fromSIValue(SKEW_FACTOR, fltTemp));
+				float fltSkewFactor = fromSIValue(SKEW_FACTOR, fltTemp);
       
 			//Compute  Vel
-			fltBaseValue = (getSIValue(MOVE_DISPLACEMENT) / getSIValue(MOVE_TIME)) * getValue(VELOCITY_FACTOR);
+			fltBaseValue = (getSIValue(MOVE_DISPLACEMENT) / getSIValue(MOVE_TIME)) * fltVelocityFactor;
 			setValue(MAXIMUM_VELOCITY, fromSIValue(MAXIMUM_VELOCITY, fltBaseValue));
 
 			//Compute Constant Time
-			fltBaseValue = (getSIValue(MOVE_TIME)) * ((2f / getValue(VELOCITY_FACTOR))-1);
+			fltBaseValue = (getSIValue(MOVE_TIME)) * ((2f / fltVelocityFactor)-1);
 			setValue(CONSTANT_TIME, fromSIValue(CONSTANT_TIME, fltBaseValue));
       
 			// Compute Acc Time
-			fltBaseValue = 2f * (getSIValue(MOVE_TIME)) * (1f-(1f/getValue(VELOCITY_FACTOR))) 
-				* getValue(SKEW_FACTOR);
+			fltBaseValue = 2f * (getSIValue(MOVE_TIME)) * (1f-(1f/fltVelocityFactor)) 
+				* fltSkewFactor;
 			setValue(ACCELERATION_TIME, fromSIValue(ACCELERATION_TIME, fltBaseValue));
   
 			// Compute Dec Time
-			fltBaseValue = 2f * (getSIValue(MOVE_TIME)) * (1f - (1f/getValue(VELOCITY_FACTOR))) 
-				*	(1f - getValue(SKEW_FACTOR));
+			fltBaseValue = 2f * (getSIValue(MOVE_TIME)) * (1f - (1f/fltVelocityFactor)) 
+				*	(1f - fltSkewFactor);
 			setValue(DECELERATION_TIME, fromSIValue(DECELERATION_TIME, fltBaseValue));
 
 			//Compute Acceleration
