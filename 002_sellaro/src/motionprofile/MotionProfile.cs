@@ -345,9 +345,10 @@ namespace sellaro.motionprofile
 				// Each insert moves intIndex forward so the source segments keep their order. For
 				// example, inserting A and B at position 2 gives S1, A, B, S2. The segment objects
 				// are shared with the source profile, not copied, and no 999 limit is checked.
-				for (int i = 1; i <= objMotionProfile.m_vectProfile.Count; i++)
+				System.Collections.ArrayList vectSource = new ArrayList(objMotionProfile.m_vectProfile);
+				for (int i = 1; i <= vectSource.Count; i++)
 				{
-					m_vectProfile.Insert(intIndex - 1, objMotionProfile.m_vectProfile[i - 1]);
+					m_vectProfile.Insert(intIndex - 1, vectSource[i - 1]);
 					intIndex++;
 				}
 			}
