@@ -212,8 +212,7 @@ namespace sellaro.motionprofile
 		{
 			get
 			{
-				// The backing field is static. The value comes from the most recently constructed
-				// subclass, not from this instance.
+				// The backing field belongs to this instance, so the value is this segment's own.
 				return m_strMotionType ;
 			}
 		}
@@ -817,14 +816,18 @@ namespace sellaro.motionprofile
 			// The combo holds at most three codes. Example: "125" plus "3" drops the middle code
 			// to give "153". A code already present while the combo is shorter than three is
 			// ignored. When the combo is full, the new code is appended after dropping the middle
-			// one, even if it is already present.
+			// one, unless it is already present. The jerk code is not a motion value and is not kept.
+			if (strCombo == "6")
+			{
+				return ;
+			}
 			if(m_strEnteredCombo.IndexOf(strCombo)== -1 && m_strEnteredCombo.Length<3)
 			{
 				m_strEnteredCombo += strCombo;
 			}
 			else
 			{
-				if (m_strEnteredCombo.Length == 3)
+				if (m_strEnteredCombo.Length == 3 && m_strEnteredCombo.IndexOf(strCombo) == -1)
 				{
 					m_strEnteredCombo = m_strEnteredCombo.Substring(0,1) + m_strEnteredCombo.Substring(2,1) ;
 					m_strEnteredCombo += strCombo;
@@ -929,7 +932,7 @@ namespace sellaro.motionprofile
 		#endregion
 
 		#region Fields
-		protected internal static string m_strMotionType="";
+		protected internal string m_strMotionType="";
 		#endregion
 	}
 }
