@@ -283,7 +283,7 @@ namespace sellaro.sizing
 		public virtual float computeFrictionTorque()
 		{
 			// This loss is always constant throughout the motion profile.
-			VelledexRotaryLoadParameter objParams = (VelledexRotaryLoadParameter) getLoadParameters();
+			RotaryLoadParameter objParams = getLoadParameters();
 			if (objParams != null)
 				m_FricTorque = objParams.SITorque;
 			else
