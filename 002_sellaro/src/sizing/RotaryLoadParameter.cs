@@ -46,27 +46,26 @@ namespace sellaro.sizing
 			
 		}
 		/// <summary>
-		/// Converted with the nominal torque unit, not PeakTorqueUnit, so a peak torque set in a
-		/// different unit is converted as if it were in the nominal unit.
+		/// Converted with PeakTorqueUnit, the unit the peak torque was set in.
 		/// </summary>
 		virtual public float PeakSITorque
 		{
 			get
 			{
 				UnitConverter objUnit = new UnitConverter();
-				return objUnit.ConvertToSI(m_fPeakTorque, Parameter.UNIT_TORQUE, m_intTorqueUnit);
+				return objUnit.ConvertToSI(m_fPeakTorque, Parameter.UNIT_TORQUE, m_intPeakTorqueUnit);
 			}
 			
 		}
 		/// <summary>
-		/// Like the peak value, converted with the nominal torque unit rather than RMSTorqueUnit.
+		/// Like the peak value, converted with its own unit, RMSTorqueUnit.
 		/// </summary>
 		virtual public float RMSSITorque
 		{
 			get
 			{
 				UnitConverter objUnit = new UnitConverter();
-				return objUnit.ConvertToSI(m_fRMSTorque, Parameter.UNIT_TORQUE, m_intTorqueUnit);
+				return objUnit.ConvertToSI(m_fRMSTorque, Parameter.UNIT_TORQUE, m_intRMSTorqueUnit);
 			}
 			
 		}
