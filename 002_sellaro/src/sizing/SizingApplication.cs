@@ -310,9 +310,15 @@ namespace sellaro.sizing
 			
 			set
 			{
-				// Inserts instead of replacing, so setting the load twice leaves the earlier load
-				// at position 1 as a component.
-				vcMechanicalComponents.Insert(0, value);
+				// Replaces the load at position 0 when one is already set; otherwise inserts it.
+				if (vcMechanicalComponents.Count > 0)
+				{
+					vcMechanicalComponents[0] = value;
+				}
+				else
+				{
+					vcMechanicalComponents.Insert(0, value);
+				}
 			}
 			
 		}
@@ -393,12 +399,11 @@ namespace sellaro.sizing
 		/// <param name="objComponent">The Object of type MechanicalComponent that needs to be entered at a given position.</param>
 		public virtual void  setMechanicalComponent(int intSequence, MechanicalComponent objComponent)
 		{
-			// An existing entry is dropped before inserting, but the index removed is one below
-			// intSequence. Example: with 3 entries, setting position 2 removes the entry at 1 and
-			// inserts at 2.
+			// An existing entry at intSequence is dropped before inserting. Example: with 3 entries,
+			// setting position 2 removes the entry at 2 and inserts at 2.
 			if (intSequence < vcMechanicalComponents.Count)
 			{
-				vcMechanicalComponents.RemoveAt(intSequence - 1);
+				vcMechanicalComponents.RemoveAt(intSequence);
 			}
 			// A component cannot go in before the load occupies position 0.
 			if (intSequence > 0)
