@@ -331,7 +331,8 @@ namespace quavavia
 				// family IDs match, the leading text is compared case-insensitively. When that
 				// text matches, the first number decides. For example, "X2.5" and "X10" compare
 				// ordinally as X10 first, but numerically 2.5 < 10 puts X2.5 first. If the
-				// prefixes differ, the ordinal result stands.
+				// prefixes differ, their upper-case ordinal order decides. If the family IDs
+				// differ, the family ID order decides.
 				case SORT_BY_DRIVE:  //Sort by Drive PN
 					ifReturn = System.String.CompareOrdinal(this.DrivePN, objSolution.DrivePN);
 					if (ifReturn != 0)
@@ -391,7 +392,10 @@ namespace quavavia
 									tempSrt2 += safeArray[index];
 							}
 
-							if (tempSrt1.ToUpper().Equals(tempSrt2.ToUpper()) == true)
+							int prefixCompare = System.String.CompareOrdinal(tempSrt1.ToUpper(), tempSrt2.ToUpper());
+							if (prefixCompare != 0)
+								ifReturn = prefixCompare;
+							else
 							{
 								fltValue = tempFloat1 - tempFloat2;
 
@@ -400,7 +404,9 @@ namespace quavavia
 								// pair would look equal.
 								ifReturn = (int) ((fltValue > (float) 0) ? 1 : ((fltValue < (float) 0)?- 1:0));
 							}
-						}						
+						}
+						else
+							ifReturn = (Container1 < Container2) ? -1 : 1;
 					}					
 					break;
 
