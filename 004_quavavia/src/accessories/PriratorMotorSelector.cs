@@ -30,7 +30,7 @@ namespace quavavia.accessories
 		private bool IsResourceInitialized = false;
 		private int m_intSelectedCount = 0;
 
-		private static PriratorMotorSolution[] motorSoln = null;
+		private PriratorMotorSolution[] motorSoln = null;
 		#endregion
 
 		#region "Public Data"
@@ -696,8 +696,8 @@ namespace quavavia.accessories
 				float fltPercentagePeak=0.0f;
 				PriratorMotorSolution objCurSoln=(PriratorMotorSolution) m_objSolution[i0];
 
-				fltPercentagePeak=objCurSoln.MinimumPeakTorque;
-				fltPercentagePeak=objCurSoln.AvailablePeakPoint.YValue;
+				float fltRequired=objCurSoln.MinimumPeakTorque;
+				float fltAvailable=objCurSoln.AvailablePeakPoint.YValue;
 				fltPercentagePeak=float.Parse(strDerivePeakPercentage);
 				string strValidation="";
 				if(blDebug)
@@ -706,7 +706,7 @@ namespace quavavia.accessories
 				}
 				if(fltPercentagePeak>0.0f)
 				{
-					if((fltPercentagePeak-fltPercentagePeak)/fltPercentagePeak*100.0f
+					if((fltAvailable-fltRequired)/fltAvailable*100.0f
 						>fltPercentagePeak)
 					{
 						blTorque=true;
@@ -717,7 +717,7 @@ namespace quavavia.accessories
 							m_objFOWriter.println("</PEAKTORQUEVALIDATION>");
 						}
 					}
-					else if((fltPercentagePeak-fltPercentagePeak)/fltPercentagePeak*100.0f
+					else if((fltAvailable-fltRequired)/fltAvailable*100.0f
 						<fltPercentagePeak)
 					{
 						strValidation=strValidation+"#PEAKTORQUE#";
@@ -736,12 +736,12 @@ namespace quavavia.accessories
 				
 				#endregion
 				#region "Continuous Torque"
-				fltPercentagePeak=objCurSoln.RMSTorque;
-				fltPercentagePeak = objCurSoln.AvailableContinuousPoint.YValue;
+				fltRequired=objCurSoln.RMSTorque;
+				fltAvailable = objCurSoln.AvailableContinuousPoint.YValue;
 				fltPercentagePeak=float.Parse(strDeriveContPercentage);
 				if(fltPercentagePeak>0.0f)
 				{
-					if((fltPercentagePeak-fltPercentagePeak)/fltPercentagePeak*100.0f
+					if((fltAvailable-fltRequired)/fltAvailable*100.0f
 						>fltPercentagePeak)
 					{
 						blCont=true;
@@ -769,10 +769,10 @@ namespace quavavia.accessories
 				}
 				#endregion
 				#region "Maximum Speed"
-				fltPercentagePeak=objCurSoln.MaxSpeed;
-				fltPercentagePeak = objCurSoln.getFloatValue("MAXSPEED");
+				fltRequired=objCurSoln.MaxSpeed;
+				fltAvailable = objCurSoln.getFloatValue("MAXSPEED");
 				fltPercentagePeak=float.Parse(strMaxSpeedPercentage);
-				if((fltPercentagePeak-fltPercentagePeak)/fltPercentagePeak*100.0f
+				if((fltAvailable-fltRequired)/fltAvailable*100.0f
 					>fltPercentagePeak)
 				{
 					blSpeed=true;
@@ -795,14 +795,14 @@ namespace quavavia.accessories
 				}
 				#endregion
 				#region "Inertia"
-				fltPercentagePeak=this.SystemInertia;
+				fltRequired=this.SystemInertia;
 				if (hasBrake())
-					fltPercentagePeak = objCurSoln.getFloatValue("MOTOR_INERTIA_BRAKE");
+					fltAvailable = objCurSoln.getFloatValue("MOTOR_INERTIA_BRAKE");
 				else
-					fltPercentagePeak = objCurSoln.getFloatValue("MOTOR_INERTIA");
+					fltAvailable = objCurSoln.getFloatValue("MOTOR_INERTIA");
 				fltPercentagePeak=float.Parse(strInertiaRatioPercentage);
 
-				if((fltPercentagePeak)>(fltPercentagePeak/fltPercentagePeak))
+				if((fltPercentagePeak)>(fltRequired/fltAvailable))
 				{
 					blInertia=true;
 					if (blDebug)
@@ -1135,9 +1135,10 @@ namespace quavavia.accessories
 			illym=m[i];
 			m[i]=m[j];
 			m[j]=illym;
-			// Swapping motorSoln alongside the key array keeps the two parallel. This requires
-			// them to have the same length and the same order when the sort starts.
-			swap(motorSoln, i, j);
+			// Swapping motorSoln alongside the key array keeps the two parallel when both have the
+			// same length. This requires them to have the same order when the sort starts.
+			if (motorSoln != null && motorSoln.Length == m.Length)
+				swap(motorSoln, i, j);
 		}
 
 		/// <summary>
