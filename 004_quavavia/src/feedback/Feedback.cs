@@ -541,12 +541,14 @@ namespace quavavia.feedback
 			strUnitName = "";
 			
 			// Only entries 1 to FeedbackCount are cleared, which must happen before FeedbackCount
-			// is reset to 0. The derating arrays are left as they are.
+			// is reset to 0. The derating arrays are cleared along with them.
 			for(int i = 1; i<=FeedbackCount; i++)
 			{
 				strEncoderName[i] = "";
 				Encoder[i] = 0;
 				EncoderRefl[i] = 0;
+				EncoderDerateWithBrake[i] = 0;
+				EncoderDerateWithoutBrake[i] = 0;
 			}
 
 			FeedbackCount = 0;
