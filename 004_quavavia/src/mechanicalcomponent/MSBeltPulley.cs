@@ -235,7 +235,7 @@ namespace quavavia.mechanicalcomponent
 			// Friction takes the sign of the average velocity and is zero when the load is at
 			// rest.
 			if (m_AverageVelocity < 0)
-				m_fricTorque = m_fricTorque * -1;
+				m_fricTorque = Math.Abs(m_fricTorque) * -1;
 			else if(m_AverageVelocity == 0 )
  				m_fricTorque = 0;
 						

@@ -351,7 +351,7 @@ namespace quavavia.mechanicalcomponent
 			
             //the direction of the motion decides the sign of the friction torque.
             if (m_AverageVelocity < 0)
-                m_fricTorque = -1f * m_fricTorque;
+                m_fricTorque = -1f * Math.Abs(m_fricTorque);
             else if (m_AverageVelocity == 0)
                 m_fricTorque = 0f;
 

@@ -241,7 +241,7 @@ namespace quavavia.mechanicalcomponent
 			// it is dropped.
 			if (m_AverageVelocity < 0)
 			{
-				m_fricTorque = - 1 * m_fricTorque;
+				m_fricTorque = - 1 * Math.Abs(m_fricTorque);
 			}
 			else if (m_AverageVelocity == 0)
 			{
