@@ -469,8 +469,8 @@ namespace quavavia.motionProfile
 
                     tmp1 = dis1 - os;
                     // The displacement is the exact integral of start + h*sin over [oldrad, rad],
-                    // taken in the angle variable rather than the master length.
-                    m_tmp = ratio2 * (float)(rad - oldrad) + m_CamHeight * ((float)Math.Cos(oldrad) - (float)Math.Cos(rad));
+                    // scaled from the angle variable to the master length.
+                    m_tmp = m_StartRatio * tmp1 + m_CamHeight * (tmp1 / (float)(rad - oldrad)) * ((float)Math.Cos(oldrad) - (float)Math.Cos(rad));
                     os = dis1;
                     m_Velocity = d;
                     m_MasterDist = ratio2;
@@ -654,11 +654,11 @@ namespace quavavia.motionProfile
                     }
 
                     tmp1 = dis1 - os;
-                    // The displacement uses ratio1 before the start ratio is added on the next
-                    // line, while ratio2 already includes it from the previous slice.
-                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     // increment the cycle ratio.
                     ratio1 += m_StartRatio;
+                    // The displacement uses ratio1 after the start ratio is added, matching
+                    // ratio2, which already includes it from the previous slice.
+                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     os = dis1;
                     m_Velocity = d;
                     m_MasterDist = ratio2;
@@ -821,9 +821,9 @@ namespace quavavia.motionProfile
 
 
                     tmp1 = dis1 - os;
-                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     // increment the cycle ratio.
                     ratio1 += m_StartRatio;
+                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     os = dis1;
                     m_Velocity = d;
                     m_MasterDist = ratio2;
@@ -1002,9 +1002,9 @@ namespace quavavia.motionProfile
                     }
 
                     tmp1 = dis1 - os;
-                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     // increment the cycle ratio.
                     ratio1 += m_StartRatio;
+                    m_tmp = tmp1 * (ratio2 + ratio1) / 2;
                     os = dis1;
                     m_Velocity = d;
                     m_MasterDist = ratio2;
