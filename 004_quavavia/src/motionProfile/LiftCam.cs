@@ -170,22 +170,24 @@ namespace quavavia.motionProfile
 
 		private System.String parseThrust(int iIndex)
 		{
-			System.String thrust = getParameter(THRUST_ARRAY).StringValue;
+			System.String[] thrusts = getParameter(THRUST_ARRAY).StringValue.Split(',');
+			System.String thrust = thrusts[iIndex];
 			return thrust;
 		}
 
 
 		private System.String parseDistance(int iIndex)
 		{
-			System.String distance = getParameter(DISTANCE_ARRAY).StringValue;
+			System.String[] distances = getParameter(DISTANCE_ARRAY).StringValue.Split(',');
+			System.String distance = distances[iIndex];
 			return distance;
 		}
 		
 		//<summary>Returns the thrust pertaining to a certain index</summary>
 		public virtual float getThrust(int iIndex)
 		{
-			// The whole THRUST_ARRAY string value is parsed as one float with the current culture.
-			// An empty string throws FormatException.
+			// The THRUST_ARRAY entry at the given index is parsed as one float with the current culture.
+			// An empty string throws an exception.
 			float thrust = 0.0f;
 			System.String sThrust = parseThrust(iIndex);
 			thrust = (float) System.Single.Parse(sThrust);
@@ -195,8 +197,8 @@ namespace quavavia.motionProfile
 		//<summary>Returns the distance pertaining to a certain index</summary>
 		public virtual float getDistance(int iIndex)
 		{
-			// The whole DISTANCE_ARRAY string value is parsed the same way as thrust, and an empty
-			// string throws FormatException.
+			// The DISTANCE_ARRAY entry at the given index is parsed the same way as thrust, and an empty
+			// string throws an exception.
 			float distance = 0.0f;
 			System.String sDistance = parseDistance(iIndex);
             distance = (float) System.Single.Parse(sDistance);
