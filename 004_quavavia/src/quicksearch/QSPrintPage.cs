@@ -435,7 +435,7 @@ namespace quavavia.quicksearch
 				
                 out1.println(GetFormattedString(convertToUserSelected(objCurrentSolution.DeratingFactor, 10), 0));
 				out1.println(" ");
-				out1.println(m_strPeakTorqueAngVelName);
+				out1.println(m_strContTorqueName);
 				out1.println(".");
 				out1.println("</font></p>");
 				out1.println("<p>&nbsp;</p></td>"); 
@@ -1125,7 +1125,7 @@ namespace quavavia.quicksearch
 			
             out1.println("  \t\t<br>[at load output]</div></td>");
             out1.println(" <td colspan='2' align='center' valign='middle' bordercolor='#999999'>Derating factor (");
-			out1.println(m_strPeakTorqueAngVelName);
+			out1.println(m_strContTorqueName);
 			out1.println(")");
             out1.println("</td>");
             out1.println("  \t</tr>");
