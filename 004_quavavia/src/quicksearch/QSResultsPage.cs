@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Text;
+using System.Globalization;
 using quavavia.velsavan;
 using quavavia.shunt;
 using sellaro.units;
@@ -280,9 +281,10 @@ namespace quavavia.quicksearch
 		 *****************************************************************/
 		private void makeSolutionDetailDataScript()
 		{
-			// The page index counts within the selected subset, so it is mapped to a position
-			// among all solutions before the solution is fetched.
-			int index = m_objSelector.getSelectedSolutionIndexMapping(m_intSolutionIndex);
+			// While the valid-only list is active, the page index counts within the selected subset,
+			// so it is mapped to a position among all solutions before the solution is fetched.
+			int index = (SOLUTION_STATE == QSResultsPage.SHOW_LIST_VALID && m_objSelector.SelectedSolutionCount > 0)
+				? m_objSelector.getSelectedSolutionIndexMapping(m_intSolutionIndex) : m_intSolutionIndex;
 
 			m_objSystemSizingSol = (SystemSizingSolution)m_objSelector.getSolution(index);
 
@@ -460,6 +462,7 @@ namespace quavavia.quicksearch
 		public virtual void resetSolutionIndices()
 		{
 			m_intSolutionIndex = SHOW_LIST_VALID ;
+			SOLUTION_STATE = SHOW_LIST_VALID ;
 			m_intLastSelectedSolnIdx = 0;
 		}
 
@@ -548,7 +551,7 @@ namespace quavavia.quicksearch
 		protected virtual string GetFormattedString(float fltValue, int intFlag)
 		{
 			// for now we are not using the unitsettin at all to format as per settings
-			return fltValue.ToString("g4");
+			return fltValue.ToString("g4", CultureInfo.InvariantCulture);
 		}
 
 		/*****************************************************************
@@ -679,9 +682,8 @@ namespace quavavia.quicksearch
 			// falls back to SHOW_LIST_ALL.
 			if (SOLUTION_STATE == QSResultsPage.SHOW_LIST_VALID && m_objSelector.SelectedSolutionCount > 0)
 			{
-				// An index just above the valid count is reset to 0. An index equal to the count
-				// passes this check unchanged.
-				if(m_intSolutionIndex > m_objSelector.SelectedSolutionCount)
+				// An index at or above the valid count is reset to 0.
+				if(m_intSolutionIndex >= m_objSelector.SelectedSolutionCount)
 					m_intSolutionIndex = 0;
 
 				if (m_intSolutionIndex == QSResultsPage.SHOW_LIST_ALL || m_intSolutionIndex == QSResultsPage.SHOW_LIST_VALID)
@@ -717,7 +719,8 @@ namespace quavavia.quicksearch
 		 *****************************************************************/
 		public virtual void setCurrentSolution(int nIndex)
 		{
-			int selectedSolutionIndex =  m_objSelector.getSelectedSolutionIndexMapping(nIndex);
+			int selectedSolutionIndex = (SOLUTION_STATE == QSResultsPage.SHOW_LIST_VALID && m_objSelector.SelectedSolutionCount > 0)
+				? m_objSelector.getSelectedSolutionIndexMapping(nIndex) : nIndex;
 			m_objSystemSizingSol = (SystemSizingSolution)m_objSelector.getSolution(selectedSolutionIndex);
 		}
 
