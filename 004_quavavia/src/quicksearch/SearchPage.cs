@@ -404,14 +404,16 @@ namespace quavavia.quicksearch
 
             try
             {
-                // The array has room for only seven families; an eighth row throws
-                // IndexOutOfRangeException, which the OleDbException handler does not catch.
+                // The array starts with room for seven families and grows when more rows are
+                // read.
                 string[] motorOptions = new string[7];
                 int i = 0;
                 while (Rs.Read())
                 {
                     iCode = Rs.GetInt32(0);
                     strLabel = Convert.ToString(Rs[1]);
+                    if (i == motorOptions.Length)
+                        Array.Resize(ref motorOptions, motorOptions.Length * 2);
                     motorOptions[i++] = strLabel;
 
                     out1.println(" v_motorOptions.appendChild( getNewCheckBoxElement( '" + strLabel
