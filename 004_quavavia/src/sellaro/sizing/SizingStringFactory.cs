@@ -581,6 +581,7 @@ namespace sellaro.sizing
 
 			IndexingProfile objSegment = null;
 			objSegment = ((IndexingProfile)this.getClassInstance(strSegmentClassPointer, typeof(IndexingProfile)));
+			((MotionProfile)objSegment).ProfileType = strDATA1;
 			objSegment = ((IndexingProfile)this.setStringToObject(strFullMPString, MOTION_PROFILE, 0, objSegment));
 
 			((IndexingProfile)objSegment).setMotionParam("MOVE_TIME",((IndexingProfile)objSegment).getParameter("MOVE_TIME").FloatValue);
@@ -1525,9 +1526,9 @@ namespace sellaro.sizing
 
 				splitStr ="";
 				splitStr=currParameter;
-				// Any text other than exactly "false" counts as entered, so "False" from
-				// bool.ToString becomes true.
-				if(splitStr.Equals("false")) isEntered = false; else isEntered=true;
+				// Any text other than "false", compared without regard to case, counts as
+				// entered, so "False" from bool.ToString stays false.
+				if(splitStr.Equals("false", StringComparison.OrdinalIgnoreCase)) isEntered = false; else isEntered=true;
 				currParameter="";
 
 				Parameter p = new Parameter(strName, intType, stringValue, floatValue, unitID, unitEntityID, isEntered);
@@ -1607,7 +1608,7 @@ namespace sellaro.sizing
 
 				splitStr ="";
 				splitStr=currParameter;
-				if(splitStr.Equals("false")) isEntered = false; else isEntered=true;
+				if(splitStr.Equals("false", StringComparison.OrdinalIgnoreCase)) isEntered = false; else isEntered=true;
 				currParameter="";
 
 				Parameter p = new Parameter(strName, intType, stringValue, floatValue, unitID, unitEntityID, isEntered);
