@@ -198,7 +198,7 @@ namespace quavavia.velsavan
                         || (decimal.ToSingle(initialVelocity) == decimal.ToSingle(finalVelocity) && decimal.ToSingle(initialVelocity) == 0))
                         objFileStreamWriter.Write("0");
                     else
-                        objFileStreamWriter.Write(dispValue.ToString());
+                        objFileStreamWriter.Write(dispValue.ToString(System.Globalization.CultureInfo.InvariantCulture));
 
                     objFileStreamWriter.Write(",");
                 }
@@ -211,22 +211,23 @@ namespace quavavia.velsavan
                         || (decimal.ToSingle(initialVelocity) == decimal.ToSingle(finalVelocity) && decimal.ToSingle(initialVelocity) == 0))
                         objFileStreamWriter.Write("0");
                     else
-                        objFileStreamWriter.Write(dispValue.ToString());
+                        objFileStreamWriter.Write(dispValue.ToString(System.Globalization.CultureInfo.InvariantCulture));
                     objFileStreamWriter.Write(",");
                 }
 
                 if (m_objAMP.ProfileDomainType.ToUpper().Equals("CAMPROFILE".ToUpper()))
                 {
                     double segVelDouble = decimal.ToDouble(segmentVelocity);
-                    segVelDouble = objUnitConverter.ConvertFromSI((float)segVelDouble, (int)enumUnitType.LENGTH, UnitSelection.getDefaultUnitID((int)enumUnitType.LENGTH));
-                    // Converted with the LENGTH unit even when the application is rotary.
-                    objFileStreamWriter.Write((System.Convert.ToString((float)segVelDouble)));
+                    int masterUnitType = m_strApplicationType.Equals("LINEAR") ? (int)enumUnitType.LENGTH : (int)enumUnitType.ANGLE;
+                    segVelDouble = objUnitConverter.ConvertFromSI((float)segVelDouble, masterUnitType, UnitSelection.getDefaultUnitID(masterUnitType));
+                    // Converted with the same unit type that labels the header's distance columns.
+                    objFileStreamWriter.Write((System.Convert.ToString((float)segVelDouble, System.Globalization.CultureInfo.InvariantCulture)));
                 }
                 else if (m_objAMP.ProfileDomainType.ToUpper().Equals("VELOCITYPROFILE".ToUpper()))
                 {
                     double segVelDouble = decimal.ToDouble(subSegmentTime);
                     segVelDouble = objUnitConverter.ConvertFromSI((float)segVelDouble, (int)enumUnitType.TIME, UnitSelection.getDefaultUnitID((int)enumUnitType.TIME));
-                    objFileStreamWriter.Write((System.Convert.ToString((float)segVelDouble)));
+                    objFileStreamWriter.Write((System.Convert.ToString((float)segVelDouble, System.Globalization.CultureInfo.InvariantCulture)));
                 }
 
                 objFileStreamWriter.Write("\n");
