@@ -172,7 +172,7 @@ namespace quavavia.velsavan
 		/// <summary>
 		/// Resets the static reflection and preferences to null before loading, so
 		/// computePowerRequirement throws unless they are set again for this sizing string; that
-		/// exception is swallowed below and leaves the previous figures in place.
+		/// exception is caught below and clears all figures and part numbers.
 		/// </summary>
 		public override void  setPageData(string SystemPageSizingString)
 		{
@@ -236,6 +236,7 @@ namespace quavavia.velsavan
             }
             catch (System.Exception)
             {
+				clearData();
 			}
 		}
 
