@@ -625,8 +625,14 @@ namespace quavavia.velsavan
 				strTemp = s;
 			}
 
-			// Reached also when no key matches after the first "%". strTemp then holds only the
-			// tail from that "%" onward, and the prefix is lost.
+			// Reached also when no key matches after the first "%". The whole input is then kept
+			// as the prefix, after any text already decoded into strPrevValue.
+			if (length > -1)
+			{
+				strPrefix = s;
+				strSuffix = "";
+				strTemp = strPrevValue + s;
+			}
 			return strTemp;
 		}
 
