@@ -372,6 +372,7 @@ namespace quavavia.velsavan
                 intUnitID = m_oLinearLoad.LoadParameters.LoadUnit;
                 GenerateParameterRow("Load Mass", m_oLinearLoad.LoadParameters.getLoad(), m_objUnitEntity.getUnitItem(intUnitID, 8).UnitName);
 
+                m_objUnitEntity.loadData(9);
                 intUnitID = m_oLinearLoad.LoadParameters.ThrustUnit;
                 GenerateParameterRow("Const Speed Thrust Force", m_oLinearLoad.LoadParameters.getThrust(), m_objUnitEntity.getUnitItem(intUnitID, 9).UnitName);
 
