@@ -137,15 +137,11 @@ namespace quavavia.velsavan
 						strHTML += "<td class='printNormal'>" + GetFormattedString(fTotSlaveDist, 0) + "</td>\n";
 						strHTML += "<td class='printNormal'>" + GetFormattedString(fCamMasterDist, 0) + "</td>\n";
 						strHTML += "<td class='printNormal'>" + GetFormattedString(fCycleMasterDist, 0) + "</td>\n";
-						// The cumulative column prints the cam's own master distance and not the
-						// running total kept for the graph.
-						strHTML += "<td class='printNormal'>" + GetFormattedString(fCamMasterDist, 0) + "</td>\n";
-						strHTML += "</tr> \n";
 
-						// The graph data starts at master distance 0 with the start ratio. It is
-						// created once before the group loop, so this start point is added again
-						// for every cam and the line returns to x = 0 at each new cam.
-						objGraphData.makeStringFromPoints(true, 0, fStartRatio);
+						// Each cam starts at the current running master distance with its start
+						// ratio. The graph data is created once before the group loop, so the
+						// line continues from where the previous cam ended.
+						objGraphData.makeStringFromPoints(true, fRatioCamMasterDist, fStartRatio);
 						for (int loop1 = 0; loop1 < nMotionSegmentCount; ++loop1)
 						{
 
@@ -209,6 +205,10 @@ namespace quavavia.velsavan
 
 							objGraphData.makeStringFromPoints(true, fRatioCamMasterDist, fEndRatioModified);
 						}
+						// The cumulative column prints the running master distance that the graph
+						// has reached at the end of this cam.
+						strHTML += "<td class='printNormal'>" + GetFormattedString(fRatioCamMasterDist, 0) + "</td>\n";
+						strHTML += "</tr> \n";
 
 					} // ends for loop (nCount representing each Group)
 
