@@ -116,7 +116,7 @@ namespace quavavia.velsavan
             // Each pass cuts one block that starts at "0$$$". The cut runs from the first "0$$$"
             // up to, but not including, the character just before the next "$$$INC". If there is
             // no later marker, the cut runs to the end of the string. The loop repeats until no
-            // "0$$$" remains.
+            // "0$$$" remains at index 4 or later.
             do
             {
                 // The search starts at index 4, so a "0$$$" that begins in the first four
@@ -136,7 +136,7 @@ namespace quavavia.velsavan
                     strReducer = string_Front + string_End;
                 }
             }
-            while (strReducer.IndexOf("0$$$") != -1);
+            while (strReducer.Length >= 4 && strReducer.IndexOf("0$$$", 4) != -1);
 
             // Everything before the first marker is the non-inertia part of the string.
             strTempInertia = strReducer.Substring(0, strReducer.IndexOf("$$$INC"));
