@@ -496,6 +496,8 @@ namespace quavavia.velsavan
 
                     if (objGroup.vClassName.Equals("quavavia.motionProfile.AutomaticCam"))
                         m_objAutoCam = (AutomaticCam)objGroup.objGroupPointer;
+                    else
+                        m_objAutoCam = null;
 
                     if (m_objAutoCam != null)
                     {
@@ -599,6 +601,7 @@ namespace quavavia.velsavan
                     else
                     {
                         m_objCamSegment = (MotionCamSegment)objGroup.objGroupPointer;
+                        iMax = 1;
                         strRet += "vSegmentData = new Array();\n";
 
                         m_objIndexing = null;
