@@ -239,7 +239,7 @@ namespace quavavia.velsavan
 					out_Renamed.println("var totalSoln = '" + m_objSelector.SelectedSolutionCount +"';");
 					
 					// Resets to the first solution when the index runs past the selected count.
-					if(m_intSolutionIndex>m_objSelector.SelectedSolutionCount)
+					if(m_intSolutionIndex>=m_objSelector.SelectedSolutionCount)
 						m_intSolutionIndex=0;
 					
 					m_objSystemSizingSol = (SystemSizingSolution)m_objSelector.getSolution(m_objSelector.getSelectedSolutionIndexMapping(m_intSolutionIndex));
@@ -1770,7 +1770,7 @@ namespace quavavia.velsavan
 			{
 				// Resets to the first selected solution when the index runs past the selected
 				// count.
-				if(m_intSolutionIndex > m_objSelector.SelectedSolutionCount)
+				if(m_intSolutionIndex >= m_objSelector.SelectedSolutionCount)
 					m_intSolutionIndex = 0;
 				
 				if(m_intSolutionIndex == SHOW_LIST_ALL || m_intSolutionIndex == SHOW_LIST_VALID)
