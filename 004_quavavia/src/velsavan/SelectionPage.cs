@@ -748,12 +748,12 @@ namespace quavavia.velsavan
 				out_Renamed.println(@"					DisableDatabaseSelection()");
 				out_Renamed.println(@"document.frmSelection.MotorPref.item(1).checked=true");
 			}
-			out_Renamed.println(@"LoadObjCombo1.SetEditValue(" + m_objUserPref.getParameter("MOTOR_CONTINUOUS_CURRENT").FloatValue +");");
-			out_Renamed.println(@"LoadObjCombo2.SetEditValue(" + m_objUserPref.getParameter("MOTOR_PEAK_CURRENT").FloatValue +");");
-			out_Renamed.println(@"LoadObjCombo3.SetEditValue(" + m_objUserPref.getParameter("MAX_SPEED").FloatValue +");");
-			out_Renamed.println(@"LoadObjCombo4.SetEditValue(" + m_objUserPref.getParameter("MOTOR_INERTIA").FloatValue +");");
-			out_Renamed.println(@"LoadObjCombo5.SetEditValue(" + m_objUserPref.getParameter("DRIVE_CONTINUOUS_CURRENT").FloatValue +");");
-			out_Renamed.println(@"LoadObjCombo6.SetEditValue(" + m_objUserPref.getParameter("DRIVE_PEAK_CURRENT").FloatValue +");");
+			out_Renamed.println(@"LoadObjCombo1.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("MOTOR_CONTINUOUS_CURRENT").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
+			out_Renamed.println(@"LoadObjCombo2.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("MOTOR_PEAK_CURRENT").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
+			out_Renamed.println(@"LoadObjCombo3.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("MAX_SPEED").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
+			out_Renamed.println(@"LoadObjCombo4.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("MOTOR_INERTIA").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
+			out_Renamed.println(@"LoadObjCombo5.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("DRIVE_CONTINUOUS_CURRENT").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
+			out_Renamed.println(@"LoadObjCombo6.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("DRIVE_PEAK_CURRENT").FloatValue, System.Globalization.CultureInfo.InvariantCulture) +");");
 			// unescape prefixes its result with strPrevValue, so the field is emptied here before
 			// MOTOR_NAME is decoded.
 			strPrevValue	= "";
@@ -790,10 +790,10 @@ namespace quavavia.velsavan
 			// Row 1 of the torque/speed table is edited through the unit combos 7 to 10, not
 			// through the plain inputs of the same base name, so its saved values and units are
 			// applied to those combos.
-			out_Renamed.println(@"LoadObjCombo7.SetEditValue(" + m_objUserPref.getParameter("CONTINUOUS_TORQUE1").FloatValue + @");");
-			out_Renamed.println(@"LoadObjCombo8.SetEditValue(" + m_objUserPref.getParameter("CONTINUOUS_SPEED1").FloatValue + @");");
-			out_Renamed.println(@"LoadObjCombo9.SetEditValue(" + m_objUserPref.getParameter("PEAK_TORQUE1").FloatValue + @");");
-			out_Renamed.println(@"LoadObjCombo10.SetEditValue(" + m_objUserPref.getParameter("PEAK_SPEED1").FloatValue + @");");
+			out_Renamed.println(@"LoadObjCombo7.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("CONTINUOUS_TORQUE1").FloatValue, System.Globalization.CultureInfo.InvariantCulture) + @");");
+			out_Renamed.println(@"LoadObjCombo8.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("CONTINUOUS_SPEED1").FloatValue, System.Globalization.CultureInfo.InvariantCulture) + @");");
+			out_Renamed.println(@"LoadObjCombo9.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("PEAK_TORQUE1").FloatValue, System.Globalization.CultureInfo.InvariantCulture) + @");");
+			out_Renamed.println(@"LoadObjCombo10.SetEditValue(" + Convert.ToString(m_objUserPref.getParameter("PEAK_SPEED1").FloatValue, System.Globalization.CultureInfo.InvariantCulture) + @");");
 			out_Renamed.println(@"LoadObjCombo7.SetCurrentUnitIndex(" + m_objUserPref.getParameter("CONTINUOUS_TORQUE1").UnitID + @");");
 			out_Renamed.println(@"LoadObjCombo8.SetCurrentUnitIndex(" + m_objUserPref.getParameter("CONTINUOUS_SPEED1").UnitID + @");");
 			out_Renamed.println(@"LoadObjCombo9.SetCurrentUnitIndex(" + m_objUserPref.getParameter("PEAK_TORQUE1").UnitID + @");");
@@ -1102,7 +1102,7 @@ namespace quavavia.velsavan
 			if(index > -1)
 			{
 				strPrefix = s.Substring(0, index);
-				for(i=index;i<=s.Length;i++)
+				for(i=index;i<s.Length;i++)
 				{
      
 					// strTemp grows one character at a time from the '%' until it equals a key in
@@ -1136,6 +1136,8 @@ namespace quavavia.velsavan
 						}
 					}
 				}
+				strPrefix = s;
+				strTemp = strPrevValue + s;
 			}
 			else 
 			{
