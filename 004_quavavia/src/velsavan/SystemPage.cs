@@ -344,8 +344,8 @@ namespace quavavia.velsavan
 			out_Renamed.println(" var v_motorOptions = document.getElementById('cellMotorOptions');");
 			out_Renamed.println("");
 
-			// The name list has room for seven families. An eighth row makes checkBoxNames[i ++]
-			// throw IndexOutOfRangeException.
+			// The name list starts with room for seven families, grows when more rows are read
+			// and is cut to the families read.
 			string[] checkBoxNames = new string[7];
 			int i = 0;
 			
@@ -357,6 +357,8 @@ namespace quavavia.velsavan
 					Value = Rs.GetInt32( 0 );
 					Text = System.Convert.ToString(Rs[1]);
 
+					if (i == checkBoxNames.Length)
+						Array.Resize(ref checkBoxNames, checkBoxNames.Length * 2);
 					checkBoxNames[i ++] = Text;
 
 						out_Renamed.println(" v_motorOptions.appendChild( getNewCheckBoxElement( '" + Text + "', '" + Value + "') );");
@@ -369,6 +371,8 @@ namespace quavavia.velsavan
 						else
 							out_Renamed.println("document.forms[0]." + Text + ".checked = false; \n");
 				}
+
+			Array.Resize(ref checkBoxNames, i);
 
 			Value = -999;
 			Text = "ALL";
