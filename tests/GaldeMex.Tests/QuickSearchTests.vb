@@ -115,6 +115,24 @@ Public Class QuickSearchTests
     End Sub
 
     ''' <summary>
+    ''' The list of all combinations numbers its rows over all of them. Sorted by available peak torque,
+    ''' YSM-M1's, below the criteria, comes first, and its row opens YSM-M1.
+    ''' </summary>
+    <Fact>
+    Public Sub ARowOfTheListOfAllCombinationsOpensThatCombination()
+        RunProgram(Sub()
+                       OpenQuickSearch()
+                       Search(PeakAt3000)
+                       Follow("webcdbroker:SortQSResultsUsing(4,0)")
+                       Follow("webcdbroker:ShowQSResultsFor(-999)")
+                       Assert.StartsWith("YSM-M1 MMC-SD-2.4-230 230 1.455 ", Rows()(0))
+                       Follow("webcdbroker:ShowQSResultsFor(0)")
+
+                       Assert.Contains("var vMotor = 'YSM-M1';", Js("QSSolutionData.js"))
+                   End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The detail page's Print link (javascript:openQSPrintPage();) has the print page written, then
     ''' its script opens it in a new window: a new frmPopup.
     ''' </summary>
@@ -132,6 +150,9 @@ Public Class QuickSearchTests
                        Dim printPage As String = File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/QSPrintPage.htm")
                        Assert.Contains("AKM-M1", printPage)
                        Assert.Contains("DSA-06", printPage)
+                       ' The brake's derating is a torque, in the torque unit of the figures.
+                       Assert.Matches("continuous torque ratings by:\s+0\.05\s+N-m\s+\.", printPage)
+                       Assert.Matches("Derating factor \(\s+N-m\s+\)", printPage)
                        Assert.Equal(popups + 1, Application.OpenForms.OfType(Of frmPopup).Count())
                        Dim popup As frmPopup = Application.OpenForms.OfType(Of frmPopup).Last()
                        Assert.True(popup.Visible)
