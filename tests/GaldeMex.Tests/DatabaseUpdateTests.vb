@@ -39,6 +39,26 @@ Public Class DatabaseUpdateTests
                       "frmFinish: NordaZa - System Sizing has been updated. Current NordaZa Database Version: 5.2.3"}, seen)
     End Sub
 
+    ''' <summary>
+    ''' A package that adds an eighth motor family: the quick search and system pages list it with
+    ''' the seven before it.
+    ''' </summary>
+    <Fact>
+    Public Sub AnEighthMotorFamilyIsOfferedOnTheQuickSearchAndSystemPages()
+        Dim families As String() = {"1", "AKM", "", "2", "CDDR", "", "3", "DDR", "", "4", "FSM", "", "5", "LSM", "", "6", "MSM", "", "7", "YSM", "", "8", "KBM", ""}
+        UpdateFrom({"2.2"}, "create table [Pl_MotorFamily$] (MotorFamilyID text, MotorFamily text, [END] text)", families,
+            Sub()
+                Follow("webcdbroker:QuickSearch()")
+                Assert.Contains("getNewCheckBoxElement( 'KBM', '8')", File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/JS/QuickSearchPage.js"))
+
+                Follow("webcdbroker:ExitQuickSearch()")
+                Answer = AddressOf ProfileResultsTests.AnswerNo
+                Follow("webcdbroker:ProjNew(LEADSCREW)")
+                Follow("webcdbroker:AxisOpen(Axis%201)")
+                Assert.Contains("getNewCheckBoxElement( 'KBM', '8')", File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/System.htm"))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub PackageOfLowerVersionIsRefusedAndChangesNothing()
         Dim seen As List(Of String) = UpdateChangingNothing("1.9", FeedbackSheet, FeedbackRows)
