@@ -77,6 +77,19 @@ Public Class PrintExportTests
             End Sub)
     End Sub
 
+    ' The rack and pinion's rows each name their own unit: the thrust in N after the masses in kg.
+    <Fact>
+    Public Sub Print_OfARackAndPinionAxis_NamesTheThrustsUnit()
+        SystemLoadTests.Run("RACKPINION", Sub()
+                                              SystemLoadTests.Leave(Stored("SYSTEMPAGE"), "Load.htm")
+                                              SystemLoadTests.Leave(SystemLoadTests.Loads("RACKPINION")(0), "MultiSegmentMotion.htm")
+                                              SystemLoadTests.Leave(ProfileResultsTests.IndexMove, "Results.htm")
+                                              WhileAnswering(Sub() My.Forms.MDIParent_Renamed.mnuFilePrint.PerformClick())
+                                              Dim text As String = Regex.Replace(Regex.Replace(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Printpage.htm"), "<[^>]*>|&nbsp;", " "), "\s+", " ")
+                                              Assert.Contains("Const Speed Thrust Force : 40 N ", text)
+                                          End Sub)
+    End Sub
+
     ' J11: Export to Word: the person saves under the proposed name in a folder of theirs; Word opens
     ' the export page and saves it there; frmProgressBar's Open shows the document and closes.
     <Fact>
