@@ -1,8 +1,8 @@
 ''' <summary>
-''' Utilities > Update Database (gaps/vb.md J13, data-and-files.md U1–U6): on the home page a person
+''' Utilities > Update Database: on the home page a person
 ''' opens frmDBUpdater, names an .mse package and clicks Next; frmProgress checks the package's
 ''' version against the database's and replaces each table the package lists; frmFinish shows the
-''' outcome. The package is an SQLite file whose tables are named like the workbook's sheets (DESIGN.md).
+''' outcome. The package is an SQLite file whose tables are named like the workbook's sheets.
 ''' </summary>
 Public Class DatabaseUpdateTests
 

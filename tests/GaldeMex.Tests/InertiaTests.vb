@@ -1,5 +1,5 @@
 ''' <summary>
-''' The inertia calculator (gaps/vb.md J14): InertiaPage writes the calculator's pages, the calculator
+''' The inertia calculator: InertiaPage writes the calculator's pages, the calculator
 ''' opens in frmPopup, its result goes into the axis through StoreInertiaData, and Utilities > Inertia
 ''' Calculator is offered again once the popup is closed. The calculator's own script (it works out
 ''' the inertia of the shapes) never runs here; what it would write into the page is set on the page.

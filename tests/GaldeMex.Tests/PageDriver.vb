@@ -3,8 +3,8 @@ Imports System.Runtime.ExceptionServices
 Imports System.Threading
 
 ''' <summary>
-''' Drives the started program's pages as its browser and a person would (DESIGN.md, "Jobs without a
-''' browser engine"): links are followed by navigating frmMain's browser (a page of the program's
+''' Drives the started program's pages as its browser and a person would:
+''' links are followed by navigating frmMain's browser (a page of the program's
 ''' folder, or a webcdbroker:Action(args) link that frmMain hands to the broker), and before leaving a
 ''' page the value its script would have put into the webcdintfhandle input is set on that input.
 ''' Forms the program opens meanwhile (dialogs, message boxes) go to Answer, as a person meets them.

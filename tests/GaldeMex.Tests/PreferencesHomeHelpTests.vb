@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Preferences, home page, About, Help and reference links (gaps/vb.md J15, J16, J22, J24, J25), run
+''' Preferences, home page, About, Help and reference links, run
 ''' from the program's start through its pages, menus and broker as a person would.
 ''' </summary>
 Public Class PreferencesHomeHelpTests

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Print, export to Word and export of the motion profile to CSV (gaps/vb.md §3 J10–J12) on the
+''' Print, export to Word and export of the motion profile to CSV on the
 ''' lead-screw axis of ProfileResultsTests with its fourth valid solution chosen: AKM-M2 on
 ''' MMC-SD-1.3-460 at 400 V, peak torque 1.854 of 10.93 N-m available, no shunt needed.
 ''' </summary>
@@ -60,7 +60,7 @@ Public Class PrintExportTests
                    End Sub)
     End Sub
 
-    ' J10: File > Print from the results page writes Printpage.htm from the whole axis; the page's
+    ' File > Print from the results page writes Printpage.htm from the whole axis; the page's
     ' script (openPrintpage, run here as it would) opens it in a new popup window.
     <Fact>
     Public Sub Print_WritesThePrintPageOfTheAxis_AndOpensItInANewPopup()
@@ -90,7 +90,7 @@ Public Class PrintExportTests
                                           End Sub)
     End Sub
 
-    ' J11: Export to Word: the person saves under the proposed name in a folder of theirs; Word opens
+    ' Export to Word: the person saves under the proposed name in a folder of theirs; Word opens
     ' the export page and saves it there; frmProgressBar's Open shows the document and closes.
     <Fact>
     Public Sub ExportToWord_SavesTheAxisReportWhereThePersonChose()
@@ -108,7 +108,7 @@ Public Class PrintExportTests
             End Sub)
     End Sub
 
-    ' J12: Export profile to CSV in 8 slices of 0.1 s: up 0.5 x 4.5 x 0.1^2 = 22.5 mm, two slices of
+    ' Export profile to CSV in 8 slices of 0.1 s: up 0.5 x 4.5 x 0.1^2 = 22.5 mm, two slices of
     ' 0.45 x 0.1 = 45 mm, down 22.5 mm, then the dwell.
     <Fact>
     Public Sub ExportProfileToCSV_WritesTheMoveInTimeSlices()

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Sizing a lead-screw axis from the program's start (gaps/vb.md §3 J20, J21, J7 ExitAxis): the
+''' Sizing a lead-screw axis from the program's start: the
 ''' motion profile page, the results with motor selection, and power sizing. The system, load and
 ''' profile pages' data are the strings their scripts would put into webcdintfhandle.
 ''' </summary>
@@ -117,7 +117,7 @@ Public Class ProfileResultsTests
                    End Sub)
     End Sub
 
-    ' J20: the index move entered on the profile page is kept with the axis and shown again in SI
+    ' The index move entered on the profile page is kept with the axis and shown again in SI
     ' when the axis is reopened; the units script follows the units the move was entered in.
     <Fact>
     Public Sub IndexMove_IsShownAgainWhenTheAxisIsReopened_WithItsUnits()
@@ -145,7 +145,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J20: multi-segment profiles; the same move as four segments needs the same motors as the index.
+    ' Multi-segment profiles; the same move as four segments needs the same motors as the index.
     <Fact>
     Public Sub SegmentsOfTheSameMove_GiveTheSameSolutionsAsTheIndexMove()
         Run(Sub()
@@ -164,7 +164,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J20: ChangeProfileDomain switches the profile page between the cam and the velocity templates.
+    ' ChangeProfileDomain switches the profile page between the cam and the velocity templates.
     <Fact>
     Public Sub ChangeProfileDomain_ShowsTheCamPageAndBack()
         Run(Sub()
@@ -181,7 +181,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J20: the page's script hands the velocity points to window.external.PaintGraph, which writes the
+    ' The page's script hands the velocity points to window.external.PaintGraph, which writes the
     ' graph as a GIF and puts it into the page.
     <Fact>
     Public Sub PaintGraph_WritesTheProfileGraphAndShowsItInThePage()
@@ -198,7 +198,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: which seed combinations move the axis, and why the others fail (the hand calculation above).
+    ' Which seed combinations move the axis, and why the others fail (the hand calculation above).
     <Fact>
     Public Sub Results_ListTheCombinationsThatMeetTheMargins_AndWhyTheOthersFail()
         Run(Sub()
@@ -218,7 +218,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: SortResultsUsing(4, 1): available peak torque, descending; kept in the system page.
+    ' SortResultsUsing(4, 1): available peak torque, descending; kept in the system page.
     <Fact>
     Public Sub SortResultsUsing_OrdersTheSolutionsByAvailablePeakTorque()
         Run(Sub()
@@ -232,7 +232,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: ShowResultsFor(3) shows the fourth valid solution with its torque-speed graph and shunt
+    ' ShowResultsFor(3) shows the fourth valid solution with its torque-speed graph and shunt
     ' figures: bus limit 0.5 x 470 uF x (780^2 - (400 x 1.414)^2) = 67.77 J; the down segment gives back
     ' (-0.72809 x 0.9 - 1.6e-4 x 2827.4) N-m x 141.37 rad/s x 0.1 s = -15.66 J, so no shunt is needed.
     ' Back to the list, the shown combination is the selected one.
@@ -263,7 +263,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: UpdateAppSelection takes the selection page's choice (AKM motors, 230 V, with brake) into
+    ' UpdateAppSelection takes the selection page's choice (AKM motors, 230 V, with brake) into
     ' the system page. 230 V keeps voltage ids 3 and 2: combinations 2 and 3, now with the brake
     ' rotor 3.9e-5: peak 1.4014 + 3.9e-5 x 2827.4 = 1.512, ratio 3.793e-4 / 3.9e-5 = 9.725.
     <Fact>
@@ -285,7 +285,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: checkStatus(2) goes to the results; with a motor family that has no motor (CDDR, 2) no
+    ' CheckStatus(2) goes to the results; with a motor family that has no motor (CDDR, 2) no
     ' combination is left and the no-solution page says so.
     <Fact>
     Public Sub CheckStatus_WithNoCombinationForTheFilter_ShowsTheNoSolutionPage()
@@ -301,7 +301,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21, branches: no profile entered names the profile as the fault; an axis too heavy for every
+    ' Branches: no profile entered names the profile as the fault; an axis too heavy for every
     ' combination (2000 kg) lists none as valid, all of them failing on torque.
     <Fact>
     Public Sub Results_WithoutProfile_OrTooHeavyForAll_ShowNoValidSolution()
@@ -321,7 +321,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J21: ShowFeedbackFor writes Feedback.htm from the encoder data and opens it in the popup: counts
+    ' ShowFeedbackFor writes Feedback.htm from the encoder data and opens it in the popup: counts
     ' per motor revolution, and per mm of travel through the 10 mm/rev screw; a pair missing from
     ' the seed shows NA.
     <Fact>
@@ -346,7 +346,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J7 ExitAxis, power sizing of the chosen system (AKM-M2 on MMC-SD-1.3-460 at 400 V). Energy per
+    ' ExitAxis, power sizing of the chosen system (AKM-M2 on MMC-SD-1.3-460 at 400 V). Energy per
     ' segment = (load torque without the screw and coupling inertia + rotor torque) x average speed x
     ' time: up (1.26003 + 1.6e-4 x 2827.4) x 141.37 x 0.1 = 24.209 J, run 0.22552 x 282.74 x 0.2 =
     ' 12.753 J, down -1.10767 x 141.37 x 0.1 = -15.659 J. Bus (24.209 + 12.753) / 0.8 = 46.20 W,
@@ -371,7 +371,7 @@ Public Class ProfileResultsTests
             End Sub)
     End Sub
 
-    ' J20/J21 for a product set: a rotary indexer axis uses the Template_ProdSet pages and lists the
+    ' For a product set: a rotary indexer axis uses the Template_ProdSet pages and lists the
     ' indexers fitted with the seed motors (5 kg at 50 mm radius of gyration, 90 degrees in 0.3 s).
     <Fact>
     Public Sub ProductSet_ProfileAndResultsPagesListTheIndexers()

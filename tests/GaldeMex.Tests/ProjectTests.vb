@@ -2,8 +2,8 @@ Imports System.Text.RegularExpressions
 Imports System.Threading
 
 ''' <summary>
-''' Projects and axes from the program's start (gaps/vb.md §3 J2, J4–J9; the .mpj of
-''' gaps/data-and-files.md §2.3): new, axes, save, open, delete, close. Dialogs are answered as a
+''' Projects and axes from the program's start:
+''' new, axes, save, open, delete, close. Dialogs are answered as a
 ''' person would: a message box by its button, a file dialog by typing the file name and clicking
 ''' Save or Open, frmGetAxisName by typing a name and clicking OK.
 ''' </summary>
@@ -137,7 +137,7 @@ Public Class ProjectTests
 
     Const SaveQuestion As String = "Do you want to save the changes ?"
 
-    ' J4: a new project starts as Untitled Project with Axis 1 of the chosen load; New with a
+    ' A new project starts as Untitled Project with Axis 1 of the chosen load; New with a
     ' changed project open asks first: Yes saves it (a new file is named in the save dialog),
     ' Cancel keeps it open.
     <Fact>
@@ -170,7 +170,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J7: axes are added and inserted as "Axis N", opened on each of their pages, saved when left,
+    ' Axes are added and inserted as "Axis N", opened on each of their pages, saved when left,
     ' renamed (a name in use, whatever its case, or an empty one is refused), shown or hidden and
     ' deleted after confirmation; MultiAxisDetail.xml, PowerSizing.xml and the temp files follow.
     <Fact>
@@ -227,7 +227,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J6: Save names an untitled project in the save dialog and writes the .mpj of §2.3; Save As
+    ' Save names an untitled project in the save dialog and writes the .mpj; Save As
     ' asks for a new name; each joins the recent files (SystemSizingMRU.xml, the File menu, newest
     ' first), and a recent-file item opens its project.
     <Fact>
@@ -267,7 +267,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J5, J6: a cancelled save dialog writes nothing and leaves the project untitled; a file that is
+    ' A cancelled save dialog writes nothing and leaves the project untitled; a file that is
     ' not a project, or a recent file that is gone, is refused and the open project stays.
     <Fact>
     Public Sub CancelledSaveAndRefusedFiles_LeaveTheOpenProjectAsItWas()
@@ -297,7 +297,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J5: a two-axis project saved, closed and opened again (File > Open) comes back with its axes
+    ' A two-axis project saved, closed and opened again (File > Open) comes back with its axes
     ' and the same values on their pages.
     <Fact>
     Public Sub TwoAxisProject_SavedAndOpenedAgain_ShowsTheSamePages()
@@ -341,7 +341,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J5 and J2 from the command line: a project given to the program opens on the project page;
+    ' From the command line: a project given to the program opens on the project page;
     ' an application file (.msz, here written by the old single-application Save As) is offered
     ' for conversion, and Yes replaces it by a project of that name with one axis.
     <Fact>
@@ -381,7 +381,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J8: a project file is deleted only after confirmation, and leaves the recent files; J5: the
+    ' A project file is deleted only after confirmation, and leaves the recent files; the
     ' home page's "Open project" link then asks for the project to open.
     <Fact>
     Public Sub DeleteProject_AfterConfirmation_LeavesTheRecentFiles()
@@ -415,7 +415,7 @@ Public Class ProjectTests
             End Sub)
     End Sub
 
-    ' J9: closing the project (from an axis page) offers to save the changes, then drops the temp
+    ' Closing the project (from an axis page) offers to save the changes, then drops the temp
     ' files and goes home; File > Exit asks as the close box does, and Cancel keeps the program
     ' and the project. (Yes or No there ends the process, which would end the test host.)
     <Fact>

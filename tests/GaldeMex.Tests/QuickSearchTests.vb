@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Quick search of motors and drives (gaps/vb.md §3 J23) on the seed database, from the program's
+''' Quick search of motors and drives on the seed database, from the program's
 ''' start: Home.htm, then webcdbroker:QuickSearch(). The criteria are what QuickSearch.htm's script
 ''' puts into webcdintfhandle before its Search link goes to QSSolutionList.htm.
 ''' </summary>

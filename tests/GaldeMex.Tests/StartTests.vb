@@ -1,5 +1,5 @@
 ''' <summary>
-''' The program's start (gaps/vb.md §2 and J1): frmMain_Load checks the versions, writes the home page,
+''' The program's start: frmMain_Load checks the versions, writes the home page,
 ''' creates the page objects and sends the browser to Default.htm.
 ''' </summary>
 Public Class StartTests

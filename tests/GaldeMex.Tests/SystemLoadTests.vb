@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' Describing an axis from the program's start (issue 7; gaps/vb.md §3 J4, J7, J17–J19): the home
+''' Describing an axis from the program's start: the home
 ''' page's new-project link, the axis opened from the project page, then the System, Reduction and
 ''' Load pages. Before a page is left, its webcdintfhandle input gets what the page's script would put
 ''' there: the page strings of SizingStringFactory (Name=type~text~value~unit~entity~entered, units of
@@ -114,7 +114,7 @@ Public Class SystemLoadTests
         Assert.Equal(IndexMove, Stored("PROFILEPAGE"))
     End Sub
 
-    ' J17: the choices of the system page are kept under SYSTEMPAGE with the axis's safety margins,
+    ' The choices of the system page are kept under SYSTEMPAGE with the axis's safety margins,
     ' and the pages show them.
     <Fact>
     Public Sub SystemPage_KeepsLoadReducerDriveVoltageAndBrake()
@@ -147,7 +147,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J18 with LoadReducer and SetReducerEntryType: a reducer chosen on the reduction page, entered
+    ' LoadReducer and SetReducerEntryType: a reducer chosen on the reduction page, entered
     ' by model or (SIMPLE, as reducer 2) as a plain gearbox, is kept under REDUCTIONPAGE and shown
     ' again when the axis is reopened on that page.
     <Theory>
@@ -182,7 +182,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J19: the load of each type, the rotary indexer of a product-set project included, is kept under
+    ' The load of each type, the rotary indexer of a product-set project included, is kept under
     ' LOADPAGE and shown again when the axis is reopened on that page.
     <Theory>
     <InlineData("LEADSCREW")>
@@ -214,7 +214,7 @@ Public Class SystemLoadTests
                   End Sub)
     End Sub
 
-    ' J19: an orientation outside -90..+90 deg keeps the person on the load page; an angle below the
+    ' An orientation outside -90..+90 deg keeps the person on the load page; an angle below the
     ' horizontal is kept as the same angle in 0..360 and shown as entered.
     <Fact>
     Public Sub LoadPage_OrientationOutsidePlusMinus90_KeepsThePersonOnThePage()
@@ -235,7 +235,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 LoadMSLoad: going from a linear to a rotary load asks, and OK resets the motion profile.
+    ' LoadMSLoad: going from a linear to a rotary load asks, and OK resets the motion profile.
     <Fact>
     Public Sub LoadMSLoad_ToARotaryLoad_AsksAndResetsTheMotion()
         Run("LEADSCREW", Sub()
@@ -248,7 +248,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 ResetAllProfile: a rotary load chosen over a linear one drops the motion and shows the system page again.
+    ' ResetAllProfile: a rotary load chosen over a linear one drops the motion and shows the system page again.
     <Fact>
     Public Sub ResetAllProfile_DropsTheMotionAndShowsTheSystemPage()
         Run("LEADSCREW", Sub()
@@ -261,7 +261,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 ChangeToRotary and ChangeToLinear: both ask before the motion is reset and go to the load
+    ' ChangeToRotary and ChangeToLinear: both ask before the motion is reset and go to the load
     ' page; Cancel keeps the motion, OK drops it.
     <Fact>
     Public Sub ChangeToRotaryAndToLinear_AskBeforeTheMotionIsReset()
@@ -282,7 +282,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 ChangeToMultiSeg and ChangeToIndexing: the motion page's links switch PROFILE_TYPE.
+    ' ChangeToMultiSeg and ChangeToIndexing: the motion page's links switch PROFILE_TYPE.
     <Fact>
     Public Sub ChangeToMultiSegAndBackToIndexing_SwitchTheProfileType()
         Run("LEADSCREW", Sub()
@@ -297,7 +297,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 ChangeSelection: the motor selection by database or user-defined motors.
+    ' ChangeSelection: the motor selection by database or user-defined motors.
     <Fact>
     Public Sub ChangeSelection_SetsTheSelectionType()
         Run("LEADSCREW", Sub()
@@ -309,7 +309,7 @@ Public Class SystemLoadTests
                          End Sub)
     End Sub
 
-    ' J17 ValidateSizingStore: leaving the system page with other reducer and load types drops the
+    ' ValidateSizingStore: leaving the system page with other reducer and load types drops the
     ' reducer and load entered for the old ones.
     <Fact>
     Public Sub SystemPage_OtherTypes_DropTheReducerAndLoadOfTheOldOnes()

@@ -1,7 +1,7 @@
 -- The motor database as SQL text. The Jet stand-in (stubs/OleDb) builds Data/NordaZa.mdb, an SQLite file, from this
 -- file when it first opens the database. Tables hold the data; views stand for the saved queries that the code names.
 -- Units as the code reads them: torque N·m, speed rpm, inertia kg·m², voltage V, capacitance µF, power W, resistance Ω.
--- Ids are single digits and labels hold no quotes or spaces where the pages put them into script (gaps §1.3).
+-- Ids are single digits and labels hold no quotes or spaces where the pages put them into script.
 
 CREATE TABLE version (MAJORVERSION TEXT, MINORVERSION TEXT);
 
