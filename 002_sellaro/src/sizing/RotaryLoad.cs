@@ -167,34 +167,29 @@ namespace sellaro.sizing
 		
 		public virtual float computeInitialVelocity()
 		{
-			float value_Renamed = ((float) m_objSegment.getSIValue(MotionSegment.INITIAL_VELOCITY));
-			return value_Renamed;
+			return m_objSegment.getSIValue(MotionSegment.INITIAL_VELOCITY);
 		}
 		
 		public virtual float computeFinalVelocity()
 		{
 			
-			float value_Renamed = ((float) m_objSegment.getSIValue(MotionSegment.FINAL_VELOCITY));
-			return value_Renamed;
+			return m_objSegment.getSIValue(MotionSegment.FINAL_VELOCITY);
 		}
 		
 		public virtual float computeDisplacement()
 		{
-			float value_Renamed = ((float) m_objSegment.getSIValue(MotionSegment.DISPLACEMENT));
-			return value_Renamed;
+			return m_objSegment.getSIValue(MotionSegment.DISPLACEMENT);
 		}
 		
 		public virtual float computeAcceleration()
 		{
-			float value_Renamed = ((float) m_objSegment.getSIValue(MotionSegment.ACCELERATION));
-			return value_Renamed;
+			return m_objSegment.getSIValue(MotionSegment.ACCELERATION);
 		}
 		
 		public virtual float computeTime()
 		{
 			
-			float value_Renamed = ((float) m_objSegment.getSIValue(MotionSegment.TIME));
-			return value_Renamed;
+			return m_objSegment.getSIValue(MotionSegment.TIME);
 		}
 		
 		/// <summary>
