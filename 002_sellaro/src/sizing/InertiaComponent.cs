@@ -127,19 +127,19 @@ namespace sellaro.sizing
 		/// </summary>
 		/// <param name="index">is the value to find the component at
 		/// </param>
-		/// <param name="value_Renamed">is the float value of the Parameter at the given index
+		/// <param name="value">is the float value of the Parameter at the given index
 		/// @
 		/// </param>
 		/// <param name="unitID">integer is the value of the Unit with which the value
 		/// is going to be set
 		/// 
 		/// </param>
-		public virtual void  setValue(string index, float value_Renamed, int unitID)
+		public virtual void  setValue(string index, float value, int unitID)
 		{
 			// There is no null check here, so an unknown key throws NullReferenceException rather
 			// than the CollectionException that the getters throw.
 			Parameter objParameter = (Parameter) m_objInertiaCompHash[index];
-			objParameter.FloatValue = value_Renamed;
+			objParameter.FloatValue = value;
 			objParameter.UnitID = unitID;
 			return ;
 		}
@@ -150,17 +150,17 @@ namespace sellaro.sizing
 		/// </summary>
 		/// <param name="index">is the value to find the component at
 		/// </param>
-		/// <param name="value_Renamed">is the string value of the Parameter at the given index
+		/// <param name="value">is the string value of the Parameter at the given index
 		/// @
 		/// </param>
 		/// <param name="unitID">integer is the value of the Unit with which the value
 		/// is going to be set
 		/// 
 		/// </param>
-		public virtual void  setStringValue(string index, string value_Renamed, int unitID)
+		public virtual void  setStringValue(string index, string value, int unitID)
 		{
 			Parameter objParameter = (Parameter) m_objInertiaCompHash[index];
-			objParameter.StringValue = value_Renamed;
+			objParameter.StringValue = value;
 			objParameter.UnitID = unitID;
 			return ;
 		}

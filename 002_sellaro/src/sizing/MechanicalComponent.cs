@@ -354,12 +354,12 @@ namespace sellaro.sizing
 		/// The purpose of this method is for specially efficiency conscious clients to not create
 		/// the Actuator/Reducer every time to modify a parameter.
 		/// </summary>
-		virtual public void  setValue(System.String index, float value_Renamed, int unitID)
+		virtual public void  setValue(System.String index, float value, int unitID)
 		{
 			//retrieve the parameter with the index.
 			Parameter objParameter = (Parameter) m_objHash[index];
 			//modify the value.
-			objParameter.FloatValue = value_Renamed;
+			objParameter.FloatValue = value;
 			objParameter.UnitID = unitID;
 		}
 		
@@ -367,14 +367,14 @@ namespace sellaro.sizing
 		/// The purpose of this method is the intended to be a convinience method which enables the user to set the
 		/// parameter value directly in the default unit (SI).
 		/// </summary>
-		virtual public void  setSIValue(System.String index, float value_Renamed, int unitID)
+		virtual public void  setSIValue(System.String index, float value, int unitID)
 		{
 			//retrieve the parameter with the index.
 			Parameter objParameter = (Parameter) m_objHash[index];
 			UnitConverter objConv = new UnitConverter();
-			objConv.ConvertToSI(value_Renamed, objParameter.UnitEntityID, objParameter.UnitID);
+			objConv.ConvertToSI(value, objParameter.UnitEntityID, objParameter.UnitID);
 			//modify the value.
-			objParameter.FloatValue = value_Renamed;
+			objParameter.FloatValue = value;
 			objParameter.UnitID = unitID;
 		}
 		/// <summary> Sets the parameter value with a new Parameter object.

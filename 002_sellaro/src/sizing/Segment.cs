@@ -38,7 +38,7 @@ namespace sellaro.sizing
 		public abstract float getSIValue(int index);
 		
 		/// Set Function that sets the value of an attribute. This value is always assumed to be in SI units.
-		public abstract void  setSIValue(int index, float value_Renamed);
+		public abstract void  setSIValue(int index, float value);
 		
 		public Segment()
 		{

@@ -122,10 +122,10 @@ namespace sellaro.sizing {
 		
 		/// <summary> This method is used to set the value of a parameter in SI </summary>
 		
-		public override void  setSIValue(int index, float value_Renamed)
+		public override void  setSIValue(int index, float value)
 		{
             int i = index;
-            float f = value_Renamed;
+            float f = value;
 			// The index is boxed as an int key, so getSIValue must be called with the same int to
 			// find the value.
 			m_objHash[i] = f;

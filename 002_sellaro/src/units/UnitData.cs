@@ -389,40 +389,40 @@ namespace sellaro.units
 		/// Processes an end element and sets its value on the current unit
 		/// </summary>
 		/// <param name="name">the string whose name is to be processed</param>
-		/// <param name="value_Renamed">the value of the element to be processed</param>
-		public virtual void  endElement(System.String name, System.String value_Renamed)
+		/// <param name="value">the value of the element to be processed</param>
+		public virtual void  endElement(System.String name, System.String value)
 		{
 			// Every parsed field is echoed to the console while loading.
-			System.Console.Out.WriteLine(name + " " + value_Renamed);
+			System.Console.Out.WriteLine(name + " " + value);
 			if (name.Equals("ID"))
 			{
-				m_objUnit.UnitID = System.Int32.Parse(value_Renamed);
+				m_objUnit.UnitID = System.Int32.Parse(value);
 			}
 			if (name.Equals("NAME"))
 			{
-				m_objUnit.UnitName = value_Renamed;
+				m_objUnit.UnitName = value;
 			}
 			if (name.Equals("CONV"))
 			{
 				// float.Parse follows the current culture, so the decimal separator in the file
 				// must suit it.
-				m_objUnit.Conversion = (float) (float.Parse(value_Renamed));
+				m_objUnit.Conversion = (float) (float.Parse(value));
 			}
 			if (name.Equals("SYSTEM"))
 			{
-				m_objUnit.Unit_System = value_Renamed;
+				m_objUnit.Unit_System = value;
 			}
 			if (name.Equals("isSIDEFAULT"))
 			{
-				m_objUnit.SI_Default = System.Int32.Parse(value_Renamed);
+				m_objUnit.SI_Default = System.Int32.Parse(value);
 			}
 			if (name.Equals("METRICDEFAULT"))
 			{
-				m_objUnit.Metric_Default = System.Int32.Parse(value_Renamed);
+				m_objUnit.Metric_Default = System.Int32.Parse(value);
 			}
 			if (name.Equals("IMPERIALDEFAULT"))
 			{
-				m_objUnit.Imperial_Default = System.Int32.Parse(value_Renamed);
+				m_objUnit.Imperial_Default = System.Int32.Parse(value);
 			}
 		}
 	}

@@ -309,9 +309,9 @@ namespace quavavia.shunt
 		{
 			return m_fltAmplifierEnergyPercentVariance;
 		}
-		public virtual void  setm_objRotReflection(sellaro.sizing.RotaryReflections ref_Renamed)
+		public virtual void  setm_objRotReflection(sellaro.sizing.RotaryReflections rotaryReflections)
 		{
-			m_objRotReflection = ref_Renamed;
+			m_objRotReflection = rotaryReflections;
 		}
 		public virtual void  setm_objAppPreferences(quavavia.accessories.MSPreferences pref)
 		{

@@ -63,9 +63,9 @@ namespace quavavia.shunt
 		/// <summary>
 		/// The value is stored as given; null is not rejected.
 		/// </summary>
-		public virtual void  setm_strPartnumber(System.String string_Renamed)
+		public virtual void  setm_strPartnumber(System.String partNumber)
 		{
-			m_strPartnumber = string_Renamed;
+			m_strPartnumber = partNumber;
 		}
 	}
 }

@@ -140,9 +140,9 @@ namespace quavavia.velsavan
 			return m_strVoltage;
 		}
 
-		public static void setm_objRotReflection(sellaro.sizing.RotaryReflections ref_Renamed)
+		public static void setm_objRotReflection(sellaro.sizing.RotaryReflections rotaryReflections)
 		{
-			m_objRotReflection = ref_Renamed;
+			m_objRotReflection = rotaryReflections;
 		}
 		
 		public static void  setm_objAppPreferences(quavavia.accessories.MSPreferences pref)
