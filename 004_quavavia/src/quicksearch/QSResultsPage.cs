@@ -281,12 +281,7 @@ namespace quavavia.quicksearch
 		 *****************************************************************/
 		private void makeSolutionDetailDataScript()
 		{
-			// While the valid-only list is active, the page index counts within the selected subset,
-			// so it is mapped to a position among all solutions before the solution is fetched.
-			int index = (SOLUTION_STATE == QSResultsPage.SHOW_LIST_VALID && m_objSelector.SelectedSolutionCount > 0)
-				? m_objSelector.getSelectedSolutionIndexMapping(m_intSolutionIndex) : m_intSolutionIndex;
-
-			m_objSystemSizingSol = (SystemSizingSolution)m_objSelector.getSolution(index);
+			setCurrentSolution(m_intSolutionIndex);
 
 			out1.println("var vLineVoltage = '" + EncodeScriptString(((SystemSizingSolution) m_objSystemSizingSol).getParameter("SYS_VOLTAGE").StringValue) + "';");
 			out1.println("var vMotor = '" + EncodeScriptString(((SystemSizingSolution) m_objSystemSizingSol).getParameter("MOTORMODEL").StringValue) + "';");
@@ -719,6 +714,8 @@ namespace quavavia.quicksearch
 		 *****************************************************************/
 		public virtual void setCurrentSolution(int nIndex)
 		{
+			// While the valid-only list is active, the page index counts within the selected subset,
+			// so it is mapped to a position among all solutions before the solution is fetched.
 			int selectedSolutionIndex = (SOLUTION_STATE == QSResultsPage.SHOW_LIST_VALID && m_objSelector.SelectedSolutionCount > 0)
 				? m_objSelector.getSelectedSolutionIndexMapping(nIndex) : nIndex;
 			m_objSystemSizingSol = (SystemSizingSolution)m_objSelector.getSolution(selectedSolutionIndex);
