@@ -43,9 +43,14 @@ Public Class PrintExportTests
         Directory.CreateDirectory(Chosen)
     End Sub
 
+    ''' <summary>The page's text without its tags, each run of white space one space.</summary>
+    Shared Function PlainText(ByVal page As String) As String
+        Return Regex.Replace(Regex.Replace(page, "<[^>]*>|&nbsp;", " "), "\s+", " ")
+    End Function
+
     ''' <summary>The chosen solution's figures as the print and Word pages write them.</summary>
     Shared Sub AssertHoldsTheChosenSolution(ByVal page As String)
-        Dim text As String = Regex.Replace(Regex.Replace(page, "<[^>]*>|&nbsp;", " "), "\s+", " ")
+        Dim text As String = PlainText(page)
         For Each expected As String In {"Motor : AKM-M2", "Drive : MMC-SD-1.3-460", "Voltage : 400", "Shunt : Not Required", "Peak Torque Requirements : 1.854", "Torque Available : 10.93", "Appln. Cont. Torque of 0.7983 N-m at 163.2 rad/s"}
             Assert.Contains(expected, text)
         Next
@@ -85,7 +90,7 @@ Public Class PrintExportTests
                                               SystemLoadTests.Leave(SystemLoadTests.Loads("RACKPINION")(0), "MultiSegmentMotion.htm")
                                               SystemLoadTests.Leave(ProfileResultsTests.IndexMove, "Results.htm")
                                               WhileAnswering(Sub() My.Forms.MDIParent_Renamed.mnuFilePrint.PerformClick())
-                                              Dim text As String = Regex.Replace(Regex.Replace(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Printpage.htm"), "<[^>]*>|&nbsp;", " "), "\s+", " ")
+                                              Dim text As String = PlainText(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Printpage.htm"))
                                               Assert.Contains("Const Speed Thrust Force : 40 N ", text)
                                           End Sub)
     End Sub
