@@ -565,6 +565,7 @@ Module General
             GetPPTViewerPath = ""
         Else
             GetPPTViewerPath = CStr(key.GetValue(""))
+            key.Close()
         End If
     End Function
 
