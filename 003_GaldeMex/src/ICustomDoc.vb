@@ -10,5 +10,5 @@ Imports System.Windows.Forms
 ''' Lets the host attach its own IDocHostUIHandler to an MSHTML document.
 ''' </summary>
 <ComImport(), Guid("3050f3f0-98b5-11cf-bb82-00aa00bdce0b"), InterfaceType(ComInterfaceType.InterfaceIsIUnknown)> Public Interface ICustomDoc
-    <PreserveSig()> Sub SetUIHandler(ByRef customUIHandler As IDocHostUIHandler)
+    <PreserveSig()> Sub SetUIHandler(ByVal customUIHandler As IDocHostUIHandler)
 End Interface 'ICustomDoc
