@@ -34,8 +34,23 @@ Imports System.Windows.Forms
     <PreserveSig()> Function TranslateUrl(ByVal dwTranslate As Integer, <MarshalAs(UnmanagedType.BStr)> ByVal pchURLIn As String, <MarshalAs(UnmanagedType.BStr)> ByRef ppchURLOut As String) As Integer
     Function FilterDataObject(ByVal pDO As IDataObject) As IDataObject
 End Interface 'IDocHostUIHandler
-<ComImport(), Guid("3050f6d0-98b5-11cf-bb82-00aa00bdce0b")> Public Interface IDocHostUIHandler2
+<ComImport(), InterfaceType(ComInterfaceType.InterfaceIsIUnknown), Guid("3050f6d0-98b5-11cf-bb82-00aa00bdce0b")> Public Interface IDocHostUIHandler2
 Inherits IDocHostUIHandler
+    <PreserveSig()> Shadows Function ShowContextMenu(ByVal dwID As Integer, ByRef ppt As tagPoint, <MarshalAs(UnmanagedType.IUnknown)> ByVal pcmdtReserved As Object, <MarshalAs(UnmanagedType.IDispatch)> ByVal pdispReserved As Object) As Integer
+    Shadows Sub GetHostInfo(ByRef pInfo As DOCHOSTUIINFO)
+    Shadows Sub ShowUI(ByVal dwID As Integer, ByRef pActiveObject As Object, ByRef pCommandTarget As Object, ByRef pFrame As Object, ByRef pDoc As Object)
+    Shadows Sub HideUI()
+    Shadows Sub UpdateUI()
+    Shadows Sub EnableModeless(ByVal fEnable As Integer)
+    Shadows Sub OnDocWindowActivate(ByVal fActivate As Integer)
+    Shadows Sub OnFrameWindowActivate(ByVal fActivate As Integer)
+    Shadows Sub ResizeBorder(ByRef prcBorder As tagRECT, ByVal pUIWindow As Integer, ByVal fRameWindow As Integer)
+    <PreserveSig()> Shadows Function TranslateAccelerator(ByRef lpMsg As tagMSG, ByRef pguidCmdGroup As Guid, ByVal nCmdID As Integer) As Integer
+    Shadows Sub GetOptionKeyPath(<MarshalAs(UnmanagedType.BStr)> ByRef pchKey As String, ByVal dw As Integer)
+    Shadows Function GetDropTarget(ByRef pDropTarget As Object) As Object
+    Shadows Function GetExternal() As <MarshalAs(UnmanagedType.IDispatch)> Object
+    <PreserveSig()> Shadows Function TranslateUrl(ByVal dwTranslate As Integer, <MarshalAs(UnmanagedType.BStr)> ByVal pchURLIn As String, <MarshalAs(UnmanagedType.BStr)> ByRef ppchURLOut As String) As Integer
+    Shadows Function FilterDataObject(ByVal pDO As IDataObject) As IDataObject
     Sub GetOverrideKeyPath(<MarshalAs(UnmanagedType.BStr)> ByRef pchKey As String, ByVal dw As Integer)
 End Interface 'IDocHostUIHandler2
 ''' <summary>
