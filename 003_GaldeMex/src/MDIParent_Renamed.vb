@@ -774,7 +774,7 @@ Friend Class MDIParent_Renamed
                 res = MsgBox("Do you want to save the changes ?" _
                     , MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton1, strReleaseID)
                 If (res = MsgBoxResult.Yes) Then
-                    doProjSave()
+                    If (doProjSave() = DialogResult.Cancel) Then Exit Sub
                     bAxisSaved = True
                 ElseIf (res = MsgBoxResult.No) Then
                     bProjFileSaved = True
@@ -794,7 +794,7 @@ Friend Class MDIParent_Renamed
                 res = MsgBox("Do you want to save the changes ?" _
                     , MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.DefaultButton1, strReleaseID)
                 If (res = MsgBoxResult.Yes) Then
-                    doProjSave()
+                    If (doProjSave() = DialogResult.Cancel) Then Exit Sub
                 ElseIf (res = MsgBoxResult.No) Then
                     GoTo proceedWithNew
                 ElseIf (res = MsgBoxResult.Cancel) Then
