@@ -246,9 +246,16 @@ Public Class PowerSizingHandler
 
         End If
 
-        ' Taken before the list grows, so with three axes a new row gets ROW3. IDs are never
-        ' renumbered, so after Insert or Delete an ID need not match the node's position.
+        ' Taken before the list grows and kept above every ID in the file, so with three axes a
+        ' new row gets ROW3. IDs are never renumbered, so after Insert or Delete an ID need not
+        ' match the node's position.
         Dim arrayIndex As Integer = strAxisArrPS.Count
+        For Each axisEntry As XmlNode In allNodes
+            Dim idNum As Integer
+            If Integer.TryParse(axisEntry.ChildNodes(1).InnerText.Substring(3), idNum) AndAlso idNum >= arrayIndex Then
+                arrayIndex = idNum + 1
+            End If
+        Next
         If strMode = "Add" Or strMode = "Insert" Then
             Dim strResult As String = General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")
 
@@ -300,7 +307,7 @@ Public Class PowerSizingHandler
                     Dim hasChildren As Boolean = resultNode.HasChildNodes()
                     mplistNode.InsertBefore(newChild, resultNode)
                     strAxisArrPS.Remove(strAxisName)
-                    strAxisArrPS.Insert(index, strAxisName)
+                    strAxisArrPS.Insert(strAxisArrPS.IndexOf(strRefAxisName), strAxisName)
                 Catch ex As Exception
                     mplistNode.InsertBefore(newChild, sysConfignode)
                 End Try
