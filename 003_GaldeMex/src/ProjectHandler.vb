@@ -28,43 +28,46 @@ Public Class ProjectHandler
             Exit Sub
         End Try
 
-        ' reads the axis names from the .mpj file and stores it in a string name array "AxisNames"
-        Dim AxisNames() As String = CType(GetAxisNames(objFileStream), String())
+        Try
+            ' reads the axis names from the .mpj file and stores it in a string name array "AxisNames"
+            Dim AxisNames() As String = CType(GetAxisNames(objFileStream), String())
 
-        'Set the Load Type into the subsystempage object
-        SetLoadType(fileName)
+            'Set the Load Type into the subsystempage object
+            SetLoadType(fileName)
 
-        'strProjName derived from Opened file name  in  the subsystem object
-        strProjName = Microsoft.VisualBasic.Left(fileName, InStr(1, fileName, ".mpj", CompareMethod.Binary) - 1)
+            'strProjName derived from Opened file name  in  the subsystem object
+            strProjName = Microsoft.VisualBasic.Left(fileName, InStr(1, fileName, ".mpj", CompareMethod.Text) - 1)
 
-        Dim iLen As Integer
-        iLen = strProjName.Length
-        strProjName = Microsoft.VisualBasic.Right(strProjName, iLen - strProjName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
+            Dim iLen As Integer
+            iLen = strProjName.Length
+            strProjName = Microsoft.VisualBasic.Right(strProjName, iLen - strProjName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
 
-        objFileStream.BaseStream.Seek(0, SeekOrigin.Begin)
+            objFileStream.BaseStream.Seek(0, SeekOrigin.Begin)
 
-        'discard the buffered data of the StreamReader object
-        objFileStream.DiscardBufferedData()
+            'discard the buffered data of the StreamReader object
+            objFileStream.DiscardBufferedData()
 
-        ' splits .mpj frile and creates .msz files for each axis
-        Dim strAxisInfo As String
-        Dim objFileStreamWriter As StreamWriter
-        Dim strTempAxisFileName As String
-        For j As Integer = 0 To UBound(AxisNames, 1)
-            strTempAxisFileName = GetAxisTempFilePath(myTempPath, AxisNames(j))
-            strAxisInfo = ReadAxisDataFromMpj(AxisNames(j), objFileStream)
-            objFileStreamWriter = File.CreateText(strTempAxisFileName)
-            objFileStreamWriter.Write(strAxisInfo)
-            objFileStreamWriter.Close()
-        Next
+            ' splits .mpj frile and creates .msz files for each axis
+            Dim strAxisInfo As String
+            Dim objFileStreamWriter As StreamWriter
+            Dim strTempAxisFileName As String
+            For j As Integer = 0 To UBound(AxisNames, 1)
+                strTempAxisFileName = GetAxisTempFilePath(myTempPath, AxisNames(j))
+                strAxisInfo = ReadAxisDataFromMpj(AxisNames(j), objFileStream)
+                objFileStreamWriter = File.CreateText(strTempAxisFileName)
+                objFileStreamWriter.Write(strAxisInfo)
+                objFileStreamWriter.Close()
+            Next
 
-        ' creates the MultiAxisDetail.xml file
-        CreateMultiAxisDetailXML(AxisNames)
+            ' creates the MultiAxisDetail.xml file
+            CreateMultiAxisDetailXML(AxisNames)
 
-        ' creates the PowerSizing.xml file
-        objPowSizingHandler.CreatePowerSizingXML(AxisNames)
+            ' creates the PowerSizing.xml file
+            objPowSizingHandler.CreatePowerSizingXML(AxisNames)
 
-        objFileStream.Close()
+        Finally
+            objFileStream.Close()
+        End Try
 
         ' display the Multi-Axis page
 
@@ -74,7 +77,8 @@ Public Class ProjectHandler
             strfiletoopen = "\Presentation\SystemSizing\MultiAxisPage.htm"
             WebBrowserHandle.Navigate2(strfiletoopen)
         Catch goof As Exception
-            MessageBox.Show("What an error")
+            MsgBox(goof.Message, , strReleaseID)
+            Exit Sub
         End Try
 
         ' Store the html Page name
@@ -245,7 +249,7 @@ Public Class ProjectHandler
                 strCurLine = objRead.ReadLine
                 ' continue reading line by line, and concatenating each line with the variable "strAxis" 
                 ' untill it reads the line containing ENDAXIS
-                Do Until (strCurLine = "ENDAXIS************************" & axisFileName)
+                Do Until (strCurLine = "ENDAXIS************************" & axisFileName) Or strCurLine Is Nothing
                     strAxis = strAxis & vbCrLf & strCurLine
                     strCurLine = objRead.ReadLine
                 Loop
@@ -437,7 +441,7 @@ Public Class ProjectHandler
                     bInsert = refAxis.HasChildNodes
                     NodeN.InsertBefore(newAxis, refAxis)
                     strAxisNamesArr.Remove(strAxisName)
-                    strAxisNamesArr.Insert(axisIndex, strAxisName)
+                    strAxisNamesArr.Insert(strAxisNamesArr.IndexOf(strRefAxisName), strAxisName)
                 Catch ex As Exception
                     NodeN.InsertBefore(newAxis, Axis)
                 End Try
@@ -513,6 +517,7 @@ Public Class ProjectHandler
             Else
                 ' if the .msz file does not exist
                 MessageBox.Show(strAxisNamesArr(ctr) + "not found !!")
+                Exit Sub
             End If
         Next
 
@@ -565,7 +570,7 @@ Public Class ProjectHandler
         Dim xmlDoc As New XmlDocument
         Dim prjFile As New FileInfo(pProjName)
         Dim prjName As String = prjFile.Name
-        Dim idx As Integer = prjName.IndexOf(".mpj")
+        Dim idx As Integer = prjName.IndexOf(".mpj", StringComparison.OrdinalIgnoreCase)
         Dim xmlNode As XmlNode
         Dim xmlAttr As XmlAttribute
         prjName = prjName.Substring(0, idx)
