@@ -97,7 +97,7 @@ Module Read_ini
         ' "C:\Jobs\Pump.mpj" gives "C:\Jobs\Pump" (12 chars), the last "\" is at index 7, 12-7=5,
         ' and Right(…, 4) gives "Pump".
         If strProjName = "" Then
-            strProjName = Left(SizingFilePath, InStr(1, SizingFilePath, ".mpj", 0) - 1)
+            strProjName = Left(SizingFilePath, InStr(1, SizingFilePath, ".mpj", vbTextCompare) - 1)
             LastIndexPosition = strProjName.Length - (strProjName.LastIndexOf("\"))
             strProjName = Right(strProjName, LastIndexPosition - 1) 'Extract proj. name from string
         End If
