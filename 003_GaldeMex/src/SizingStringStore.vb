@@ -142,8 +142,8 @@ Friend Class SizingStringStore
         Next ' iCount
         FileClose(intFileNumber)
         FileClose(intFileNumber)
-        ' Only the listed error numbers produce a message. Any other error ends the save without
-        ' one.
+        ' Only the listed error numbers produce this message. The handler below reports any other
+        ' error with its description.
         If Err.Number = 70 Or Err.Number = 76 Or Err.Number = 75 Or Err.Number = 3 Or Err.Number = 5 Then 'permission denied or "Path not found" or "Path Access Error"
             MsgBox(" NordaZa encountered an error in saving your file! " & vbCrLf & "Description: " & Err.Description, MsgBoxStyle.Exclamation, strReleaseID & " - Error")
         End If
@@ -153,6 +153,8 @@ Friend Class SizingStringStore
         FileClose(intFileNumber)
         If Err.Number = 70 Or Err.Number = 76 Or Err.Number = 75 Or Err.Number = 3 Or Err.Number = 5 Then 'permission denied or "Path not found" or "Path Access Error"
             MsgBox(" NordaZa encountered an error in saving your file! " & vbCrLf & "Description: " & Err.Description, MsgBoxStyle.Exclamation, strReleaseID & " - Error")
+        Else
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, strReleaseID & " - Error")
         End If
     End Sub
 	
@@ -205,6 +207,7 @@ Friend Class SizingStringStore
         Exit Sub
 
         error_openfile:
+        FileClose(intOriginalFileNum)
         'If an error occurs then create a new application.
         bErrorOccured = True
         ' On any error the design falls back to an untitled application and the open dialog file
@@ -329,6 +332,7 @@ Friend Class SizingStringStore
         Exit Sub
 
         error_openfile:
+        FileClose(intOriginalFileNum)
         'If an error occurs then create a new application.
         bErrorOccured = True
         pFileName = "Untitled Application"
@@ -355,7 +359,7 @@ Friend Class SizingStringStore
             Select Case True
                 ' Inertia, quick search, result and print pages are left out of the combined
                 ' string, so page data passed through setPageData never includes them.
-                Case UCase(Left(mstrStringArray(iCount).strEntityName, 7)) = "INERTIA", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QUICKSEARCHPAGE"))) = "QUICKSEARCHPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("RESULTPAGE"))) = "RESULTPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QS_PRINTPAGE"))) = "QS_PRINTPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QUICKSEARCHPAGE"))) = "QUICKSEARCHPAGE"
+                Case UCase(Left(mstrStringArray(iCount).strEntityName, 7)) = "INERTIA", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QUICKSEARCHPAGE"))) = "QUICKSEARCHPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("RESULTPAGE"))) = "RESULTPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QS_PRINTPAGE"))) = "QS_PRINTPAGE", UCase(Left(mstrStringArray(iCount).strEntityName, Len("QS_RESULTSPAGE"))) = "QS_RESULTSPAGE"
                     'Do nothing
                 Case Else
                     GetCompleteString = GetCompleteString & mstrStringArray(iCount).strEntityValue
