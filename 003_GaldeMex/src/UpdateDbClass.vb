@@ -138,11 +138,13 @@ Public Class UpdateDbclass
         If strMajorVersionCheck <> strMajorVersionImp Then
             MsgBox("The version of update file provided is not applicable for the current version of System Sizing machine. The update cannot be installed.", MsgBoxStyle.Information)
             dbImplementation.Close()
+            dbCheck.Close()
             Return False
         End If
         If CDbl(strMinorVersionCheck) > CDbl(strMinorVersionimp) Then
             MsgBox("You already have a version higher than the version of the update file. The update cannot be installed.", MsgBoxStyle.Information)
             dbImplementation.Close()
+            dbCheck.Close()
             Return False
         End If
         dbImplementation.Close()
@@ -152,6 +154,8 @@ Public Class UpdateDbclass
 Err_Handler:
         If rs1.State = 1 Then rs1.Close()
         If rs2.State = 1 Then rs2.Close()
+        If dbImplementation.State = 1 Then dbImplementation.Close()
+        If dbCheck.State = 1 Then dbCheck.Close()
         If Err.Number <> 0 Then
             MsgBox(Err.Number & " " & Err.Description)
             Return False
@@ -212,7 +216,7 @@ Err_Handler:
                     For Each adoField In rsImplementation.Fields
                         UpdateField = adoField.Name
                         If adoField.Name <> "END" Then
-                            .Fields.Item(adoField.Name).Value = IIf(IsDBNull(rsImplementation.Fields.Item(adoField.Name).Value), "", Trim((rsImplementation.Fields.Item(adoField.Name).Value)))
+                            .Fields.Item(adoField.Name).Value = If(IsDBNull(rsImplementation.Fields.Item(adoField.Name).Value), "", Trim((rsImplementation.Fields.Item(adoField.Name).Value)))
                         End If
                     Next
                     '#####END OF OPTIONS AND RECIPES######################################################################################################################
