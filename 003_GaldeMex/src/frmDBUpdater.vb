@@ -56,7 +56,7 @@ ErrHandler:
     Private Sub frmDBUpdater_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         ' Command() returns the whole command-line argument string, or an empty string when none
         ' is passed, which makes Next ask for a file.
-        txtFile.Text = Command()
+        txtFile.Text = Replace(Command(), """", "")
         objUpdateDBclass.setupApplication()
     End Sub
 End Class
