@@ -27,7 +27,9 @@ Partial Public Class frmMain
     Private Sub frmMain_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        MsgBox("KeyPress")
+        If General.GlobalDebugOn = True Then
+            MsgBox("KeyPress")
+        End If
 
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then
@@ -307,6 +309,10 @@ Partial Public Class frmMain
 
         If UCase(Strings.Left(sStupid, 10)) = "JAVASCRIPT" Then
             Exit Sub
+        End If
+
+        If UCase(Strings.Left(sStupid, 7)) = "FILE://" Then
+            sStupid = Replace(sStupid, "/", "\")
         End If
 
         Location = 0
