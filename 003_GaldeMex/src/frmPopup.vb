@@ -82,7 +82,8 @@ Friend Class frmPopup
 
         If Not (objProfilePage.ToString = "") Then
             Dim RetDoc As HTMLDocument = WebBrowser3.Document
-            Dim objX As Object = RetDoc.getElementsByTagName("INPUT").item("webcdintfhandle")
+            Dim objX As Object = Nothing
+            If Not RetDoc Is Nothing Then objX = RetDoc.getElementsByTagName("INPUT").item("webcdintfhandle")
 
             If RetDoc Is Nothing Then
                 If GlobalDebugOn Then MsgBox("Incorrect Page Format....WebCD Interface Handle not found...")
@@ -116,6 +117,10 @@ Friend Class frmPopup
         End If
        
         Me.Close()
+    End Sub
+
+    Private Sub WebBrowser3_WindowClosingEvent(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_WindowClosingEvent) Handles WebBrowser3.WindowClosing
+        WebBrowser3_WindowClosing(e.isChildWindow, e.cancel)
     End Sub
 
     Private Sub WebBrowser3_BeforeNavigate2(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_BeforeNavigate2Event) Handles WebBrowser3.BeforeNavigate2

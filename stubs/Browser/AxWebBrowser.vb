@@ -8,6 +8,7 @@ Namespace AxSHDocVw
     Public Delegate Sub DWebBrowserEvents2_BeforeNavigate2EventHandler(ByVal sender As Object, ByVal e As DWebBrowserEvents2_BeforeNavigate2Event)
     Public Delegate Sub DWebBrowserEvents2_DocumentCompleteEventHandler(ByVal sender As Object, ByVal e As DWebBrowserEvents2_DocumentCompleteEvent)
     Public Delegate Sub DWebBrowserEvents2_NewWindow2EventHandler(ByVal sender As Object, ByVal e As DWebBrowserEvents2_NewWindow2Event)
+    Public Delegate Sub DWebBrowserEvents2_WindowClosingEventHandler(ByVal sender As Object, ByVal e As DWebBrowserEvents2_WindowClosingEvent)
 
     Public Class DWebBrowserEvents2_BeforeNavigate2Event
         Public pDisp As Object
@@ -43,6 +44,16 @@ Namespace AxSHDocVw
         End Sub
     End Class
 
+    Public Class DWebBrowserEvents2_WindowClosingEvent
+        Public isChildWindow As Boolean
+        Public cancel As Boolean
+
+        Public Sub New(ByVal isChildWindow As Boolean, ByVal cancel As Boolean)
+            Me.isChildWindow = isChildWindow
+            Me.cancel = cancel
+        End Sub
+    End Class
+
     Public Class AxWebBrowser
         Inherits AxHost
 
@@ -57,6 +68,7 @@ Namespace AxSHDocVw
         Public Event BeforeNavigate2 As DWebBrowserEvents2_BeforeNavigate2EventHandler
         Public Event DocumentComplete As DWebBrowserEvents2_DocumentCompleteEventHandler
         Public Event NewWindow2 As DWebBrowserEvents2_NewWindow2EventHandler
+        Public Event WindowClosing As DWebBrowserEvents2_WindowClosingEventHandler
 
         Public Sub New()
             MyBase.New("8856f961-340a-11d0-a96b-00c04fd705a2")
@@ -113,6 +125,11 @@ Namespace AxSHDocVw
             If target.m_document Is Nothing Then Return Nothing
             Return target.m_document.parentWindow
         End Function
+
+        ' window.close: the browser asks its host, which closes the window that holds it.
+        Friend Sub CloseWindow()
+            RaiseEvent WindowClosing(Me, New DWebBrowserEvents2_WindowClosingEvent(False, False))
+        End Sub
 
         ' Mono's AxHost throws here; the stand-in gets a plain window from Control.
         Protected Overrides Sub CreateHandle()

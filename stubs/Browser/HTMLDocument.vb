@@ -192,6 +192,11 @@ Namespace mshtml
         Public Function open(ByVal url As String, ByVal name As String, ByVal features As String, ByVal replace As Boolean) As Object
             Return m_document.Browser.OpenWindow(m_document.Resolve(url))
         End Function
+
+        ' Raises WindowClosing on the page's browser.
+        Public Sub close()
+            m_document.Browser.CloseWindow()
+        End Sub
     End Class
 
 End Namespace
