@@ -28,8 +28,8 @@ Partial Friend Class frmProgressBar
 	
 	Private Sub cmdOpenFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpenFolder.Click
         CommonDialog1Open.Multiselect = True
-        ' The form closes whatever button ends this dialog.
-        CommonDialog1Open.ShowDialog()
+        ' Open the folder of the exported file and exit the form
+        ShellExecute(0, "Open", IO.Path.GetDirectoryName(strFileName), "", "", 1)
 		Me.Close()
 	End Sub
 
