@@ -8,8 +8,8 @@ Imports System.Windows.Forms
 ''' Border rectangle passed to IDocHostUIHandler.ResizeBorder.
 ''' </summary>
 Public Structure tagRECT
-    Private left As Long
-    Private top As Long
-    Private right As Long
-    Private bottom As Long
+    Private left As Integer
+    Private top As Integer
+    Private right As Integer
+    Private bottom As Integer
 End Structure 'tagRECT
