@@ -139,7 +139,7 @@ Public Class ProjectTests
 
     ' A new project starts as Untitled Project with Axis 1 of the chosen load; New with a
     ' changed project open asks first: Yes saves it (a new file is named in the save dialog),
-    ' Cancel keeps it open.
+    ' Cancel, or Yes and then Cancel in the save dialog, keeps it open.
     <Fact>
     Public Sub NewProject_StartsWithAxis1_AndOffersToSaveTheOpenOne()
         Run(Sub()
@@ -166,6 +166,13 @@ Public Class ProjectTests
                 WhileAnswering(Sub() Main().mnuFileNew.PerformClick())
                 Assert.Equal({SaveQuestion}, asked)
                 Assert.Equal("Axis 1,Axis 2", Axes())
+                Assert.Equal("Axis 1,Axis 2", TempAxes())
+
+                asked.Clear()
+                replies.Enqueue("Yes")
+                replies.Enqueue("Cancel")
+                WhileAnswering(Sub() Main().mnuFileNew.PerformClick())
+                Assert.Equal({SaveQuestion, "Save As"}, asked)
                 Assert.Equal("Axis 1,Axis 2", TempAxes())
             End Sub)
     End Sub
@@ -224,6 +231,10 @@ Public Class ProjectTests
                 Assert.Equal("Untitled Project: Rack block RACKPINION,Axis 2 block CONVEYOR / Rack,Axis 2", Listed())
                 Assert.False(File.Exists(Path.GetTempPath() & "Axis 1.msz"))
                 Assert.Equal("MultiAxisPage.htm", Shown())
+
+                ' A new axis takes a row ID that no kept row has.
+                Follow("webcdbroker:AxisNew(LEADSCREW)")
+                Assert.Equal({"ROW2", "ROW1", "ROW3"}, From m As Match In Regex.Matches(File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/JS/PowerSizing.xml"), "<ID>([^<]*)</ID>") Select m.Groups(1).Value)
             End Sub)
     End Sub
 
@@ -298,7 +309,7 @@ Public Class ProjectTests
     End Sub
 
     ' A two-axis project saved, closed and opened again (File > Open) comes back with its axes
-    ' and the same values on their pages.
+    ' and the same values on their pages; a copy that lacks the last axis's end line opens too.
     <Fact>
     Public Sub TwoAxisProject_SavedAndOpenedAgain_ShowsTheSamePages()
         Run(Sub()
@@ -338,6 +349,15 @@ Public Class ProjectTests
                 Follow("/Presentation/SystemSizing/Load.htm")
                 Assert.Equal(loadPage, File.ReadAllText(OutputFolder & "/Presentation/SystemSizing/Load.htm"))
                 Assert.Contains("PITCH=2~~5~2~26~true", Stored("LOADPAGE"))
+
+                Dim saved As String = File.ReadAllText(folder & "Two Axes.mpj")
+                File.WriteAllText(folder & "Cut Short.mpj", saved.Remove(saved.LastIndexOf("ENDAXIS")))
+                Follow("webcdbroker:ExitAxis()")
+                Follow("webcdbroker:ExitProj()")
+                replies.Enqueue(folder & "Cut Short.mpj")
+                WhileAnswering(Sub() Main().mnuFileOpen.PerformClick())
+                Assert.Equal("Cut Short: Axis 1 block LEADSCREW,Axis 2 none CONVEYOR / Axis 1,Axis 2", Listed())
+                Assert.Contains("LOAD_TYPE=1~CONVEYOR~", File.ReadAllText(Path.GetTempPath() & "Axis 2.msz"))
             End Sub)
     End Sub
 
