@@ -10,7 +10,8 @@ Public Class DatabaseUpdateTests
     Private Shared ReadOnly Ini As String = OutputFolder & "/SystemSizing.ini"
     Private Shared ReadOnly Settings As String = OutputFolder & "/Setting/MSSettingsDetail.xml"
     Private Const FeedbackSheet As String = "create table [PL_Feedback_Type$] (EncoderID text, FeedbackName text, [END] text)"
-    Private Shared ReadOnly FeedbackRows As String() = {"1", "Resolver", "", "2", "Sine Encoder", "", "3", "Incremental Encoder", "", "4", " Absolute Encoder ", ""}
+    ' The last row has an empty cell.
+    Private Shared ReadOnly FeedbackRows As String() = {"1", "Resolver", "", "2", "Sine Encoder", "", "3", "Incremental Encoder", "", "4", " Absolute Encoder ", "", "5", Nothing, ""}
 
     ' The OleDb stand-in writes the database from Data/NordaZa.sql when it is first opened; these
     ' tests read it before the program starts.
@@ -26,7 +27,7 @@ Public Class DatabaseUpdateTests
         Dim seen As List(Of String) = UpdateFrom({"1.9", "2.2", "2.3"}, FeedbackSheet, FeedbackRows,
             Sub()
                 Assert.Equal({"5|2.3"}, Rows("select MAJORVERSION || '|' || MINORVERSION from version"))
-                Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
+                Assert.Equal({"1|Resolver", "2|Sine Encoder", "3|Incremental Encoder", "4|Absolute Encoder", "5|"}, Rows("select EncoderID || '|' || FeedbackName from PL_Feedback_Type order by EncoderID"))
                 Assert.Contains("DBVersion=5.2.3", File.ReadAllText(Ini))
                 Assert.Contains("<DATABASEVERSION>5.2.3</DATABASEVERSION>", File.ReadAllText(Settings))
                 ' Tables the package does not list keep their rows.
