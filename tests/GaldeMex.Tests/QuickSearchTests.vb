@@ -157,6 +157,9 @@ Public Class QuickSearchTests
                        Dim popup As frmPopup = Application.OpenForms.OfType(Of frmPopup).Last()
                        Assert.True(popup.Visible)
                        Assert.EndsWith("\Presentation\SystemSizing\QSPrintPage.htm", popup.WebBrowser3.Document.url)
+                       ' Its Close Window link (self.close()) closes the popup.
+                       popup.WebBrowser3.Document.parentWindow.close()
+                       Assert.DoesNotContain(popup, Application.OpenForms.OfType(Of frmPopup))
                    End Sub)
     End Sub
 
