@@ -469,7 +469,7 @@ Friend Class SizingStringStore
         mintStringCount = mintStringCount + 1
     End Sub
 	
-	Private Sub Class_Initialize_Renamed()
+	Private Sub Class_Initialize()
 		' The count always runs one ahead of the number of stored entries. That is why every loop
 		' in this class stops at mintStringCount - 2. With three entries stored, mintStringCount
 		' is 4 and the loops cover indexes 0 to 2.
@@ -477,7 +477,7 @@ Friend Class SizingStringStore
 	End Sub
 	Public Sub New()
 		MyBase.New()
-		Class_Initialize_Renamed()
+		Class_Initialize()
 	End Sub
 	
 	'-----------------------------------------------------------------------------

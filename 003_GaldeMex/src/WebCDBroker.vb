@@ -1485,7 +1485,7 @@ BailOutIgnore:
 
     End Sub
 
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
 
         'Either load page or result pag would  be displayed dpepending upon motor selection
         [checked] = "2"
@@ -1494,7 +1494,7 @@ BailOutIgnore:
     Public Sub New()
 
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
 
     End Sub
 
@@ -1930,10 +1930,10 @@ BailOutIgnore:
         WebBrowserHandle.IECtrlHandle.Refresh()
 
     End Sub
-    Public Sub UnloadPopupForm(ByRef inStr_Renamed As String)
+    Public Sub UnloadPopupForm(ByRef inString As String)
         frmPopup.Close()
     End Sub
-    Public Sub SetIgnoreNewWindow(ByRef inStr_Renamed As String)
+    Public Sub SetIgnoreNewWindow(ByRef inString As String)
         bFlagIgnoreBrowser = True
     End Sub
     Public Sub SaveRefInfoFile(ByRef strFilePath As String)
@@ -1966,7 +1966,7 @@ BailOutIgnore:
         End If
     End Sub
 
-    Public Function ExportToWord(ByRef str_Renamed As String) As DialogResult
+    Public Function ExportToWord(ByRef inString As String) As DialogResult
 
         On Error GoTo ErrHandler
 
@@ -2241,7 +2241,7 @@ ErrHandler:
 
         ExportToWord = dlgRes
     End Function
-    Public Function QSExportToWord(ByRef str_Renamed As String) As DialogResult
+    Public Function QSExportToWord(ByRef inString As String) As DialogResult
 
         On Error GoTo ErrHandler
 
@@ -2266,10 +2266,10 @@ ErrHandler:
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        If str_Renamed = "ExportSoln" Then
+        If inString = "ExportSoln" Then
             objQSExportToWord.setWordPageType("QSEXPORTTOWORD")
             myFileToMakePath = str_AppPath & "\Presentation\SystemSizing\QSExportToWord.htm"
-        ElseIf str_Renamed = "ExportList" Then
+        ElseIf inString = "ExportList" Then
             objQSExportToWord.setWordPageType("QSEXPORTLISTTOWORD")
             myFileToMakePath = str_AppPath & "\Presentation\SystemSizing\QSExportListToWord.htm"
         End If
@@ -2545,7 +2545,7 @@ ErrHandler:
 
     End Function
 
-    Public Sub LaunchAbout(ByRef str_Renamed As String)
+    Public Sub LaunchAbout(ByRef inString As String)
 
         frmAbout.Show()
 
@@ -2581,7 +2581,7 @@ ErrHandler:
         End If
     End Sub
 
-    Public Sub AppTut(ByRef str_Renamed As String)
+    Public Sub AppTut(ByRef inString As String)
         Dim strtutpath As String
         strtutpath = My.Application.Info.DirectoryPath & "\Presentation\SystemSizing\Sizing Tutorial\SizingTut.htm"
         ShellExecute(frmMain.Handle.ToInt32, "Open", strtutpath, "", "", 1)

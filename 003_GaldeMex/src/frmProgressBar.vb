@@ -9,11 +9,11 @@ Partial Friend Class frmProgressBar
 	''' <summary>
 	''' This stores the path that both the Open button and the location label use.
 	''' </summary>
-	Public Sub setFileName(ByRef str_Renamed As String)
-		strFileName = str_Renamed
+	Public Sub setFileName(ByRef fileName As String)
+		strFileName = fileName
 	End Sub
-	Public Sub setFileLocation(ByRef str_Renamed As String)
-		strFileLocation = str_Renamed
+	Public Sub setFileLocation(ByRef fileLocation As String)
+		strFileLocation = fileLocation
 	End Sub
 	
 	Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click
