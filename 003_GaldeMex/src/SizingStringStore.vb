@@ -754,7 +754,6 @@ Friend Class SizingStringStore
 	Private Function GetValidateReductionParam(ByRef strComponent As String) As String
 		Dim intPosition As Integer
 		Dim strReducerString As String
-		Dim Select_Renamed As String
         If strComponent = "" Then
             strReducerString = "NONE"
         Else
@@ -762,9 +761,7 @@ Friend Class SizingStringStore
             ' 8 up to that "<". With "<" at 50, this takes characters 8 to 49.
             intPosition = InStr(1, strComponent, "<", CompareMethod.Text)
             strReducerString = Mid(strComponent, 8, intPosition - 8)
-            Select_Renamed = strReducerString
-
-            Select Case Select_Renamed
+            Select Case strReducerString
                 Case "quavavia.mechanicalcomponent.MSSpurGear"
                     strReducerString = "SPURGEAR"
                 Case "quavavia.mechanicalcomponent.MSBeltPulley"
@@ -791,7 +788,6 @@ Friend Class SizingStringStore
 		Dim intPosition As Integer
 		Dim intPosition1 As Integer
 		Dim strValidateLoad As String
-		Dim Select_Renamed As String
 		
 		' "#!!#" is the default that ResetAllEntities writes, and it counts as no load chosen.
 		If strLoadPage = "#!!#" Or strLoadPage = "" Then
@@ -809,10 +805,9 @@ Friend Class SizingStringStore
 		' The class name starts 7 characters after the marker and ends before the next "<". With
 		' COMP4 at 1 and "<" at 50, this takes characters 8 to 49.
 		strValidateLoad = Mid(strLoadPage, intPosition + 7, intPosition1 - 7 - intPosition)
-		Select_Renamed = strValidateLoad
 		' GlobLoadAppType is set as a side effect. An unlisted class name leaves it unchanged and
 		' is returned as is.
-		Select Case Select_Renamed
+		Select Case strValidateLoad
 			Case "quavavia.mechanicalcomponent.MSLeadScrew"
 				strValidateLoad = "LEADSCREW"
 				GlobLoadAppType = "LINEAR"
