@@ -287,19 +287,19 @@ Partial Public Class frmMain
         ' This is to take care of restoring defaults for the favorites after the System Sizing page 
         ' Get the document name ie home.htm
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim sStupid As String = e.uRL.ToString
+        Dim strUrl As String = e.uRL.ToString
 
         ' Empty URLs, catalog and reference pages, documentless frames and script links never
         ' reach the broker.
-        If sStupid = "" Then
+        If strUrl = "" Then
             Exit Sub
         End If
 
-        If InStr(1, sStupid, "ProductCatalog") <> 0 Then
+        If InStr(1, strUrl, "ProductCatalog") <> 0 Then
             Exit Sub
         End If
 
-        If InStr(1, sStupid, "ReferenceInfo") <> 0 Then
+        If InStr(1, strUrl, "ReferenceInfo") <> 0 Then
             Exit Sub
         End If
 
@@ -307,19 +307,19 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        If UCase(Strings.Left(sStupid, 10)) = "JAVASCRIPT" Then
+        If UCase(Strings.Left(strUrl, 10)) = "JAVASCRIPT" Then
             Exit Sub
         End If
 
-        If UCase(Strings.Left(sStupid, 7)) = "FILE://" Then
-            sStupid = Replace(sStupid, "/", "\")
+        If UCase(Strings.Left(strUrl, 7)) = "FILE://" Then
+            strUrl = Replace(strUrl, "/", "\")
         End If
 
         Location = 0
         ' The name is the text after the last backslash. If there is no backslash, the whole URL
         ' is taken.
-        Location = InStrRev(sStupid, "\", , CompareMethod.Text)
-        sHtmlName = UCase(Strings.Right(sStupid, Len(sStupid) - Location))
+        Location = InStrRev(strUrl, "\", , CompareMethod.Text)
+        sHtmlName = UCase(Strings.Right(strUrl, Len(strUrl) - Location))
 
         If sHtmlName = "HOME.HTM" Then
             bDoIt = False
@@ -330,44 +330,44 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub WebBrowser1_BeforeNavigate2(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_BeforeNavigate2Event) Handles WebBrowser1.BeforeNavigate2
-        Dim sStupid As String = e.uRL.ToString
+        Dim strUrl As String = e.uRL.ToString
         Dim Location As Integer
         Dim sHtmlName As String
 
         If General.GlobalDebugOn = True Then
-            MsgBox(sStupid)
+            MsgBox(strUrl)
         End If
 
-        Debug.Print(sStupid)
+        Debug.Print(strUrl)
 
         ' Menus are revalidated for every non-script URL before any cancellation below.
-        If Not UCase(Strings.Left(sStupid, 10)) = "JAVASCRIPT" Then
+        If Not UCase(Strings.Left(strUrl, 10)) = "JAVASCRIPT" Then
             'Home hook
-            ValidateToolAndMenu(sStupid)
+            ValidateToolAndMenu(strUrl)
         End If
 
-        If InStr(1, UCase(sStupid), "GLCONTROLS") Then
+        If InStr(1, UCase(strUrl), "GLCONTROLS") Then
             Exit Sub
         End If
 
         ' Page-to-app messages arrive as "webcdbroker..." navigations. They are handed to the
         ' broker and cancelled so the browser never tries to load them.
-        If UCase(Strings.Left(sStupid, 11)) = "WEBCDBROKER" Then
-            WebBrowserBroker.ConsumeMessage(sStupid)
+        If UCase(Strings.Left(strUrl, 11)) = "WEBCDBROKER" Then
+            WebBrowserBroker.ConsumeMessage(strUrl)
             e.cancel = True
-            ValidateToolAndMenu(sStupid)
-        ElseIf InStr(UCase(sStupid), "PRODUCTCATALOG") Then
+            ValidateToolAndMenu(strUrl)
+        ElseIf InStr(UCase(strUrl), "PRODUCTCATALOG") Then
             If strInsType = "" Then
                 Exit Sub
             End If
 
             ' The existence check runs only for plain file paths. URLs with a query, anchor, no
             ' dot or a click-text script call are let through.
-            If InStr(UCase(sStupid), "?") Or InStr(UCase(sStupid), "#") Or InStr(UCase(sStupid), ".") = 0 Or InStr(UCase(sStupid), "JAVASCRIPT:CLICKTEXTLINK(") Then
+            If InStr(UCase(strUrl), "?") Or InStr(UCase(strUrl), "#") Or InStr(UCase(strUrl), ".") = 0 Or InStr(UCase(strUrl), "JAVASCRIPT:CLICKTEXTLINK(") Then
                 Exit Sub
             End If
 
-            If Not FileExists(sStupid) Then
+            If Not FileExists(strUrl) Then
                 ' A missing catalog file is replaced by CDNotFound.htm in the "mainFrame" frame,
                 ' and the original navigation is cancelled.
                 WebBrowser1.Navigate2(My.Application.Info.DirectoryPath & "\Presentation\CDNotFound.htm", "", "mainFrame", "", "")
@@ -376,32 +376,32 @@ Partial Public Class frmMain
 
             End If
 
-        ElseIf InStr(UCase(sStupid), "REFERENCEINFO") Then
+        ElseIf InStr(UCase(strUrl), "REFERENCEINFO") Then
             If strInsType = "" Then
                 Exit Sub
             End If
 
-            If InStr(UCase(sStupid), "?") Or InStr(UCase(sStupid), "#") Or InStr(UCase(sStupid), ".") = 0 Or InStr(UCase(sStupid), "JAVASCRIPT:LAUNCHDXF(") Or InStr(UCase(sStupid), "JAVASCRIPT:CLICKTEXTLINK(") Then
+            If InStr(UCase(strUrl), "?") Or InStr(UCase(strUrl), "#") Or InStr(UCase(strUrl), ".") = 0 Or InStr(UCase(strUrl), "JAVASCRIPT:LAUNCHDXF(") Or InStr(UCase(strUrl), "JAVASCRIPT:CLICKTEXTLINK(") Then
                 Exit Sub
             End If
 
-            If Not FileExists(sStupid) Then
+            If Not FileExists(strUrl) Then
                 WebBrowser1.Navigate2(My.Application.Info.DirectoryPath & "\Presentation\CDNotFound.htm", "", "mainFrame", "", "")
                 e.cancel = True
             End If
         Else
-            If UCase(Strings.Left(sStupid, 10)) = "JAVASCRIPT" Then
+            If UCase(Strings.Left(strUrl, 10)) = "JAVASCRIPT" Then
                 ' Mid from position 12 drops the 11-character "javascript:" prefix and the last
                 ' character. For example, "javascript:openPrintPage();" has 27 characters, so it
                 ' yields the 15 characters "openPrintPage()". Only the three print openers are
                 ' mapped to page names; any other script link leaves here.
-                If UCase(Mid(sStupid, 12, sStupid.Length - 12)) = "OPENPRINTPAGE()" Then
+                If UCase(Mid(strUrl, 12, strUrl.Length - 12)) = "OPENPRINTPAGE()" Then
                     'Print page link from Home.htm
-                    sStupid = "PRINTPAGE.HTM"
-                ElseIf UCase(Mid(sStupid, 12, sStupid.Length - 12)) = "OPENQSPRINTLISTPAGE()" Then
-                    sStupid = "QSPRINTLISTPAGE.HTM"
-                ElseIf UCase(Mid(sStupid, 12, sStupid.Length - 12)) = "OPENQSPRINTPAGE()" Then
-                    sStupid = "QSPRINTPAGE.HTM"
+                    strUrl = "PRINTPAGE.HTM"
+                ElseIf UCase(Mid(strUrl, 12, strUrl.Length - 12)) = "OPENQSPRINTLISTPAGE()" Then
+                    strUrl = "QSPRINTLISTPAGE.HTM"
+                ElseIf UCase(Mid(strUrl, 12, strUrl.Length - 12)) = "OPENQSPRINTPAGE()" Then
+                    strUrl = "QSPRINTPAGE.HTM"
                 Else
                     Exit Sub
                 End If
@@ -412,13 +412,13 @@ Partial Public Class frmMain
                 Exit Sub
             End If
 
-            If UCase(Strings.Left(sStupid, 7)) = "FILE://" Then
-                sStupid = Replace(sStupid, "/", "\")
+            If UCase(Strings.Left(strUrl, 7)) = "FILE://" Then
+                strUrl = Replace(strUrl, "/", "\")
             End If
 
             Location = 0
-            Location = InStrRev(sStupid, "\", , CompareMethod.Text)
-            strHtmlName = UCase(Strings.Right(sStupid, Len(sStupid) - Location))
+            Location = InStrRev(strUrl, "\", , CompareMethod.Text)
+            strHtmlName = UCase(Strings.Right(strUrl, Len(strUrl) - Location))
 
             ' Query text after the last "?" goes into strLoadFromURL, already upper-cased, and is
             ' cut from the page name. For example, "PAGE.HTM?ID=5" gives "ID=5" and "PAGE.HTM".
@@ -499,8 +499,8 @@ Partial Public Class frmMain
             If Not e.cancel Then _
                     e.cancel = WebBrowserBroker.HandleURLChange(strHtmlName, WebCDBroker.URL_HANDLE_STATE.STATE_URL_INITIALIZING)
 
-            ' sStupid may now hold a mapped print page name rather than the real URL.
-            ValidateToolAndMenu(sStupid)
+            ' strUrl may now hold a mapped print page name rather than the real URL.
+            ValidateToolAndMenu(strUrl)
         End If
     End Sub
 
