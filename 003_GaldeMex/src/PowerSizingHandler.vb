@@ -250,13 +250,13 @@ Public Class PowerSizingHandler
         ' new row gets ROW3. IDs are never renumbered, so after Insert or Delete an ID need not
         ' match the node's position.
         Dim arrayIndex As Integer = strAxisArrPS.Count
-        For Each axisEntry As XmlNode In allNodes
-            Dim idNum As Integer
-            If Integer.TryParse(axisEntry.ChildNodes(1).InnerText.Substring(3), idNum) AndAlso idNum >= arrayIndex Then
-                arrayIndex = idNum + 1
-            End If
-        Next
         If strMode = "Add" Or strMode = "Insert" Then
+            For Each axisEntry As XmlNode In allNodes
+                Dim idNum As Integer
+                If Integer.TryParse(axisEntry.ChildNodes(1).InnerText.Substring(3), idNum) AndAlso idNum >= arrayIndex Then
+                    arrayIndex = idNum + 1
+                End If
+            Next
             Dim strResult As String = General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")
 
 
