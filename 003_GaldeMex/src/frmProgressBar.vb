@@ -27,7 +27,6 @@ Partial Friend Class frmProgressBar
 	End Sub
 	
 	Private Sub cmdOpenFolder_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOpenFolder.Click
-        CommonDialog1Open.Multiselect = True
         ' Open the folder of the exported file and exit the form
         ShellExecute(0, "Open", IO.Path.GetDirectoryName(strFileName), "", "", 1)
 		Me.Close()
