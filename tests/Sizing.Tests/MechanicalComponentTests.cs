@@ -10,8 +10,9 @@ using Xunit;
 
 namespace Sizing.Tests
 {
-	// 002 leaves the peak and RMS thrust torques of its lead screw and belt pulley unimplemented
-	// (they throw); the program's subclasses supply them. These supply zero and change nothing else.
+	// 002 leaves the peak and RMS thrust torques of its lead screw, belt pulley and gearbox
+	// unimplemented (they throw); the program's subclasses supply them. These supply zero and
+	// change nothing else.
 	class LeadScrewUnderTest : LeadScrew
 	{
 		protected override float computePeak_Thrust_Torque(int index) { return 0; }
@@ -19,6 +20,12 @@ namespace Sizing.Tests
 	}
 
 	class BeltPulleyUnderTest : BeltPulley
+	{
+		protected override float computePeak_Thrust_Torque(int index) { return 0; }
+		protected override float computeRMS_Thrust_Torque(int index) { return 0; }
+	}
+
+	class UserDefinedGearBoxUnderTest : UserDefinedGearBox
 	{
 		protected override float computePeak_Thrust_Torque(int index) { return 0; }
 		protected override float computeRMS_Thrust_Torque(int index) { return 0; }
@@ -175,6 +182,41 @@ namespace Sizing.Tests
 			Near(0.5 / 2 / 0.95, m.getSIValue(SegmentRotaryReflections.FRICTION_TORQUE));
 			// peak = (2.645e-3·2000 + 0.25) ÷ 0.95 + 1e-6·2000 = 5.831579 + 0.002 = 5.833579 N·m
 			Near((2.645e-3 * 2000 + 0.25) / 0.95 + 0.002, m.getSIValue(SegmentRotaryReflections.PEAK_TOTAL_TORQUE));
+		}
+
+		[Fact]
+		public void UserDefinedGearBox_ReflectsEachTorqueThroughItsRatioAndEfficiency()
+		{
+			// The lead screw's accelerating segment, taken as a full S-curve, through a 2:1 gearbox
+			// of 80 %, 2e-5 kg·m², coupling 1e-6 kg·m².
+			LeadScrewUnderTest ls = LeadScrewOnLoad();
+			ls.OutputReflections.items(0).CurveType = MotionSegment.CURVE_S_FULL;
+			UserDefinedGearBoxUnderTest gb = new UserDefinedGearBoxUnderTest();
+			gb.setValue(UserDefinedGearBox.REDUCTION_RATIO, 2, 1);
+			gb.setValue(UserDefinedGearBox.EFFICIENCY, 80, 1);
+			gb.setValue(UserDefinedGearBox.GEARBOX_INERTIA, 2e-5f, 8);
+			gb.setValue(UserDefinedGearBox.COUP_INERTIA, 1e-6f, 8);
+			gb.InputReflections = ls.OutputReflections;
+			gb.computeReflections();
+			Segment i = ls.OutputReflections.items(0);
+			Segment m = gb.OutputReflections.items(0);
+
+			// α = 2·1256.637; J = (12·(p/2π)² + 1.5e-5)/2² + 2e-5; the motor drives, so each load
+			// torque is halved and divided by 0.8.
+			double alpha = 2 * 1256.637, acc = ((12 * Lead * Lead + 1.5e-5) / 4 + 2e-5) * alpha;
+			Near(alpha, m.getSIValue(SegmentRotaryReflections.ACCELERATION));
+			Near(58.86 * Lead / 0.9 / 2 / 0.8, m.getSIValue(SegmentRotaryReflections.GRAVITATIONAL_TORQUE));
+			Near(10.19479 * Lead / 0.9 / 2 / 0.8, m.getSIValue(SegmentRotaryReflections.FRICTION_TORQUE));
+			Near(acc, m.getSIValue(SegmentRotaryReflections.ACCELERATION_TORQUE));
+			// The gearbox loses a quarter of the acceleration torque on top, with the screw's own
+			// losses reflected through it.
+			Near(acc * 0.25, m.getSIValue(SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE));
+			double loss = i.getSIValue(SegmentRotaryReflections.LOAD_LOSS_TORQUE) / 2 / 0.8 + acc * 0.25;
+			Near(loss, m.getSIValue(SegmentRotaryReflections.LOAD_LOSS_TORQUE));
+			// A full S-curve peaks at twice the acceleration torque, its RMS is 1.154701 times it.
+			double run = loss + (20 + 58.86) * Lead / 0.9 / 2 / 0.8 + 1e-6 * alpha;
+			Near(run + 2 * acc, m.getSIValue(SegmentRotaryReflections.PEAK_TOTAL_TORQUE));
+			Near(run + 1.154701 * acc, m.getSIValue(SegmentRotaryReflections.RMS_TOTAL_TORQUE));
 		}
 
 		[Fact]

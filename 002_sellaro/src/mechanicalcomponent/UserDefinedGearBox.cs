@@ -220,15 +220,15 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment acceleration loss torques. </summary>
 		protected internal override float computeAcceleration_Loss_Torque(int index)
 		{
-			float fltData = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.FRICTION_TORQUE);
+			float fltData = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_TORQUE);
 			float fltAccLossTorque = fltData * (m_Efficiencyfactor - 1);
 			return fltAccLossTorque;
 		}
 		/// <summary> Computes the segment load loss torques. </summary>
 		protected internal override float computeLoad_Loss_Torque(int index)
 		{
-			float fltInputLoadLossTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltinputTotalTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_ACCELERATION_TORQUE);
+			float fltInputLoadLossTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.LOAD_LOSS_TORQUE);
+			float fltinputTotalTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
 			// m_ratioFactor multiplies the value by 1/ratio.
 			float fltLoadLossTorque = fltInputLoadLossTorque * m_Efficiencyfactor * m_ratioFactor + fltinputTotalTorque;
 			return fltLoadLossTorque;
@@ -236,8 +236,8 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment peak total torque. </summary>
 		protected internal override float computePeak_Total_Torque(int index)
 		{
-			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_TORQUE);
+			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.LOAD_LOSS_TORQUE);
+			float fltAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE);
 			// This is the coupling inertia times the acceleration, the part left out of
 			// m_AccTorque.
 			float fltData = (m_TotalInertia - m_effInertia) * m_Acceleration;
@@ -247,8 +247,8 @@ namespace sellaro.mechanicalcomponent
 		/// <summary> Computes the segment RMS total torque. </summary>
 		protected internal override float computeRMS_Total_Torque(int index)
 		{
-			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.ACCELERATION_LOSS_TORQUE);
-			float fltRMSAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.PEAK_ACCELERATION_TORQUE);
+			float fltTotalRunTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.LOAD_LOSS_TORQUE);
+			float fltRMSAccTorque = m_finalReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.RMS_ACCELERATION_TORQUE);
 			float fltData = (m_TotalInertia - m_effInertia) * m_Acceleration;
 			float fltTotalTorqueRMS = m_thrustTorque + fltTotalRunTorque + fltRMSAccTorque + m_graTorque + fltData;
 			return fltTotalTorqueRMS;
@@ -266,8 +266,8 @@ namespace sellaro.mechanicalcomponent
 			// This must run after computeAcceleration, computeAverage_Velocity and
 			// computeTotal_Inertia for the same index, because it reads the fields they set.
 			m_thrustTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.THRUST_TORQUE) * m_ratioFactor;
-			m_graTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.JERK_PERCENTAGE) * m_ratioFactor;
-			m_fricTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.GRAVITATIONAL_TORQUE) * m_ratioFactor;
+			m_graTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.GRAVITATIONAL_TORQUE) * m_ratioFactor;
+			m_fricTorque = m_inputReflections.items(index).getSIValue(sellaro.sizing.SegmentRotaryReflections.FRICTION_TORQUE) * m_ratioFactor;
 			// Friction opposes motion, so its sign follows the average velocity, and it is zero at
 			// standstill.
 			if (m_AverageVelocity < 0)
