@@ -242,5 +242,15 @@ namespace Sizing.Tests
 			bp.setValue(BeltPulley.DN_DIAMETER, 100, 2);
 			Assert.True(bp.Valid);
 		}
+
+		[Fact]
+		public void SetSIValue_KeepsTheValueGivenInSI_InTheUnitNamed()
+		{
+			// 0.05 m kept in mm: 50 mm.
+			BeltPulley bp = new BeltPulley();
+			bp.setSIValue(BeltPulley.DR_DIAMETER, 0.05f, 2);
+			Near(0.05, bp.getSIValue(BeltPulley.DR_DIAMETER));
+			Assert.Equal(2, bp.getUnitID(BeltPulley.DR_DIAMETER));
+		}
 	}
 }

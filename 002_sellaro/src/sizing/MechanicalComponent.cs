@@ -372,7 +372,7 @@ namespace sellaro.sizing
 			//retrieve the parameter with the index.
 			Parameter objParameter = (Parameter) m_objHash[index];
 			UnitConverter objConv = new UnitConverter();
-			objConv.ConvertToSI(value, objParameter.UnitEntityID, objParameter.UnitID);
+			value = objConv.ConvertFromSI(value, objParameter.UnitEntityID, unitID);
 			//modify the value.
 			objParameter.FloatValue = value;
 			objParameter.UnitID = unitID;
