@@ -557,7 +557,7 @@ BailOutIgnore:
         If strRetain <> MsgBoxResult.Cancel Then
             'Call some function to reset all
             strtmppath = General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")
-            strtmppath = Replace(strtmppath, "ROTARY", "LINEAR")
+            strtmppath = Replace(strtmppath, "LINEAR", "ROTARY")
             General.SizingDataStore.SetSizingEntityValue("SYSTEMPAGE", strtmppath)
             objProfilePage.isFileAvailable(True)
             bProfileUnitFromIniReqd = True
@@ -591,7 +591,7 @@ BailOutIgnore:
         If strRetain <> MsgBoxResult.Cancel Then
             'Call some function to reset all
             strtmppath = General.SizingDataStore.GetSizingEntityValue("SYSTEMPAGE")
-            strtmppath = Replace(strtmppath, "LINEAR", "ROTARY")
+            strtmppath = Replace(strtmppath, "ROTARY", "LINEAR")
             General.SizingDataStore.SetSizingEntityValue("SYSTEMPAGE", strtmppath)
             objProfilePage.isFileAvailable(True)
             bProfileUnitFromIniReqd = True

@@ -262,7 +262,7 @@ Public Class SystemLoadTests
     End Sub
 
     ' ChangeToRotary and ChangeToLinear: both ask before the motion is reset and go to the load
-    ' page; Cancel keeps the motion, OK drops it.
+    ' page; Cancel keeps the motion, OK drops it and makes the system rotary or linear.
     <Fact>
     Public Sub ChangeToRotaryAndToLinear_AskBeforeTheMotionIsReset()
         Run("LEADSCREW", Sub()
@@ -279,6 +279,13 @@ Public Class SystemLoadTests
                              Assert.Equal({"Change of Load from Rotary type to Linear type has been detected! " & vbCr & "This will cause a entire Profile page to reset."}, Messages)
                              Assert.Equal("", Stored("PROFILEPAGE"))
                              Assert.EndsWith("\Load.htm", Url())
+                             Assert.Equal("1~LINEAR~0~0~0~true", Param(Stored("SYSTEMPAGE"), "APPLICATION_TYPE"))
+
+                             ' With the motion reset there is nothing to ask; the system turns rotary.
+                             Messages.Clear()
+                             Leave(Loads("LEADSCREW")(0), "webcdbroker:ChangeToRotary()")
+                             Assert.Empty(Messages)
+                             Assert.Equal("1~ROTARY~0~0~0~true", Param(Stored("SYSTEMPAGE"), "APPLICATION_TYPE"))
                          End Sub)
     End Sub
 
