@@ -2016,8 +2016,8 @@ BailOutIgnore:
 
             Dim jdx As Integer
             jdx = fileName.LastIndexOfAny("\/".ToCharArray())
-            imageDir = fileName.Substring(0, jdx)
-            title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir) - 1)
+            imageDir = fileName.Substring(0, jdx + 1)
+            title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir))
 
             MDIParent_Renamed.CommonDialog1Save.FileName = strProjName & " - " & title
 
@@ -2685,8 +2685,8 @@ ErrHandler:
             End If
 
             jdx = fileName.LastIndexOfAny("\/".ToCharArray())
-            imageDir = fileName.Substring(0, jdx)
-            title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir) - 1)
+            imageDir = fileName.Substring(0, jdx + 1)
+            title = Microsoft.VisualBasic.Right(fileName, Len(fileName) - Len(imageDir))
 
             MDIParent_Renamed.CommonDialog1Save.FileName = strProjName & " - " & title
 

@@ -125,6 +125,15 @@ Public Class PrintExportTests
                 Assert.Equal({"Segment No.,Slave Distance(m),Time(s)", "1,0.0225,0.1", "2,0.045,0.1", "3,0.045,0.1", "4,0.0225,0.1", "5,0,0.1", "6,0,0.1", "7,0,0.1", "8,0,0.1", ""},
                              File.ReadAllText(Path.Combine(Chosen, "Untitled Project - Axis 1.csv")).Split(ChrW(10)))
                 Assert.DoesNotContain("frmProgressBar", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name))
+
+                ' A Save As cancelled in its dialog leaves the application untitled; the export
+                ' proposes that name.
+                Answer = Sub(f) f.Close()
+                Follow("webcdbroker:CallFileSaveAs()")
+                Answer = AddressOf AnswerAsAPerson
+                Follow("webcdbroker:ExportProfileToCSV(8)")
+                Assert.Equal({"Untitled Project - Axis 1", "Untitled Project - Untitled Application"}, Saved)
+                Assert.True(File.Exists(Path.Combine(Chosen, "Untitled Project - Untitled Application.csv")))
             End Sub)
     End Sub
 
