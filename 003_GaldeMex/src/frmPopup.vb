@@ -70,10 +70,10 @@ Friend Class frmPopup
 
 
 
-    Sub WebBrowser3_DocumentCompleted(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs)
+    Sub WebBrowser3_DocumentCompleted(ByVal eventSender As Object, ByVal eventArgs As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent) Handles WebBrowser3.DocumentComplete
         Dim strUrl As String
 
-        strUrl = eventArgs.Url.ToString
+        strUrl = eventArgs.uRL.ToString
         If InStr(1, UCase(strUrl), "SHEFFIELD.HTM", vbTextCompare) Then
             Me.Close()
         End If

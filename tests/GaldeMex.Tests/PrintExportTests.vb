@@ -79,6 +79,9 @@ Public Class PrintExportTests
                 Dim shown As frmPopup = Application.OpenForms.OfType(Of frmPopup).Last()
                 Assert.Equal(popups + 1, Application.OpenForms.OfType(Of frmPopup).Count())
                 Assert.EndsWith("Printpage.htm", shown.WebBrowser3.Document.url)
+                ' A link of the popup's page to Sheffield.htm closes the popup.
+                shown.WebBrowser3.Navigate("Sheffield.htm")
+                Assert.DoesNotContain(shown, Application.OpenForms.OfType(Of frmPopup))
             End Sub)
     End Sub
 
