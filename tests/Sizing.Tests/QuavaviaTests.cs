@@ -307,4 +307,26 @@ namespace Sizing.Tests
 			Assert.Equal(1, mass.UnitID);
 		}
 	}
+
+	public class LeftBarTests
+	{
+		[Fact]
+		public void StandaloneRun_WritesTheWholeBar()
+		{
+			// The bar's own Main, as its standalone run does it, into a presentation folder of the test's.
+			string folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "LeftBarTests");
+			System.IO.Directory.CreateDirectory(System.IO.Path.Combine(folder, "SystemSizing", "template"));
+			quavavia.velsavan.LeftBar page = new quavavia.velsavan.LeftBar();
+			string previous = page.PresentationPath;
+			try
+			{
+				page.PresentationPath = folder;
+				quavavia.velsavan.LeftBar.Main(new string[0]);
+				string bar = System.IO.File.ReadAllText(System.IO.Path.Combine(folder, "SystemSizing", "template", "leftbar.htm"));
+				Assert.StartsWith("<table width=95% border=0 cellspacing=0 cellpadding=0 bgcolor=#007B52>", bar);
+				Assert.EndsWith("</td></tr></table>\r\n", bar);
+			}
+			finally { page.PresentationPath = previous; }
+		}
+	}
 }

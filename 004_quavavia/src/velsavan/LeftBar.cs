@@ -138,6 +138,7 @@ namespace quavavia.velsavan
 			OutputWriter = new CmpFileOutputWriter(getOutputFileName());
 			((CmpFileOutputWriter) out_Renamed).openFile();
 			generateBody();
+			((CmpFileOutputWriter) out_Renamed).closeFile();
 		}
 		
 		public override void  setPageData(string LoadPageSizingString)
