@@ -308,6 +308,26 @@ namespace Sizing.Tests
 		}
 	}
 
+	public class PriratorMotorSelectorTests
+	{
+		// The selection page's choice of a user-defined motor and drive.
+		const string UserDefined = "CmpSizeSelectorParameters=DATA0='quavavia.accessories.MSPreferences<>WITH_BRAKE=1~No~0~0~0~true<>SELECTION_TYPE=1~USERDEFINED~0~0~0~true<>SAFEMARG_RATIO=1~10000~0~0~0~true<>SAFEMARG_PEAK_TORQUE=1~15~0~0~0~true<>SAFEMARG_CONT_TORQUE=1~15~0~0~0~true<>SAFEMARG_SPEED=1~15~0~0~0~true<>'#$@#!!#"
+			+ "CmpSizeUserDefinedApp=DATA0='sellaro.sizing.PriraTorUserDefinedApp<>MOTOR_NAME=1~USERDEFINED~0~1~1~true'#$@#!!#";
+
+		[Fact]
+		public void RmsSpeed_WeighsEachSegmentByItsTime()
+		{
+			// The screw turns 0→125.66 rad/s in 0.1 s, runs 0.5 s and stops in 0.1 s: mean squares
+			// ω²/3, ω², ω²/3, so the RMS speed is ω·sqrt((0.1/3 + 0.5 + 0.1/3) / 0.7) = 113.06 rad/s.
+			PriratorMotorSelector selector = new PriratorMotorSelector();
+			selector.Reflections = Axis.Inclined(MechanicalComponentTests.Seg<LinearSegment>(0.2f, 0, 0.1f, 0.01f, -2)).OutputReflections;
+			selector.ApplicationPreferences = UserDefined;
+			selector.initializeResources();
+			selector.ComputeSolutions();
+			Axis.Near(125.6637 * Math.Sqrt((0.1 / 3 + 0.5 + 0.1 / 3) / 0.7), selector.getSolution(0).ContinuousPoint.XValue);
+		}
+	}
+
 	public class LeftBarTests
 	{
 		[Fact]

@@ -409,16 +409,18 @@ namespace quavavia.accessories
             if (m_boolDebug)
                 m_objFOWriter.println("<SOLUTIONSCOMPUTE>");
 
+            float fltCycleTime = 0;
             for (j = 0; j < m_intReflectionsCount; j++)
             {
-                fltPkTrqCombined = fltPkTrqCombined + findVelocityRMS(m_finalReflections.items(j));
+                fltPkTrqCombined = fltPkTrqCombined + findVelocityRMS(m_finalReflections.items(j)) * m_finalReflections.items(j).getSIValue(4);
+                fltCycleTime = fltCycleTime + m_finalReflections.items(j).getSIValue(4);
             }
 
-            // The RMS speed is the square root of the mean of the per-segment mean squares. Each
-            // segment counts equally, whatever its duration. For two linear segments, 0→100 gives
-            // 3333.3 and 100→100 gives 10000, so the result is sqrt(6666.7) ≈ 81.6. With no
-            // reflections the float division is 0/0, which gives NaN rather than an exception.
-            fltSysRMSSpeed = (float)System.Math.Sqrt(fltPkTrqCombined / m_intReflectionsCount);
+            // The RMS speed is the square root of the per-segment mean squares weighted by the
+            // segment times. For 1 s of 0→100 (3333.3) and 3 s at 100 (10000), the result is
+            // sqrt(33333.3/4) ≈ 91.3. With no reflections the float division is 0/0, which gives
+            // NaN rather than an exception.
+            fltSysRMSSpeed = (float)System.Math.Sqrt(fltPkTrqCombined / fltCycleTime);
             this.m_fltTotRMSSpeed = fltSysRMSSpeed;
 
             for (i = 0; i < intSolutionCount; i++)
